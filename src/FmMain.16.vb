@@ -1,0 +1,277 @@
+Imports MailBee.Pop3Mail
+Imports MailBee
+Imports manage.CDate
+Imports Infragistics.Win
+
+Partial Public Class FmMain
+    Inherits System.Windows.Forms.Form
+
+    Private Sub TBMain_ActiveTabChanging(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTabControl.ActiveTabChangingEventArgs) Handles PBAddMembership.ActiveTabChanging
+        If OnStart Then Exit Sub
+        If PBAddMembership.SelectedTab.Text = "Admin" Then
+            If Not SavePage(TBAdmin.SelectedTab.Text) Then e.Cancel = True
+        ElseIf PBAddMembership.SelectedTab.Text = "Clients" Then
+            If Not SavePage(TBClient.SelectedTab.Text) Then e.Cancel = True
+        ElseIf PBAddMembership.SelectedTab.Text = "Cash Register" Then
+            If Not ChangeRegisterPage() Then e.Cancel = True
+        End If
+        ' Also check if they can go to this tab
+        If Not GlobalAdmin Then
+            If e.Tab.Text = "Batch Invoicing" Or e.Tab.Text = "Revenue Summary" Or e.Tab.Text = "Admin" Then
+                MsgBox("Only users with administrative rights may access this tab.", MsgBoxStyle.OkOnly, Security.Title)
+                e.Cancel = True
+                Exit Sub
+            End If
+        End If
+        ' Populate Data
+        If e.Tab.Text = "Clients" And TBClient.SelectedTab.Index = 3 Then
+            PopulateClientSchedule()
+        ElseIf e.Tab.Text = "Clients" And TBClient.SelectedTab.Index = 1 Then
+            AddMembershipFee(Client)
+            PopulateClientBilling()
+        ElseIf e.Tab.Text = "Clients" And TBClient.SelectedTab.Index = 2 Then
+            PopulateClientPayments()
+        ElseIf e.Tab.Text = "Batch Invoicing" Then
+            PopulateInvoices()
+        ElseIf e.Tab.Text = "Revenue Summary" Then
+            PopulateRevenue()
+        ElseIf e.Tab.Text = "Cash Register" Then
+            ' force an update of the Due Today.
+            e.Tab.Tag = DateTime.Now
+        ElseIf e.Tab.Index = 2 And GlobalAdmin Then
+            CBReportSalesDate.Enabled = True
+            CBReportSalesItem.Enabled = True
+            CBReportSalesTrainer.Enabled = True
+            CBReportSalesCompare.Enabled = True
+            CBReportClientPurchases.Enabled = True
+        ElseIf e.Tab.Index = 2 And Not GlobalAdmin Then
+            CBReportSalesDate.Enabled = False
+            CBReportSalesItem.Enabled = False
+            CBReportSalesTrainer.Enabled = False
+            CBReportSalesCompare.Enabled = False
+            CBReportClientPurchases.Enabled = False
+        End If
+
+    End Sub
+    Private Function SaveCurrentPage() As Boolean
+        Dim Rtn As Boolean = True
+        If PBAddMembership.SelectedTab.Text = "Admin" Then
+            If Not SavePage(TBAdmin.SelectedTab.Text) Then Rtn = False
+        ElseIf PBAddMembership.SelectedTab.Text = "Clients" Then
+            If Not SavePage(TBClient.SelectedTab.Text) Then Rtn = False
+        End If
+        Return Rtn
+    End Function
+
+    Private Function SavePage(ByVal S As String) As Boolean
+        Select Case S
+            Case "Staff"
+                If StaffId = -1 Then
+                    SavePage = True
+                    RefreshSchedule()
+                Else
+                    If Staffs.Save(StaffId, PnlStaff) Then
+                        SavePage = True
+                        RefreshSchedule()
+                    Else
+                        SavePage = False
+                    End If
+                End If
+            Case "Client Info", "Billing && Purchasing"
+                If EnClientName.Enabled Then
+                    If Client.Save(Me) Then
+                        SavePage = True
+                    Else : SavePage = False
+                    End If
+                Else
+                    SavePage = True
+                End If
+            Case "Facility Info"
+                SaveFacilityInfo()
+                SavePage = True
+            Case "Billing && Invoicing Defaults" : SavePage = SaveOtherInfo()
+            Case "General Defaults" : SavePage = SaveOtherInfo()
+            Case "Client Communications" : SavePage = SaveDocumentInfo()
+            Case "Email Settings" : SavePage = SaveEmailInfo()
+            Case Else : SavePage = True
+        End Select
+    End Function
+
+
+    Private Sub INPrintPreview_Printing(ByVal sender As Object, ByVal e As Infragistics.Win.Printing.PrintingEventArgs) Handles INPrintPreview.Printing
+        If Security.Demo Then
+            MsgBox("Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program.", MsgBoxStyle.OkOnly, Security.Title)
+            e.Cancel = True
+        End If
+    End Sub
+
+    Public Sub RemoteModify(ByVal R As DataRow, ByVal Action As String) Handles CalSync.RemoteModify
+        If Action = "A" Then
+            Try
+                Dim NewRow As DataRow = DsSchedule.Tables("Appointments").NewRow
+                For I As Integer = 0 To DsSchedule.Tables("Appointments").Columns.Count - 1
+                    NewRow(I) = R(I)
+                Next
+                DsSchedule.Tables("Appointments").Rows.Add(NewRow)
+                NewRow.AcceptChanges()
+            Catch ex As Exception
+                Diagnostics.Debug.WriteLine(ex.Message)
+            End Try
+
+        ElseIf Action = "D" Then
+            Try
+                For I As Long = 0 To DsSchedule.Tables("Appointments").Rows.Count - 1
+                    If R("Key") = DsSchedule.Tables("Appointments").Rows(I)("Key") Then
+                        DsSchedule.Tables("Appointments").Rows(I).Delete()
+                        DsSchedule.Tables("Appointments").Rows(I).AcceptChanges()
+                        Exit For
+                    End If
+                Next
+            Catch ex As Exception
+                Diagnostics.Debug.WriteLine(ex.Message)
+            End Try
+        ElseIf Action = "U" Then
+            Try
+                For I As Long = 0 To DsSchedule.Tables("Appointments").Rows.Count - 1
+                    If R("Key") = DsSchedule.Tables("Appointments").Rows(I)("Key") Then
+                        For J As Integer = 0 To DsSchedule.Tables("Appointments").Columns.Count - 1
+                            If DsSchedule.Tables("Appointments").Columns(J).ColumnName <> "Key" Then
+                                If R(J).ToString = "System.Byte[]" Then
+                                    If BitConverter.ToString(DsSchedule.Tables("Appointments").Rows(I)(J)) <> BitConverter.ToString(R(J)) Then
+                                        DsSchedule.Tables("Appointments").Rows(I)(J) = R(J)
+                                    End If
+                                Else
+                                    If Not DsSchedule.Tables("Appointments").Rows(I)(J).Equals(R(J)) Then
+                                        DsSchedule.Tables("Appointments").Rows(I)(J) = R(J)
+                                    End If
+                                End If
+                            End If
+                        Next
+                        DsSchedule.Tables("Appointments").Rows(I).AcceptChanges()
+                        Exit For
+                    End If
+                Next
+            Catch ex As Exception
+                Diagnostics.Debug.WriteLine(ex.Message)
+            End Try
+        End If
+    End Sub
+    ' Local Event
+    Private Shared Sub OnRowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
+        Diagnostics.Debug.WriteLine("Row Updated")
+    End Sub
+
+    Private Sub PBMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBMerge.Click
+        Dim Rsrc As New CADORecordset
+        Dim Rdst As New CADORecordset
+        Dim S As String = InputBox("Enter the ClientId for the Target Client (the one you want to keep):", Security.Title)
+        Dim DestinationClientId As Long
+        Dim SourceClientId As Long
+        If IsNumber(S) Then
+            DestinationClientId = S
+        Else : Exit Sub
+        End If
+        S = InputBox("Enter the ClientId for the Source Client (the one to be removed):", Security.Title)
+        If IsNumber(S) Then
+            SourceClientId = S
+        Else : Exit Sub
+        End If
+        Dim SQL As String
+        SQL = "Update AppointmentClients Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        SQL = "Update ClientForms Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        SQL = "Update ClientGoals Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        SQL = "Update ClientHistory Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        SQL = "Select * from ClientTests where ClientId = " & SourceClientId.ToString
+        Rsrc.Open(SQL, DB)
+        Do Until Rsrc.EOF
+            SQL = "Select Max(Key) from ClientTests where TestId = " & Rsrc.Fields("TestId").value _
+                  & " and TestCode = '"
+            SQL += Replace(Convert.ToString(Rsrc.Fields("TestCode").value), "'", "''") & "' and ClientId = " & DestinationClientId.ToString
+            Rdst.Open(SQL, DB)
+            Dim NewKey As Long
+            If Rdst.EOF OrElse IsDBNull(Rdst.Fields(0).Value) Then
+                NewKey = 0
+            Else : NewKey = Rdst.Fields(0).Value + 1
+            End If
+            SQL = "Insert Into ClientTests (TestId, TestCode, ClientId, [Key], [CreateDate], [Value], Value2, [Notes], [Goal], "
+            SQL += "Goal2, TestDirectionUp, TestUnitsCode) Values (" & Rsrc.Fields("TestId").ValueType & ","
+            SQL += Rsrc.Fields("TestCode").ValueType & ", " & DestinationClientId.ToString & ", " & NewKey.ToString
+            SQL += ", " & Rsrc.Fields("CreateDate").ValueType & ", " & Rsrc.Fields("Value").ValueType & ", "
+            SQL += Rsrc.Fields("Value2").ValueType & ", " & Rsrc.Fields("Notes").ValueType & ", "
+            SQL += Rsrc.Fields("Goal").ValueType & ", " & Rsrc.Fields("Goal2").ValueType & ", " _
+                  & Rsrc.Fields("TestDirectionUp").Valuetype & ", " & Rsrc.Fields("TestUnitsCode").ValueType & ")"
+            DC.Execute(SQL)
+            Rsrc.MoveNext()
+        Loop
+        SQL = "Delete from ClientTests where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        ' Merge History
+        SQL = "Update History Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        ' Merge Payments
+        SQL = "Select * from Payments where ClientId = " & SourceClientId.ToString
+        Rsrc.Open(SQL, DB)
+        Dim NewPayment As Long
+        Do Until Rsrc.EOF
+            SQL = "Select Max(PaymentId) from Payments where ClientId = " & DestinationClientId.ToString
+            Rdst.Open(SQL, DB)
+            If Rdst.EOF OrElse IsDBNull(Rdst.Fields(0).Value) Then
+                NewPayment = 0
+            Else : NewPayment = Rdst.Fields(0).Value + 1
+            End If
+            SQL = "Insert into Payments (PaymentId, ClientId, [Amount], PaymentCode, CheckNumber, PaymentDate) Values ("
+            SQL += NewPayment.ToString & ", " & DestinationClientId.ToString & ", " & Rsrc.Fields("Amount").ValueType & ", "
+            SQL += Rsrc.Fields("PaymentCode").valuetype & ", " _
+                   & Rsrc.Fields("CheckNumber").valuetype & ", " & Rsrc.Fields("PaymentDate").valueType & ")"
+            DC.Execute(SQL)
+            Rsrc.MoveNext()
+        Loop
+        SQL = "Delete from Payments where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        ' Merge Plan
+        SQL = "Update Plan Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        ' Merge Purchases
+        SQL = "Select * from Purchases where ClientId = " & SourceClientId.ToString
+        Rsrc.Open(SQL, DB)
+        Dim NewPayId As Long
+        Do Until Rsrc.EOF
+            SQL = "Select Max(PurchaseId) from Purchases where ClientId = " & DestinationClientId.ToString
+            Rdst.Open(SQL, DB)
+            If Rdst.EOF OrElse IsDBNull(Rdst.Fields(0).Value) Then
+                NewPayId = 0
+            Else : NewPayId = Rdst.Fields(0).Value + 1
+            End If
+            SQL = "Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, InvoiceId, [DateTime], [Description], [Price], "
+            SQL += "[Quantity], Tax, MembershipDate) Values (" & NewPayId.ToString & ", " & DestinationClientId.ToString & ", "
+            SQL += Rsrc.Fields("ItemId").valuetype & ", " & Rsrc.Fields("PriceId").ValueType & ", "
+            SQL += Rsrc.Fields("InvoiceId").ValueType & ", " & Rsrc.Fields("DateTime").ValueType & ", "
+            SQL += Rsrc.Fields("Description").ValueType & ", " & Rsrc.Fields("Price").valueType & ", "
+            SQL += Rsrc.Fields("Quantity").valuetype & ", " _
+                   & Rsrc.Fields("Tax").valuetype & ", " & Rsrc.Fields("MembershipDate").valueType & ")"
+            DC.Execute(SQL)
+            Rsrc.MoveNext()
+        Loop
+        SQL = "Delete from Purchases where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        SQL = "Delete from Client where ClientId = " & SourceClientId.ToString
+        DC.Execute(SQL)
+
+        RecalcInvoices(DestinationClientId)
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+End Class

@@ -1,0 +1,49 @@
+Partial Class FmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label As System.Windows.Forms.Label
+    Friend WithEvents EnEmailUserName As System.Windows.Forms.TextBox
+    Friend WithEvents Label95 As System.Windows.Forms.Label
+    Friend WithEvents CBPassword As System.Windows.Forms.CheckBox
+    Friend WithEvents EnServer As System.Windows.Forms.TextBox
+    Friend WithEvents Label91 As System.Windows.Forms.Label
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents PBStaffHelp8 As System.Windows.Forms.Button
+    Friend WithEvents pnlRegister As System.Windows.Forms.Panel
+    Friend WithEvents RBCreditCard As System.Windows.Forms.RadioButton
+    Friend WithEvents EnCheckNumber As System.Windows.Forms.TextBox
+    Friend WithEvents RBCheck As System.Windows.Forms.RadioButton
+    Friend WithEvents RBCash As System.Windows.Forms.RadioButton
+    Friend WithEvents LRegClient As System.Windows.Forms.Label
+    Friend WithEvents PBRegClientSearch As System.Windows.Forms.Button
+    Friend WithEvents PBRegComplete As System.Windows.Forms.Button
+    Friend WithEvents EnRegPaid As Infragistics.Win.UltraWinEditors.UltraCurrencyEditor
+    Friend WithEvents CBRegDup As System.Windows.Forms.CheckBox
+    Friend WithEvents Label94 As System.Windows.Forms.Label
+    Friend WithEvents PBRegCredit As System.Windows.Forms.Button
+    Friend WithEvents LRegOwed As System.Windows.Forms.Label
+    Friend WithEvents PBRegCustom As System.Windows.Forms.Button
+    Friend WithEvents PBRegRemove As System.Windows.Forms.Button
+    Friend WithEvents PBRegPurchase As System.Windows.Forms.Button
+    Friend WithEvents GRRegister As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents PBRegisterHelp As System.Windows.Forms.Button
+    Friend WithEvents RBSendWeek As System.Windows.Forms.RadioButton
+    Friend WithEvents RBSendSome As System.Windows.Forms.RadioButton
+    Friend WithEvents RBSendAll As System.Windows.Forms.RadioButton
+    Friend WithEvents EnSendWeek As System.Windows.Forms.NumericUpDown
+    Friend WithEvents CBPrintText As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPrintAddress As System.Windows.Forms.CheckBox
+    Friend WithEvents PBSendPrint As System.Windows.Forms.Button
+    Friend WithEvents CmSendSome As System.Windows.Forms.ComboBox
+    Friend WithEvents CmSendAll As System.Windows.Forms.ComboBox
+    Friend WithEvents CmSendWeek As System.Windows.Forms.ComboBox
+    Friend WithEvents RBClientEmails As System.Windows.Forms.RadioButton
+    Friend WithEvents RBClientPostcards As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents PBGenerateInvoice As System.Windows.Forms.Button
+    Friend WithEvents GRClientPurchases As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents PBClientAddClass As System.Windows.Forms.Button
+    Friend WithEvents PBEditDoctor As System.Windows.Forms.Button
+    Friend WithEvents PBEditPhone As System.Windows.Forms.Button
+    Friend WithEvents UltraTabPageControl12 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+End Class
