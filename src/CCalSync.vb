@@ -1,5 +1,5 @@
 Imports System.Threading
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Timers
 
 ''' <summary>

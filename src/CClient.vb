@@ -594,7 +594,7 @@ Public Class CClient
                 GoTo SkipAppt
             End If
             If I > -1 Then
-                CA = New CAppointment(Appt)
+                CA = New CAppointment(Appt, DialogStatus.UNKNOWN)
                 Do Until CA Is Nothing
                     If CA.IsFirstStaff = True And CA.IsRemoved = False And CA.Clients.Contains(ClientId) Then
                         Try
@@ -611,7 +611,7 @@ Public Class CClient
                         If Appt Is Nothing OrElse (Appt.StartDateTime = CA.StartDateTime And Appt.EndDateTime = CA.EndDateTime) Then
                             CA = Nothing
                         Else
-                            CA = New CAppointment(Appt)
+                            CA = New CAppointment(Appt, DialogStatus.UNKNOWN)
                         End If
                     End If
                 Loop

@@ -1,5 +1,5 @@
 Public Class CFields
-    Public Value As Object
+    Public Property Value As Object
     Public Count As Short
     Public Name As String
     Public FieldType As Type

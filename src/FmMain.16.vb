@@ -274,4 +274,78 @@ Partial Public Class FmMain
         MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
     End Sub
 
+    ' Leaving the Cash Register with a sale begun: the lines stay pending on the customer's account.
+    Private Function ChangeRegisterPage() As Boolean
+        If ClientReg Is Nothing OrElse GRRegisterGridData.Rows.Count = 0 Then Return True
+        Return MsgBox("A sale has been started for " & ClientReg.Name & ". Leave the Cash Register? The items stay on the client's account.", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes
+    End Function
+
+    Private Sub TBAdmin_ActiveTabChanging(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTabControl.ActiveTabChangingEventArgs) Handles TBAdmin.ActiveTabChanging
+        If OnStart Then Exit Sub
+        If Not SavePage(TBAdmin.SelectedTab.Text) Then e.Cancel = True : Exit Sub
+        LoadPage(e.Tab.Text)
+    End Sub
+
+    Private Sub LoadPage(ByVal S As String)
+        Select Case S
+            Case "Facility Info"
+                EnFacility.Text = GetReg("Facility", "") : EnSlogan.Text = GetReg("Slogan", "")
+                EnAddress1.Text = GetReg("Address1", "") : EnAddress2.Text = GetReg("Address2", "") : EnAddress3.Text = GetReg("Address3", "")
+                EnCity.Text = GetReg("City", "") : EnState.Text = GetReg("State", "") : EnZip.Text = GetReg("Zip", "")
+                EnPhone.Text = GetReg("Phone", "") : EnFax.Text = GetReg("Fax", "") : EnWebsite.Text = GetReg("Website", "")
+                EnFacilityEmail.Text = GetReg("FacilityEmail", "") : EnFacilityInfo.Text = GetReg("FacilityInfo", "")
+            Case "Billing && Invoicing Defaults", "General Defaults"
+                EnSalesTax.Text = GetReg("SalesTax", "0") : EnOverdueDays.Text = GetReg("OverdueDays", "30")
+                EnStartInvoice.Value = CDec(GetReg("StartInvoice", "1000"))
+                CBDuplicateInvoices.Checked = GetReg("DuplicateInvoices", "False") = "True"
+                CBEnvelopes.Checked = GetReg("Envelopes", "False") = "True"
+                CBEnvelopeReturn.Checked = GetReg("EnvelopeReturn", "False") = "True"
+                CBSchedulePrompt.Checked = GetReg("SchedulePrompt", "True") = "True"
+                CBUpdates.Checked = GetReg("CheckUpdate", "True") = "True"
+                CBAutoSync.Checked = GetReg("AutoSync", "False") = "True"
+            Case "Client Communications"
+                RBPostcards.Checked = GetReg("Postcards", "True") = "True" : RBEmails.Checked = Not RBPostcards.Checked
+                CBAdminPrintAddress.Checked = GetReg("PrintAddress", "False") = "True"
+                CBAdminPrintText.Checked = GetReg("PrintText", "True") = "True"
+            Case "Email Settings"
+                EnServer.Text = GetReg("EmailServer", "") : EnEmailFrom.Text = GetReg("EmailFrom", "")
+                EnEmailUserName.Text = GetReg("EmailUsername", "") : EnPassword.Text = GetReg("EmailPassword", "")
+                CBPassword.Checked = EnPassword.Text <> ""
+        End Select
+    End Sub
+
+    Private Sub SaveFacilityInfo()
+        SetReg("Facility", EnFacility.Text) : SetReg("Slogan", EnSlogan.Text)
+        SetReg("Address1", EnAddress1.Text) : SetReg("Address2", EnAddress2.Text) : SetReg("Address3", EnAddress3.Text)
+        SetReg("City", EnCity.Text) : SetReg("State", EnState.Text) : SetReg("Zip", EnZip.Text)
+        SetReg("Phone", EnPhone.Text) : SetReg("Fax", EnFax.Text) : SetReg("Website", EnWebsite.Text)
+        SetReg("FacilityEmail", EnFacilityEmail.Text) : SetReg("FacilityInfo", EnFacilityInfo.Text)
+    End Sub
+
+    Private Function SaveOtherInfo() As Boolean
+        If Not IsNumber(EnSalesTax.Text) Or Not IsNumber(EnOverdueDays.Text) Then
+            MsgBox("The sales tax and the days before an invoice is overdue must be numbers.", MsgBoxStyle.OkOnly, Security.Title)
+            Return False
+        End If
+        SetReg("SalesTax", EnSalesTax.Text) : SetReg("OverdueDays", EnOverdueDays.Text)
+        SetReg("StartInvoice", CStr(EnStartInvoice.Value))
+        SetReg("DuplicateInvoices", CStr(CBDuplicateInvoices.Checked)) : SetReg("Envelopes", CStr(CBEnvelopes.Checked))
+        SetReg("EnvelopeReturn", CStr(CBEnvelopeReturn.Checked)) : SetReg("SchedulePrompt", CStr(CBSchedulePrompt.Checked))
+        SetReg("CheckUpdate", CStr(CBUpdates.Checked)) : SetReg("AutoSync", CStr(CBAutoSync.Checked))
+        Return True
+    End Function
+
+    Private Function SaveDocumentInfo() As Boolean
+        SetReg("Postcards", CStr(RBPostcards.Checked))
+        SetReg("PrintAddress", CStr(CBAdminPrintAddress.Checked)) : SetReg("PrintText", CStr(CBAdminPrintText.Checked))
+        Return True
+    End Function
+
+    Private Function SaveEmailInfo() As Boolean
+        SetReg("EmailServer", EnServer.Text.Trim) : SetReg("EmailFrom", EnEmailFrom.Text.Trim)
+        SetReg("EmailUsername", IIf(CBPassword.Checked, EnEmailUserName.Text.Trim, ""))
+        SetReg("EmailPassword", IIf(CBPassword.Checked, EnPassword.Text, ""))
+        Return True
+    End Function
+
 End Class

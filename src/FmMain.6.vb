@@ -6,8 +6,8 @@ Partial Public Class FmMain
 
     'Configures ADO.NET's DataAdaptor to match table schema,
     'including mappings and datatypes, for UPDATE statement
-    Private Function GetUpdateCommand() As System.Data.OleDb.OleDbCommand
-        Dim command As New System.Data.OleDb.OleDbCommand
+    Private Function GetUpdateCommand() As OleDb.OleDbCommand
+        Dim command As New OleDb.OleDbCommand
         ' OleDb binds ? marks by position, not by parameter name, so the Parameters.Add calls
         ' below must follow the order of the ? marks in this text: fourteen SET values, then the
         ' WHERE values. The WHERE clause matches the row as it was loaded. If Key, AllDayEvent,
@@ -106,8 +106,8 @@ Partial Public Class FmMain
 
     'Configures ADO.NET's DataAdaptor to match table schema,
     'including mappings and datatypes, for INSERT statement
-    Public Function GetInsertCommand() As System.Data.OleDb.OleDbCommand
-        Dim command As New System.Data.OleDb.OleDbCommand
+    Public Function GetInsertCommand() As OleDb.OleDbCommand
+        Dim command As New OleDb.OleDbCommand
         ' Key is left out because the database assigns it, and OnRowUpdated reads it back. The
         ' fourteen ? marks must stay in the order of the column list and of the parameters below.
         command.CommandText = _
@@ -151,8 +151,8 @@ Partial Public Class FmMain
 
     'Configures ADO.NET's DataAdaptor to match table schema,
     'including mappings and datatypes, for DELETE statement
-    Private Function GetDeleteCommand() As System.Data.OleDb.OleDbCommand
-        Dim command As New System.Data.OleDb.OleDbCommand
+    Private Function GetDeleteCommand() As OleDb.OleDbCommand
+        Dim command As New OleDb.OleDbCommand
         ' This uses the same concurrency test as the update. If the row changed since loading,
         ' nothing is deleted and the adapter raises a DBConcurrencyException. The doubled
         ' parameters serve the null-aware comparisons.
@@ -229,7 +229,7 @@ Partial Public Class FmMain
 
             ' This adapter is only used to fill Owners. DA is replaced below, and only the
             ' Appointments adapter gets write commands and event handlers.
-            DA = New System.Data.OleDb.OleDbDataAdapter(SQL_Statement, DB)
+            DA = New OleDb.OleDbDataAdapter(SQL_Statement, DB)
             Data_Table.Reset()
             DA.Fill(Data_Table)
             Data_Table.TableName = "Owners"
@@ -246,7 +246,7 @@ Partial Public Class FmMain
         SQL_Statement &= "ReminderEnabled, ReminderInterval, ReminderUnits, OwnerKey, RecurrenceId, "
         SQL_Statement &= "Recurrence, OriginalStartDateTime, AllProperties, DataKey from Appointments "
         Try
-            DA = New System.Data.OleDb.OleDbDataAdapter(SQL_Statement, DB)
+            DA = New OleDb.OleDbDataAdapter(SQL_Statement, DB)
             Data_Table.Reset()
             DA.Fill(Data_Table)
             DA.InsertCommand = GetInsertCommand()
@@ -259,9 +259,9 @@ Partial Public Class FmMain
         End Try
         ' The handlers go on the adapter just created, so calling GetScheduleData again does not
         ' stack them on one adapter.
-        AddHandler DA.RowUpdated, New System.Data.OleDb.OleDbRowUpdatedEventHandler(AddressOf OnRowUpdated)
+        AddHandler DA.RowUpdated, New OleDb.OleDbRowUpdatedEventHandler(AddressOf OnRowUpdated)
         AddHandler DA.FillError, New FillErrorEventHandler(AddressOf OnFillError)
-        AddHandler DA.RowUpdating, New System.Data.OleDb.OleDbRowUpdatingEventHandler(AddressOf OnRowUpdating)
+        AddHandler DA.RowUpdating, New OleDb.OleDbRowUpdatingEventHandler(AddressOf OnRowUpdating)
 
     End Sub
 
@@ -277,7 +277,7 @@ Partial Public Class FmMain
     End Sub
     ' ***********************************************************************************************************************
     ' ***********************************************************************************************************************
-    Private Shared Sub OnRowUpdated(ByVal sender As Object, ByVal args As System.Data.OleDb.OleDbRowUpdatedEventArgs)
+    Private Shared Sub OnRowUpdated(ByVal sender As Object, ByVal args As OleDb.OleDbRowUpdatedEventArgs)
 
         ' Only inserts need the key read back; updates and deletes already carry it.
         If args.StatementType = System.Data.StatementType.Insert Then

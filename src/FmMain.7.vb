@@ -1,6 +1,6 @@
 Imports Infragistics.Win.UltraWinSchedule
 Imports Microsoft.Win32
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Globalization
 Imports System.Drawing.Printing
 Imports Infragistics.Win.UltraWinTabControl

@@ -15,7 +15,7 @@ Module Module1
 
 
     Public Sub FixFPU()
-        _controlfp(_MCW_EW, _EM_INVALID)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then _controlfp(_MCW_EW, _EM_INVALID)
     End Sub
 
     Public Sub CheckForUpdate(Optional ByVal ShowMsg As Boolean = False)
@@ -247,7 +247,7 @@ Okay:
         Return True
     End Function
 
-    Function DeQuote(ByVal O As Object, ByVal SQuote As Boolean) As String
+    Function DeQuote(ByVal O As Object, Optional ByVal SQuote As Boolean = False) As String
         Dim Q As Short, S, S1 As String
         If IsDBNull(O) Then Return ""
         S1 = CStr(O)

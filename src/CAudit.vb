@@ -1,0 +1,2 @@
+Public Class CAudit
+End Class

@@ -1,0 +1,309 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class RPMembership
+    Inherits DataDynamics.ActiveReports.ActiveReport3
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    'Report overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the ActiveReports Designer
+    Private components As System.ComponentModel.IContainer
+
+    Private WithEvents PageHeader1 As DataDynamics.ActiveReports.PageHeader
+    Private WithEvents Detail1 As DataDynamics.ActiveReports.Detail
+    Private WithEvents ReportFooter1 As DataDynamics.ActiveReports.ReportFooter
+    Private WithEvents PageFooter1 As DataDynamics.ActiveReports.PageFooter
+
+    'NOTE: The following procedure is required by the ActiveReports Designer
+    'It can be modified using the ActiveReports Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.PageHeader1 = New DataDynamics.ActiveReports.PageHeader
+        Me.ImLogo = New DataDynamics.ActiveReports.Picture
+        Me.LTitle = New DataDynamics.ActiveReports.Label
+        Me.LFacilityName = New DataDynamics.ActiveReports.Label
+        Me.LDate = New DataDynamics.ActiveReports.Label
+        Me.LPage = New DataDynamics.ActiveReports.Label
+        Me.LSubTitle = New DataDynamics.ActiveReports.Label
+        Me.Label1 = New DataDynamics.ActiveReports.Label
+        Me.Label2 = New DataDynamics.ActiveReports.Label
+        Me.Label3 = New DataDynamics.ActiveReports.Label
+        Me.Label4 = New DataDynamics.ActiveReports.Label
+        Me.Label5 = New DataDynamics.ActiveReports.Label
+        Me.Line1 = New DataDynamics.ActiveReports.Line
+        Me.Detail1 = New DataDynamics.ActiveReports.Detail
+        Me.EnClient = New DataDynamics.ActiveReports.TextBox
+        Me.EnDescription = New DataDynamics.ActiveReports.TextBox
+        Me.EnFee = New DataDynamics.ActiveReports.TextBox
+        Me.EnStart = New DataDynamics.ActiveReports.TextBox
+        Me.EnEnd = New DataDynamics.ActiveReports.TextBox
+        Me.ReportFooter1 = New DataDynamics.ActiveReports.ReportFooter
+        Me.Line2 = New DataDynamics.ActiveReports.Line
+        Me.EnCount = New DataDynamics.ActiveReports.TextBox
+        Me.LTotal = New DataDynamics.ActiveReports.Label
+        Me.EnTotal = New DataDynamics.ActiveReports.TextBox
+        Me.PageFooter1 = New DataDynamics.ActiveReports.PageFooter
+        Me.LFacility = New DataDynamics.ActiveReports.Label
+        CType(Me, System.ComponentModel.ISupportInitialize).BeginInit()
+        '
+        'PageHeader1
+        '
+        Me.PageHeader1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.ImLogo, Me.LTitle, Me.LFacilityName, Me.LDate, Me.LPage, Me.LSubTitle, Me.Label1, Me.Label2, Me.Label3, Me.Label4, Me.Label5, Me.Line1})
+        Me.PageHeader1.Height = 1.0625!
+        Me.PageHeader1.Name = "PageHeader1"
+        '
+        'ImLogo
+        '
+        Me.ImLogo.Image = Nothing
+        Me.ImLogo.LineWeight = 0.0!
+        Me.ImLogo.PictureAlignment = DataDynamics.ActiveReports.PictureAlignment.TopLeft
+        Me.ImLogo.SizeMode = DataDynamics.ActiveReports.SizeModes.Zoom
+        Me.ImLogo.Location = New System.Drawing.PointF(0.0!, 0.0!)
+        Me.ImLogo.Name = "ImLogo"
+        Me.ImLogo.Size = New System.Drawing.SizeF(1.8125!, 0.75!)
+        '
+        'LTitle
+        '
+        Me.LTitle.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LTitle.Font = New System.Drawing.Font("Arial", 18.0!, System.Drawing.FontStyle.Bold)
+        Me.LTitle.Location = New System.Drawing.PointF(1.875!, 0.0!)
+        Me.LTitle.Name = "LTitle"
+        Me.LTitle.Size = New System.Drawing.SizeF(3.0!, 0.375!)
+        Me.LTitle.Text = "Memberships"
+        '
+        'LFacilityName
+        '
+        Me.LFacilityName.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LFacilityName.Font = New System.Drawing.Font("Arial", 11.0!, System.Drawing.FontStyle.Bold)
+        Me.LFacilityName.Location = New System.Drawing.PointF(1.875!, 0.375!)
+        Me.LFacilityName.Name = "LFacilityName"
+        Me.LFacilityName.Size = New System.Drawing.SizeF(3.0!, 0.25!)
+        Me.LFacilityName.Text = ""
+        '
+        'LDate
+        '
+        Me.LDate.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.LDate.Location = New System.Drawing.PointF(5.28125!, 0.0!)
+        Me.LDate.Name = "LDate"
+        Me.LDate.Size = New System.Drawing.SizeF(1.1875!, 0.1875!)
+        Me.LDate.Text = ""
+        '
+        'LPage
+        '
+        Me.LPage.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.LPage.Location = New System.Drawing.PointF(5.28125!, 0.1875!)
+        Me.LPage.Name = "LPage"
+        Me.LPage.Size = New System.Drawing.SizeF(1.1875!, 0.1875!)
+        Me.LPage.Text = ""
+        '
+        'LSubTitle
+        '
+        Me.LSubTitle.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LSubTitle.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.LSubTitle.Location = New System.Drawing.PointF(1.875!, 0.625!)
+        Me.LSubTitle.Name = "LSubTitle"
+        Me.LSubTitle.Size = New System.Drawing.SizeF(3.0!, 0.1875!)
+        Me.LSubTitle.Text = ""
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.Label1.Location = New System.Drawing.PointF(0.0!, 0.8125!)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.SizeF(1.875!, 0.1875!)
+        Me.Label1.Text = "Client"
+        '
+        'Label2
+        '
+        Me.Label2.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.Label2.Location = New System.Drawing.PointF(1.9375!, 0.8125!)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.SizeF(1.875!, 0.1875!)
+        Me.Label2.Text = "Membership"
+        '
+        'Label3
+        '
+        Me.Label3.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.Label3.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.Label3.Location = New System.Drawing.PointF(3.875!, 0.8125!)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.SizeF(0.8125!, 0.1875!)
+        Me.Label3.Text = "Fee"
+        '
+        'Label4
+        '
+        Me.Label4.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.Label4.Location = New System.Drawing.PointF(4.8125!, 0.8125!)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.SizeF(0.8125!, 0.1875!)
+        Me.Label4.Text = "Start"
+        '
+        'Label5
+        '
+        Me.Label5.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.Label5.Location = New System.Drawing.PointF(5.6875!, 0.8125!)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.SizeF(0.78125!, 0.1875!)
+        Me.Label5.Text = "End"
+        '
+        'Line1
+        '
+        Me.Line1.LineWeight = 1.0!
+        Me.Line1.Name = "Line1"
+        Me.Line1.X1 = 0.0!
+        Me.Line1.X2 = 6.46875!
+        Me.Line1.Y1 = 1.0!
+        Me.Line1.Y2 = 1.0!
+        '
+        'Detail1
+        '
+        Me.Detail1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.EnClient, Me.EnDescription, Me.EnFee, Me.EnStart, Me.EnEnd})
+        Me.Detail1.Height = 0.2!
+        Me.Detail1.Name = "Detail1"
+        '
+        'EnClient
+        '
+        Me.EnClient.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.EnClient.Location = New System.Drawing.PointF(0.0!, 0.0!)
+        Me.EnClient.Name = "EnClient"
+        Me.EnClient.Size = New System.Drawing.SizeF(1.875!, 0.1875!)
+        Me.EnClient.Text = ""
+        '
+        'EnDescription
+        '
+        Me.EnDescription.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.EnDescription.Location = New System.Drawing.PointF(1.9375!, 0.0!)
+        Me.EnDescription.Name = "EnDescription"
+        Me.EnDescription.Size = New System.Drawing.SizeF(1.875!, 0.1875!)
+        Me.EnDescription.Text = ""
+        '
+        'EnFee
+        '
+        Me.EnFee.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnFee.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.EnFee.Location = New System.Drawing.PointF(3.875!, 0.0!)
+        Me.EnFee.Name = "EnFee"
+        Me.EnFee.Size = New System.Drawing.SizeF(0.8125!, 0.1875!)
+        Me.EnFee.Text = ""
+        '
+        'EnStart
+        '
+        Me.EnStart.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.EnStart.Location = New System.Drawing.PointF(4.8125!, 0.0!)
+        Me.EnStart.Name = "EnStart"
+        Me.EnStart.Size = New System.Drawing.SizeF(0.8125!, 0.1875!)
+        Me.EnStart.Text = ""
+        '
+        'EnEnd
+        '
+        Me.EnEnd.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.EnEnd.Location = New System.Drawing.PointF(5.6875!, 0.0!)
+        Me.EnEnd.Name = "EnEnd"
+        Me.EnEnd.Size = New System.Drawing.SizeF(0.78125!, 0.1875!)
+        Me.EnEnd.Text = ""
+        '
+        'ReportFooter1
+        '
+        Me.ReportFooter1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.Line2, Me.EnCount, Me.LTotal, Me.EnTotal})
+        Me.ReportFooter1.Height = 0.3125!
+        Me.ReportFooter1.Name = "ReportFooter1"
+        '
+        'Line2
+        '
+        Me.Line2.LineWeight = 1.0!
+        Me.Line2.Name = "Line2"
+        Me.Line2.X1 = 0.0!
+        Me.Line2.X2 = 6.46875!
+        Me.Line2.Y1 = 0.03125!
+        Me.Line2.Y2 = 0.03125!
+        '
+        'EnCount
+        '
+        Me.EnCount.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.EnCount.Location = New System.Drawing.PointF(0.0!, 0.0625!)
+        Me.EnCount.Name = "EnCount"
+        Me.EnCount.Size = New System.Drawing.SizeF(2.5!, 0.1875!)
+        Me.EnCount.Text = ""
+        '
+        'LTotal
+        '
+        Me.LTotal.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.LTotal.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.LTotal.Location = New System.Drawing.PointF(2.5625!, 0.0625!)
+        Me.LTotal.Name = "LTotal"
+        Me.LTotal.Size = New System.Drawing.SizeF(1.25!, 0.1875!)
+        Me.LTotal.Text = "Total Fees"
+        '
+        'EnTotal
+        '
+        Me.EnTotal.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnTotal.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.EnTotal.Location = New System.Drawing.PointF(3.875!, 0.0625!)
+        Me.EnTotal.Name = "EnTotal"
+        Me.EnTotal.Size = New System.Drawing.SizeF(0.8125!, 0.1875!)
+        Me.EnTotal.Text = ""
+        '
+        'PageFooter1
+        '
+        Me.PageFooter1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.LFacility})
+        Me.PageFooter1.Height = 0.25!
+        Me.PageFooter1.Name = "PageFooter1"
+        '
+        'LFacility
+        '
+        Me.LFacility.Font = New System.Drawing.Font("Arial", 8.25!)
+        Me.LFacility.Location = New System.Drawing.PointF(0.0!, 0.03125!)
+        Me.LFacility.Name = "LFacility"
+        Me.LFacility.Size = New System.Drawing.SizeF(6.4375!, 0.1875!)
+        Me.LFacility.Text = ""
+        '
+        'RPMembership
+        '
+        Me.PageSettings.PaperHeight = 11.0!
+        Me.PageSettings.PaperWidth = 8.5!
+        Me.PrintWidth = 6.46875!
+        Me.Sections.Add(Me.PageHeader1)
+        Me.Sections.Add(Me.Detail1)
+        Me.Sections.Add(Me.ReportFooter1)
+        Me.Sections.Add(Me.PageFooter1)
+        Me.StyleSheet.Add(New DDCssLib.StyleSheetRule("font-family: Arial; font-style: normal; text-decoration: none; font-weight" & _
+                    ": normal; font-size: 10pt; color: Black; ", "Normal"))
+        CType(Me, System.ComponentModel.ISupportInitialize).EndInit()
+
+    End Sub
+    Friend WithEvents ImLogo As DataDynamics.ActiveReports.Picture
+    Friend WithEvents LTitle As DataDynamics.ActiveReports.Label
+    Friend WithEvents LFacilityName As DataDynamics.ActiveReports.Label
+    Friend WithEvents LDate As DataDynamics.ActiveReports.Label
+    Friend WithEvents LPage As DataDynamics.ActiveReports.Label
+    Friend WithEvents LSubTitle As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label1 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label2 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label3 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label4 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label5 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Line1 As DataDynamics.ActiveReports.Line
+    Friend WithEvents EnClient As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnDescription As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnFee As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnStart As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnEnd As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents Line2 As DataDynamics.ActiveReports.Line
+    Friend WithEvents EnCount As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents LTotal As DataDynamics.ActiveReports.Label
+    Friend WithEvents EnTotal As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents LFacility As DataDynamics.ActiveReports.Label
+End Class

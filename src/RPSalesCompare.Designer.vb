@@ -1,0 +1,320 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class RPSalesCompare
+    Inherits DataDynamics.ActiveReports.ActiveReport3
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    'Report overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the ActiveReports Designer
+    Private components As System.ComponentModel.IContainer
+
+    Private WithEvents PageHeader1 As DataDynamics.ActiveReports.PageHeader
+    Private WithEvents Detail1 As DataDynamics.ActiveReports.Detail
+    Private WithEvents ReportFooter1 As DataDynamics.ActiveReports.ReportFooter
+    Private WithEvents PageFooter1 As DataDynamics.ActiveReports.PageFooter
+
+    'NOTE: The following procedure is required by the ActiveReports Designer
+    'It can be modified using the ActiveReports Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.PageHeader1 = New DataDynamics.ActiveReports.PageHeader
+        Me.ImLogo = New DataDynamics.ActiveReports.Picture
+        Me.LTitle = New DataDynamics.ActiveReports.Label
+        Me.LFacilityName = New DataDynamics.ActiveReports.Label
+        Me.LDate = New DataDynamics.ActiveReports.Label
+        Me.LPage = New DataDynamics.ActiveReports.Label
+        Me.LSubTitle = New DataDynamics.ActiveReports.Label
+        Me.LSubTitle2 = New DataDynamics.ActiveReports.Label
+        Me.Label1 = New DataDynamics.ActiveReports.Label
+        Me.Label2 = New DataDynamics.ActiveReports.Label
+        Me.Label3 = New DataDynamics.ActiveReports.Label
+        Me.Label4 = New DataDynamics.ActiveReports.Label
+        Me.Line1 = New DataDynamics.ActiveReports.Line
+        Me.Detail1 = New DataDynamics.ActiveReports.Detail
+        Me.EnItem = New DataDynamics.ActiveReports.TextBox
+        Me.EnRange1 = New DataDynamics.ActiveReports.TextBox
+        Me.EnRange2 = New DataDynamics.ActiveReports.TextBox
+        Me.EnChange = New DataDynamics.ActiveReports.TextBox
+        Me.ReportFooter1 = New DataDynamics.ActiveReports.ReportFooter
+        Me.Line2 = New DataDynamics.ActiveReports.Line
+        Me.EnCount = New DataDynamics.ActiveReports.TextBox
+        Me.EnTRange1 = New DataDynamics.ActiveReports.TextBox
+        Me.EnTRange2 = New DataDynamics.ActiveReports.TextBox
+        Me.EnTChange = New DataDynamics.ActiveReports.TextBox
+        Me.PageFooter1 = New DataDynamics.ActiveReports.PageFooter
+        Me.LFacility = New DataDynamics.ActiveReports.Label
+        CType(Me, System.ComponentModel.ISupportInitialize).BeginInit()
+        '
+        'PageHeader1
+        '
+        Me.PageHeader1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.ImLogo, Me.LTitle, Me.LFacilityName, Me.LDate, Me.LPage, Me.LSubTitle, Me.LSubTitle2, Me.Label1, Me.Label2, Me.Label3, Me.Label4, Me.Line1})
+        Me.PageHeader1.Height = 1.3125!
+        Me.PageHeader1.Name = "PageHeader1"
+        '
+        'ImLogo
+        '
+        Me.ImLogo.Image = Nothing
+        Me.ImLogo.LineWeight = 0.0!
+        Me.ImLogo.PictureAlignment = DataDynamics.ActiveReports.PictureAlignment.TopLeft
+        Me.ImLogo.SizeMode = DataDynamics.ActiveReports.SizeModes.Zoom
+        Me.ImLogo.Location = New System.Drawing.PointF(0.0!, 0.0!)
+        Me.ImLogo.Name = "ImLogo"
+        Me.ImLogo.Size = New System.Drawing.SizeF(1.8125!, 0.75!)
+        '
+        'LTitle
+        '
+        Me.LTitle.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LTitle.Font = New System.Drawing.Font("Arial", 18.0!, System.Drawing.FontStyle.Bold)
+        Me.LTitle.Location = New System.Drawing.PointF(1.875!, 0.0!)
+        Me.LTitle.Name = "LTitle"
+        Me.LTitle.Size = New System.Drawing.SizeF(3.0!, 0.375!)
+        Me.LTitle.Text = "Sales Comparison"
+        '
+        'LFacilityName
+        '
+        Me.LFacilityName.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LFacilityName.Font = New System.Drawing.Font("Arial", 11.0!, System.Drawing.FontStyle.Bold)
+        Me.LFacilityName.Location = New System.Drawing.PointF(1.875!, 0.375!)
+        Me.LFacilityName.Name = "LFacilityName"
+        Me.LFacilityName.Size = New System.Drawing.SizeF(3.0!, 0.25!)
+        Me.LFacilityName.Text = ""
+        '
+        'LDate
+        '
+        Me.LDate.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.LDate.Location = New System.Drawing.PointF(5.28125!, 0.0!)
+        Me.LDate.Name = "LDate"
+        Me.LDate.Size = New System.Drawing.SizeF(1.1875!, 0.1875!)
+        Me.LDate.Text = ""
+        '
+        'LPage
+        '
+        Me.LPage.Font = New System.Drawing.Font("Arial", 10.0!)
+        Me.LPage.Location = New System.Drawing.PointF(5.28125!, 0.1875!)
+        Me.LPage.Name = "LPage"
+        Me.LPage.Size = New System.Drawing.SizeF(1.1875!, 0.1875!)
+        Me.LPage.Text = ""
+        '
+        'LSubTitle
+        '
+        Me.LSubTitle.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LSubTitle.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.LSubTitle.Location = New System.Drawing.PointF(1.875!, 0.625!)
+        Me.LSubTitle.Name = "LSubTitle"
+        Me.LSubTitle.Size = New System.Drawing.SizeF(3.0!, 0.1875!)
+        Me.LSubTitle.Text = ""
+        '
+        'LSubTitle2
+        '
+        Me.LSubTitle2.Alignment = DataDynamics.ActiveReports.TextAlignment.Center
+        Me.LSubTitle2.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.LSubTitle2.Location = New System.Drawing.PointF(1.875!, 0.8125!)
+        Me.LSubTitle2.Name = "LSubTitle2"
+        Me.LSubTitle2.Size = New System.Drawing.SizeF(3.0!, 0.1875!)
+        Me.LSubTitle2.Text = ""
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.Label1.Location = New System.Drawing.PointF(0.0!, 1.0625!)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.SizeF(2.3875!, 0.1875!)
+        Me.Label1.Text = "Item"
+        '
+        'Label2
+        '
+        Me.Label2.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.Label2.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.Label2.Location = New System.Drawing.PointF(2.45!, 1.0625!)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.SizeF(1.2375!, 0.1875!)
+        Me.Label2.Text = "Range 1"
+        '
+        'Label3
+        '
+        Me.Label3.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.Label3.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.Label3.Location = New System.Drawing.PointF(3.75!, 1.0625!)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.SizeF(1.2375!, 0.1875!)
+        Me.Label3.Text = "Range 2"
+        '
+        'Label4
+        '
+        Me.Label4.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.Label4.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.Label4.Location = New System.Drawing.PointF(5.05!, 1.0625!)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.SizeF(1.3375!, 0.1875!)
+        Me.Label4.Text = "Change"
+        '
+        'Line1
+        '
+        Me.Line1.LineWeight = 1.0!
+        Me.Line1.Name = "Line1"
+        Me.Line1.X1 = 0.0!
+        Me.Line1.X2 = 6.46875!
+        Me.Line1.Y1 = 1.25!
+        Me.Line1.Y2 = 1.25!
+        '
+        'Detail1
+        '
+        Me.Detail1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.EnItem, Me.EnRange1, Me.EnRange2, Me.EnChange})
+        Me.Detail1.Height = 0.2!
+        Me.Detail1.Name = "Detail1"
+        '
+        'EnItem
+        '
+        Me.EnItem.DataField = "Item"
+        Me.EnItem.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.EnItem.Location = New System.Drawing.PointF(0.0!, 0.0!)
+        Me.EnItem.Name = "EnItem"
+        Me.EnItem.Size = New System.Drawing.SizeF(2.3875!, 0.1875!)
+        Me.EnItem.Text = ""
+        '
+        'EnRange1
+        '
+        Me.EnRange1.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnRange1.DataField = "Range1"
+        Me.EnRange1.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.EnRange1.Location = New System.Drawing.PointF(2.45!, 0.0!)
+        Me.EnRange1.Name = "EnRange1"
+        Me.EnRange1.OutputFormat = "currency"
+        Me.EnRange1.Size = New System.Drawing.SizeF(1.2375!, 0.1875!)
+        Me.EnRange1.Text = ""
+        '
+        'EnRange2
+        '
+        Me.EnRange2.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnRange2.DataField = "Range2"
+        Me.EnRange2.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.EnRange2.Location = New System.Drawing.PointF(3.75!, 0.0!)
+        Me.EnRange2.Name = "EnRange2"
+        Me.EnRange2.OutputFormat = "currency"
+        Me.EnRange2.Size = New System.Drawing.SizeF(1.2375!, 0.1875!)
+        Me.EnRange2.Text = ""
+        '
+        'EnChange
+        '
+        Me.EnChange.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnChange.DataField = "Change"
+        Me.EnChange.Font = New System.Drawing.Font("Arial", 9.0!)
+        Me.EnChange.Location = New System.Drawing.PointF(5.05!, 0.0!)
+        Me.EnChange.Name = "EnChange"
+        Me.EnChange.OutputFormat = "currency"
+        Me.EnChange.Size = New System.Drawing.SizeF(1.3375!, 0.1875!)
+        Me.EnChange.Text = ""
+        '
+        'ReportFooter1
+        '
+        Me.ReportFooter1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.Line2, Me.EnCount, Me.EnTRange1, Me.EnTRange2, Me.EnTChange})
+        Me.ReportFooter1.Height = 0.3125!
+        Me.ReportFooter1.Name = "ReportFooter1"
+        '
+        'Line2
+        '
+        Me.Line2.LineWeight = 1.0!
+        Me.Line2.Name = "Line2"
+        Me.Line2.X1 = 0.0!
+        Me.Line2.X2 = 6.46875!
+        Me.Line2.Y1 = 0.03125!
+        Me.Line2.Y2 = 0.03125!
+        '
+        'EnCount
+        '
+        Me.EnCount.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.EnCount.Location = New System.Drawing.PointF(0.0!, 0.0625!)
+        Me.EnCount.Name = "EnCount"
+        Me.EnCount.Size = New System.Drawing.SizeF(3.0!, 0.1875!)
+        Me.EnCount.Text = ""
+        '
+        'EnTRange1
+        '
+        Me.EnTRange1.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnTRange1.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.EnTRange1.Location = New System.Drawing.PointF(2.45!, 0.0625!)
+        Me.EnTRange1.Name = "EnTRange1"
+        Me.EnTRange1.Size = New System.Drawing.SizeF(1.2375!, 0.1875!)
+        Me.EnTRange1.Text = ""
+        '
+        'EnTRange2
+        '
+        Me.EnTRange2.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnTRange2.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.EnTRange2.Location = New System.Drawing.PointF(3.75!, 0.0625!)
+        Me.EnTRange2.Name = "EnTRange2"
+        Me.EnTRange2.Size = New System.Drawing.SizeF(1.2375!, 0.1875!)
+        Me.EnTRange2.Text = ""
+        '
+        'EnTChange
+        '
+        Me.EnTChange.Alignment = DataDynamics.ActiveReports.TextAlignment.Right
+        Me.EnTChange.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.EnTChange.Location = New System.Drawing.PointF(5.05!, 0.0625!)
+        Me.EnTChange.Name = "EnTChange"
+        Me.EnTChange.Size = New System.Drawing.SizeF(1.3375!, 0.1875!)
+        Me.EnTChange.Text = ""
+        '
+        'PageFooter1
+        '
+        Me.PageFooter1.Controls.AddRange(New DataDynamics.ActiveReports.ARControl() {Me.LFacility})
+        Me.PageFooter1.Height = 0.25!
+        Me.PageFooter1.Name = "PageFooter1"
+        '
+        'LFacility
+        '
+        Me.LFacility.Font = New System.Drawing.Font("Arial", 8.25!)
+        Me.LFacility.Location = New System.Drawing.PointF(0.0!, 0.03125!)
+        Me.LFacility.Name = "LFacility"
+        Me.LFacility.Size = New System.Drawing.SizeF(6.4375!, 0.1875!)
+        Me.LFacility.Text = ""
+        '
+        'RPSalesCompare
+        '
+        Me.PageSettings.PaperHeight = 11.0!
+        Me.PageSettings.PaperWidth = 8.5!
+        Me.PrintWidth = 6.46875!
+        Me.Sections.Add(Me.PageHeader1)
+        Me.Sections.Add(Me.Detail1)
+        Me.Sections.Add(Me.ReportFooter1)
+        Me.Sections.Add(Me.PageFooter1)
+        CType(Me, System.ComponentModel.ISupportInitialize).EndInit()
+
+    End Sub
+    Friend WithEvents ImLogo As DataDynamics.ActiveReports.Picture
+    Friend WithEvents LTitle As DataDynamics.ActiveReports.Label
+    Friend WithEvents LFacilityName As DataDynamics.ActiveReports.Label
+    Friend WithEvents LDate As DataDynamics.ActiveReports.Label
+    Friend WithEvents LPage As DataDynamics.ActiveReports.Label
+    Friend WithEvents LSubTitle As DataDynamics.ActiveReports.Label
+    Friend WithEvents LSubTitle2 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label1 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label2 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label3 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Label4 As DataDynamics.ActiveReports.Label
+    Friend WithEvents Line1 As DataDynamics.ActiveReports.Line
+    Friend WithEvents EnItem As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnRange1 As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnRange2 As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnChange As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents Line2 As DataDynamics.ActiveReports.Line
+    Friend WithEvents EnCount As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnTRange1 As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnTRange2 As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents EnTChange As DataDynamics.ActiveReports.TextBox
+    Friend WithEvents LFacility As DataDynamics.ActiveReports.Label
+End Class

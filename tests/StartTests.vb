@@ -1,0 +1,93 @@
+' The program's start: FmStart's start-up and login, the main window, and closing with its backup.
+Public Class StartTests
+
+    <Fact>
+    Public Sub DemoLoginOpensTheMainWindowOnTheSchedule()
+        Using H As New Harness
+            Dim M As FmMain = H.Login()
+            Assert.True(Security.Demo)
+            Assert.True(GlobalAdmin)
+            Assert.Equal(0, M.PBAddMembership.SelectedTab.Index)
+            Assert.False(FStart.Visible)
+            Assert.Contains(M.DInfo.Owners.Cast(Of Object), Function(O) O.Key = "1")
+            ' FmStart's upgrade ran on the new database: Items.VisibleFlag and the Membership table exist.
+            Dim R As New CADORecordset
+            Assert.True(R.Exists("Select VisibleFlag from Items", DB))
+            Assert.True(R.Exists("Select MembershipId from Membership", DB))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrongOrEmptyPasswordIsRefused()
+        Using H As New Harness
+            Dim F As FmStart = H.Start()
+            F.EnPassword.Text = "nope"
+            F.PBLogin.PerformClick()
+            F.EnPassword.Text = " "
+            F.PBLogin.PerformClick()
+            Assert.Equal({"Invalid User Id and/or Password. Please try again.", "A valid Password must be entered."}, H.Messages.ToArray)
+            Assert.Null(FMain)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegisteringRefusesEveryCode()
+        Using H As New Harness
+            Dim F As FmStart = H.Start()
+            H.Reply(New Action(Of Form)(Sub(S)
+                                            CType(S, FmSerial).EnCode.Text = "12345-67890"
+                                            CType(S, FmSerial).PBOk.PerformClick()
+                                            S.Close()
+                                        End Sub))
+            F.PBRegister.PerformClick()
+            Assert.True(Security.Demo)
+            Assert.Contains(H.Messages, Function(M) M.StartsWith("Invalid Code."))
+        End Using
+    End Sub
+
+    ' Closing ends the program (End), so it runs in a child process: the backup is made beside the database.
+    <Fact>
+    Public Sub ClosingMakesTheBackupThatIsDue()
+        Using H As New Harness
+            SetReg("Backup", CStr(Now.AddDays(-1)))
+            Child.Run("close", H.Folder)
+            Assert.True(File.Exists(H.Folder & "backup/backup1.mdb"))
+            Assert.True(CDate(GetReg("Backup", "")) > Now.AddDays(13))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RestoreIsMadeAtTheNextStart()
+        Using H As New Harness
+            Dim Saved As String = H.Folder & "saved.mdb"
+            Harness.MakeDatabase(Saved)
+            Using Cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Saved)
+                Cn.Open()
+                Call New Mono.Data.Sqlite.SqliteCommand("Insert into Client (ClientId, Name) values (7, 'Restored')", Cn).ExecuteNonQuery()
+            End Using
+            SetReg("Restore", "True")
+            SetReg("RestoreDir", Saved)
+            H.Start()
+            Assert.Contains("Finished restoring data.", H.Messages)
+            Dim R As New CADORecordset
+            R.Open("Select Name from Client where ClientId = 7", DB)
+            Assert.Equal("Restored", R.Fields("Name").Value)
+            Assert.Equal("", GetReg("Restore", ""))
+        End Using
+    End Sub
+End Class
+
+' A job that ends the program runs in a child process of the tests: tests.exe JOB FOLDER.
+Public Module Child
+    Public Sub Run(ByVal Job As String, ByVal Folder As String)
+        Dim P As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(Child).Assembly.Location & """ " & Job & " """ & Folder & """") With {.UseShellExecute = False})
+        Assert.True(P.WaitForExit(120000), "The child run did not end.")
+    End Sub
+
+    Public Sub Main(ByVal Args() As String)
+        Dim H As New Harness(Args(1))
+        Dim M As FmMain = H.Login()
+        If Args(0) = "close" Then M.ABExit.PerformClick()
+        Harness.Pump(Function() False, 60)
+    End Sub
+End Module
