@@ -95,14 +95,24 @@ Public Class Harness
         Return FMain
     End Function
 
+    ' Every form the test reached is disposed while drawing still works: under Mono a form left to its finalizer
+    ' (a closed dialog still held by its owner) can bring the process down.
     Public Sub Dispose() Implements IDisposable.Dispose
         Watcher.Stop()
-        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            F.Dispose()
+        Dim All As New List(Of Form)
+        For Each F As Form In Application.OpenForms.Cast(Of Form).Concat(Seen).Concat({FMain, FStart}).ToList
+            Collect(F, All)
         Next
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
+        For Each F As Form In All
+            Try : F.Dispose() : Catch : End Try
+        Next
         Try : DB.Close() : Catch : End Try
         Try : Directory.Delete(Folder, True) : Catch : End Try
+    End Sub
+
+    Private Sub Collect(ByVal F As Form, ByVal All As List(Of Form))
+        If F Is Nothing OrElse All.Contains(F) Then Exit Sub
+        All.Add(F)
+        For Each O As Form In F.OwnedForms : Collect(O, All) : Next
     End Sub
 End Class
