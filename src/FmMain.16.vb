@@ -274,6 +274,78 @@ Partial Public Class FmMain
         MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
     End Sub
 
+    Private Sub PopulateItems()
+        Dim DR As DataRow
+        If ItemData.Columns.Count = 0 Then
+            ItemData.Columns.Add("ItemId")
+            ItemData.Columns.Add("Name")
+            ItemData.Columns.Add("Type")
+            ItemData.Columns.Add("Attendance")
+            ItemData.Columns.Add("Cancel Fee")
+            ItemData.Columns.Add("Active")
+        Else
+            ItemData.Rows.Clear()
+        End If
+        For Each I As CItem In Items
+            DR = ItemData.NewRow
+            DR("ItemId") = I.ItemId
+            DR("Name") = I.Name
+            DR("Type") = IIf(I.ItemCode = "S", "Session", IIf(I.IsClass, "Class", "Item"))
+            DR("Attendance") = IIf(I.ItemCode = "I", "", IIf(I.AttendanceCode = "Y", "Manual", IIf(I.AttendanceCode = "N", "No", "Automatic")))
+            DR("Cancel Fee") = I.CancelFee
+            DR("Active") = IIf(I.VisibleFlag, "Yes", "No")
+            ItemData.Rows.Add(DR)
+        Next
+        If GRItems.DataSource Is Nothing Then
+            GRItems.SetDataBinding(ItemData, "", False)
+            GRItems.ColumnHeaders = True
+            GRItems.Splits(0).DisplayColumns(0).Visible = False
+            GRItems.Splits(0).DisplayColumns(1).Width = 250
+            GRItems.Splits(0).DisplayColumns(2).Width = 80
+            GRItems.Splits(0).DisplayColumns(3).Width = 80
+            GRItems.Splits(0).DisplayColumns(4).Width = 80
+            GRItems.Splits(0).DisplayColumns(5).Width = 60
+            GRItems.Columns(4).NumberFormat = "Currency"
+        Else
+            GRItems.Rebind(True)
+        End If
+    End Sub
+
+    Private Sub PBAddItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAddItem.Click, ABAddItems.Click
+        Dim F As New FmItems
+        F.ShowDialog(Me)
+        PopulateItems()
+    End Sub
+
+    Private Sub PBEditItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBEditItem.Click
+        Dim F As New FmItems
+        If GRItems.Row = -1 Or GRItems.Splits(0).Rows.Count = 0 Then
+            MsgBox("A product must be selected to edit.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        F.Item = Items.GetItem(CLng(GRItems.Columns(0).Value))
+        F.ShowDialog(Me)
+        PopulateItems()
+    End Sub
+
+    Private Sub GRItems_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GRItems.DoubleClick
+        PBEditItem_Click(Me, Nothing)
+    End Sub
+
+    Private Sub PBDeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBDeleteItem.Click
+        If GRItems.Row = -1 Or GRItems.Splits(0).Rows.Count = 0 Then
+            MsgBox("A product must be selected to delete.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        If Items.GetItem(CLng(GRItems.Columns(0).Value)).IsInUse Then
+            MsgBox("The product may not be deleted because it has been added to the Calendar or purchased.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        If MsgBox("Are you sure you want to delete this product?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then Exit Sub
+        Items.DeleteItem(CLng(GRItems.Columns(0).Value))
+        PopulateItems()
+    End Sub
+
     ' Leaving the Cash Register with a sale begun: the lines stay pending on the customer's account.
     Private Function ChangeRegisterPage() As Boolean
         If ClientReg Is Nothing OrElse GRRegisterGridData.Rows.Count = 0 Then Return True
@@ -288,6 +360,7 @@ Partial Public Class FmMain
 
     Private Sub LoadPage(ByVal S As String)
         Select Case S
+            Case "Products" : PopulateItems()
             Case "Facility Info"
                 EnFacility.Text = GetReg("Facility", "") : EnSlogan.Text = GetReg("Slogan", "")
                 EnAddress1.Text = GetReg("Address1", "") : EnAddress2.Text = GetReg("Address2", "") : EnAddress3.Text = GetReg("Address3", "")

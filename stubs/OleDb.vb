@@ -309,11 +309,15 @@ Namespace OleDb
             SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
         End Sub
 
+        Public Sub New(ByVal selectCommand As OleDbCommand)
+            Me.SelectCommand = selectCommand
+        End Sub
+
         ' Appends the rows of the query to the table (as unchanged rows), adding the columns it lacks.
         Public Function Fill(ByVal dataTable As DataTable) As Integer
             Dim Names As String() = Nothing, Types As Type() = Nothing
             If SelectCommand.Connection Is Nothing Then Throw New InvalidOperationException("Fill: SelectCommand.Connection property has not been initialized.")
-            Dim Rows = SelectCommand.Connection.Query(SelectCommand.CommandText, Nothing, Names, Types)
+            Dim Rows = SelectCommand.Connection.Query(SelectCommand.CommandText, SelectCommand.Parameters.Select(Function(P) P.BindValue(Nothing, False)).ToList, Names, Types)
             Dim Ord(Names.Length - 1) As Integer, Used As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
             For I As Integer = 0 To Names.Length - 1
                 Dim Name As String = Names(I), K As Integer = 0
