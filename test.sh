@@ -11,7 +11,7 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 mkdir -p "$out/runner" && cp -u "$runner"/* "$out/runner/"
 home=$(mktemp -d)
 set +e
-HOME="$home" MONO_IOMAP=all LANG=en_US.UTF-8 mono "$out/runner/xunit.console.exe" "$bin/tests.exe" -noappdomain "$@" | tee "$out/tests.log"
+HOME="$home" MONO_IOMAP=all LANG=en_US.UTF-8 timeout 1800 mono "$out/runner/xunit.console.exe" "$bin/tests.exe" -noappdomain "$@" | tee "$out/tests.log"
 rc=${PIPESTATUS[0]}
 set -e
 rm -rf "$home"

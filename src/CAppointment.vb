@@ -1426,7 +1426,7 @@ ExitFunction:
     ''' Writes StartDateTime three times with a net change of zero, so the time ends exactly as it
     ''' was. CalendarInfo.Tag reads "NoEvents" only while these writes happen.
     ''' </summary>
-    Private Sub ForceVariance()
+    Friend Sub ForceVariance()
         If IsVariance Then
             Exit Sub
         End If

@@ -43,7 +43,7 @@ Public Class CDocument
 
 
         'set email options and send the email
-        If GetReg("EmailServer", "") <> "" Then
+        If GetReg("MailServer", "") <> "" Then
             ' Credentials are passed only when a password is stored.
             If GetReg("EmailPassword", "") <> "" Then
                 SMTP.SmtpServers.Add(GetReg("MailServer", ""), GetReg("EmailUsername", ""), GetReg("EmailPassword", ""), MailBee.AuthenticationMethods.All)
@@ -123,6 +123,7 @@ Public Class CDocument
     Public Sub PrintDocument(ByVal Count As Integer)
         Dim R As New CReport
         Dim LSet As New TXTextControl.LoadSettings
+        Call New TXTextControl.TextControl().Load(PicPath & Me.FileName, TXTextControl.StreamType.RichTextFormat, LSet)
         R.FileName = Me.FileName
         If LSet.PageSize.Width > 500 Then
             R.rptPostcard46 = True

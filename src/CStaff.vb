@@ -8,6 +8,7 @@ Public Class CStaff
     Public FrontOfficeFlag As Boolean
     Public Password As String
     Public Question As String
+    Public StartDate As Date
 
     Public Overrides Function ToString() As String
         ToString = Me.Name
@@ -23,6 +24,7 @@ Public Class CStaff
         FrontOfficeFlag = IIf(IsDBNull(Rs.Fields("FrontOfficeFlag").Value), False, Rs.Fields("FrontOfficeFlag").Value)
         Password = IIf(IsDBNull(Rs.Fields("PractitionerPassword").Value), "", Rs.Fields("PractitionerPassword").Value)
         Question = IIf(IsDBNull(Rs.Fields("Question").Value), "", Rs.Fields("Question").Value)
+        StartDate = IIf(IsDBNull(Rs.Fields("StartDate").Value), Now, Rs.Fields("StartDate").Value)
     End Sub
 
     ''' <summary>
@@ -53,7 +55,6 @@ Public Class CStaff
         Dim CC As CColors
         Dim NewName As String = DeQuote(Ctl(Pnl, "EnStaffName").Text, False)
         Dim Admin As Boolean = Ctl(Pnl, "RBStaffAdministrator").Checked
-        Dim StartDate As Date = Ctl(Pnl, "EnStaffStart").Value
         Dim DOB As Object = Ctl(Pnl, "CmStaffDOB").Value
         Dim CalColor As Object = Ctl(Pnl, "CmStaffColor").Value
         Dim Gender As Integer = Ctl(Pnl, "CmStaffGender").SelectedIndex

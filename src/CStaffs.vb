@@ -229,7 +229,7 @@ Public Class CStaffs
     ''' <summary>
     ''' True when no member other than StaffId has the administrator flag.
     ''' </summary>
-    Private Function IsOnlyAdmin(ByVal StaffId As Short) As Boolean
+    Friend Function IsOnlyAdmin(ByVal StaffId As Short) As Boolean
         Dim C As Short
         Dim S As CStaff
 

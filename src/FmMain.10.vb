@@ -232,7 +232,7 @@ Partial Public Class FmMain
                                 NewRow.Item("Time") = Format(CurAppt.StartDateTime, "hh:mm tt")
                                 NewRow.Item("Session Name") = CurAppt.SessionName
                                 NewRow.Item("Status") = CurAppt.AppointmentStatusText(Client.ClientId)
-                                NewRow.Item("DateSort") = Format(CurAppt.StartDateTime, "yyyyMMddhhmm")
+                                NewRow.Item("DateSort") = Format(CurAppt.StartDateTime, "yyyyMMddHHmm")
                                 GRClientScheduleGridData.Rows.Add(NewRow)
 
                                 ' Find looks up by the primary key, so Session Name must be the

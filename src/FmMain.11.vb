@@ -51,8 +51,12 @@ Partial Class FmMain
                         MsgFm.ShowDialog()
                         If MsgFm.Result = MsgFm.Button1 Then
                             Appt.RemoveClient(Appt.GetClient(Client.ClientId))
+                            ' An occurrence of a series keeps a change of its own only as a variance.
+                            Appt.ForceVariance()
                         ElseIf MsgFm.Result = MsgFm.Button2 Then
                             Appt.RemoveClientFuture(Client.ClientId)
+                            ' Saved whole under the series' key, not as this day's statuses only.
+                            Appt.SetStatus = DialogStatus.EDIT_SINGLE_DLG
                         Else        '  Selected Cancel
                             ' Exit Sub also skips the remaining selected rows and the grid refresh
                             ' below.
@@ -235,9 +239,14 @@ Partial Class FmMain
             MsgBox("At least one report must be selected.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
+        If Security.Demo Then
+            MsgBox("Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
         If CBClientScheduleReport.Checked Then
             PrintClientSchedule(False)
         End If
+        If Not CBClientApptReport.Checked Then Exit Sub
         If CBClientApptReport.Checked Then
             Rpt.Client = Client
             Rpt.StartDate = CmClientStart.Value

@@ -524,4 +524,224 @@ Partial Public Class FmMain
     End Sub
 #End Region
 
+#Region " Cash Register "
+
+    Private Sub PBRegClientSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegClientSearch.Click
+        Dim Search As New FmClientSearch
+
+        Search.ShowDialog(Me)
+        If Search.ClientId = -1 Then Exit Sub
+        ClientReg = New CClient(Search.ClientId)
+        LRegClient.Text = ClientReg.Name
+        ' Membership fees that have fallen due are part of what the client pays today.
+        AddMembershipFee(ClientReg)
+        PopulateRegister()
+    End Sub
+
+    ''' <summary>
+    ''' Fills GRRegister with the client's purchases pending invoice. Each line totals with its tax,
+    ''' as GenerateInvoice puts it on the invoice, and RegTotal is what the sale's invoice will be.
+    ''' </summary>
+    Private Sub PopulateRegister()
+        Dim Ct As Integer
+
+        GRRegisterGridData.Rows.Clear()
+        RegTotal = 0
+        If ClientReg IsNot Nothing Then
+            Dim DA As New OleDb.OleDbDataAdapter(RegCommand("Select PurchaseId, Description, Quantity, Price, " & _
+                "round((Price*Quantity)+(Price*Quantity*Tax),2) as Total from Purchases where InvoiceId is null " & _
+                "and ClientId = ? order by [DateTime], Description", ClientReg.ClientId))
+            DA.Fill(GRRegisterGridData)
+            For Each R As DataRow In GRRegisterGridData.Rows
+                RegTotal = Math.Round(RegTotal + R("Total"), 2)
+            Next
+            If GRRegister.DataSource Is Nothing Then
+                GRRegister.SetDataBinding(GRRegisterGridData, "", False)
+                GRRegister.ColumnHeaders = True
+                ' PurchaseId stays hidden: the remove button reads it.
+                GRRegister.Splits(0).DisplayColumns(0).Visible = False
+                For Ct = 2 To 4
+                    GRRegister.Splits(0).DisplayColumns(Ct).Width = 80
+                    GRRegister.Splits(0).DisplayColumns(Ct).Style.HorizontalAlignment = C1.Win.C1TrueDBGrid.AlignHorzEnum.Center
+                Next Ct
+                GRRegister.Columns(3).NumberFormat = "Currency"
+                GRRegister.Columns(4).NumberFormat = "Currency"
+                GRRegister.Splits(0).DisplayColumns(3).FetchStyle = True
+                GRRegister.Splits(0).DisplayColumns(4).FetchStyle = True
+                ResizeRegister()
+            End If
+        End If
+        GRRegister.Refresh()
+        GRRegister.SelectedRows.Clear()
+        LRegOwed.Text = "Due today: " & Format(RegTotal, "currency")
+    End Sub
+
+    ' A command on the database whose ? marks take Values in order.
+    Private Function RegCommand(ByVal SQL As String, ByVal ParamArray Values() As Object) As OleDb.OleDbCommand
+        Dim Cmd As New OleDb.OleDbCommand(SQL, DB)
+        Dim T As OleDb.OleDbType
+
+        For Each V As Object In Values
+            If TypeOf V Is Date Then
+                T = OleDb.OleDbType.DBTimeStamp
+            ElseIf TypeOf V Is String Then
+                T = OleDb.OleDbType.VarWChar
+            ElseIf TypeOf V Is Double Then
+                T = OleDb.OleDbType.Currency
+            Else
+                T = OleDb.OleDbType.Integer
+            End If
+            Cmd.Parameters.Add(New OleDb.OleDbParameter("", T, 0, "") With {.Value = V})
+        Next
+        Return Cmd
+    End Function
+
+    Private Function RegClientChosen() As Boolean
+        If ClientReg Is Nothing Then MsgBox("A client must be selected.", MsgBoxStyle.OkOnly, Security.Title)
+        Return ClientReg IsNot Nothing
+    End Function
+
+    Private Sub PBRegPurchase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegPurchase.Click
+        Dim NewItem As New FmPurchase
+
+        If Not RegClientChosen() Then Exit Sub
+        NewItem.ClientId = ClientReg.ClientId
+        NewItem.ShowDialog(Me)
+        PopulateRegister()
+    End Sub
+
+    Private Sub PBRegCustom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegCustom.Click, PBRegCredit.Click
+        Dim NewItem As New FmCustomPurchase
+
+        If Not RegClientChosen() Then Exit Sub
+        NewItem.Credit = sender Is PBRegCredit
+        NewItem.ClientId = ClientReg.ClientId
+        NewItem.ShowDialog(Me)
+        PopulateRegister()
+    End Sub
+
+    Private Sub PBRegRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegRemove.Click
+        If GRRegister.Splits(0).Rows.Count = 0 Or GRRegister.Row = -1 Then
+            MsgBox("A valid row must be selected to remove it.", MsgBoxStyle.OkOnly, Security.Title)
+        ElseIf MsgBox("Are you sure you want to remove this product?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
+            RegCommand("Delete from Purchases where PurchaseId = ? and ClientId = ? and InvoiceId is null", _
+                CLng(GRRegister.Columns(0).Value), ClientReg.ClientId).ExecuteNonQuery()
+            PopulateRegister()
+        End If
+    End Sub
+
+    Private Sub GRRegister_FetchCellStyle(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.FetchCellStyleEventArgs) Handles GRRegister.FetchCellStyle
+        ' Price and Total use the currency format: credits shown with a leading "(" are drawn in red.
+        If GRRegister.Columns(e.Col).CellText(e.Row).StartsWith("(") Then e.CellStyle.ForeColor = Drawing.Color.Red
+    End Sub
+
+    Private Sub RBCash_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCash.CheckedChanged
+        If RBCash.Checked = True Then
+            GCheck.Visible = False
+            GCreditCard.Visible = False
+        End If
+    End Sub
+
+    Private Sub RBCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCheck.CheckedChanged
+        If RBCheck.Checked = True Then
+            GCheck.Visible = True
+            GCreditCard.Visible = False
+        End If
+    End Sub
+
+    Private Sub RBCreditCard_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCreditCard.CheckedChanged
+        If RBCreditCard.Checked = True Then
+            GCheck.Visible = False
+            GCreditCard.Visible = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts the client's pending lines on a new invoice, records what was paid (up to the invoice's
+    ''' amount: the rest of the tendered amount is change) and previews the receipt.
+    ''' </summary>
+    Private Sub PBRegComplete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegComplete.Click
+        Dim RPT As New CReport
+        Dim PPV As FmPreview
+        Dim NewInvoice As Long
+        Dim Tendered, Paid As Double
+        Dim Code, CheckNo As String
+        Dim Id As Object
+
+        If Not RegClientChosen() Then Exit Sub
+        Tendered = Math.Round(CDbl(EnRegPaid.Value), 2)
+        If Tendered < RegTotal Then
+            If MsgBox("The amount owed is " + Format(RegTotal, "currency") + ". You are only paying " + Format(Tendered, "currency") + ". Do you want to continue?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then
+                Exit Sub
+            End If
+        End If
+        NewInvoice = GenerateInvoice(ClientReg)
+        If NewInvoice = -1 Then
+            MsgBox("No purchases have been made since the last invoice.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+
+        ' As in FmPaymentType: cash and check first, since a card stays checked in its own group.
+        If RBCash.Checked Then
+            Code = "C"
+        ElseIf RBCheck.Checked Then
+            Code = "H"
+        ElseIf RBAmex.Checked Then
+            Code = "A"
+        ElseIf RBVisa.Checked Then
+            Code = "V"
+        ElseIf RBMasterCard.Checked Then
+            Code = "M"
+        ElseIf RBDiscover.Checked Then
+            Code = "D"
+        Else
+            Code = "O"
+        End If
+        CheckNo = IIf(Code = "H", Trim(EnCheckNumber.Text), "")
+        Paid = Math.Min(Tendered, RegTotal)
+        If Paid > 0 Then
+            Id = RegCommand("Select Max(PaymentId) from Payments where ClientId = ?", ClientReg.ClientId).ExecuteScalar()
+            If Id Is Nothing OrElse IsDBNull(Id) Then Id = 1 Else Id = CLng(Id) + 1
+            RegCommand("Insert into Payments (PaymentId, ClientId, Amount, PaymentCode, PaymentDate, CheckNumber) Values (?, ?, ?, ?, ?, ?)", _
+                Id, ClientReg.ClientId, Paid, Code, Date.Now, CheckNo).ExecuteNonQuery()
+        End If
+        RecalcInvoices(ClientReg.ClientId)
+
+        RPT.rptInvoice = True
+        RPT.InvoiceNumber = NewInvoice
+        RPT.Paid = Tendered >= RegTotal
+        RPT.Tendered = IIf(Tendered > 0, Tendered, -1)
+        RPT.PaymentCode = IIf(Paid > 0, Code, "")
+        RPT.CheckNumber = CheckNo
+        RPT.IssuedBy = GlobalPractitioner
+        PPV = New FmPreview
+        PPV.RptSettings = RPT
+        PPV.ShowDialog(Me)
+        If CBRegDup.Checked Then PrintInvoice(NewInvoice, RPT.Paid, RPT.Tendered)
+
+        ClientReg = Nothing
+        LRegClient.Text = "<None>"
+        EnRegPaid.Value = 0
+        EnCheckNumber.Text = ""
+        RBCash.Checked = True
+        PopulateRegister()
+    End Sub
+
+    Private Sub PBRegisterHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegisterHelp.Click
+        Help.ShowHelp(Me, HelpPath, "html\managementMakerhelp copy\admin_cashregister.html")
+    End Sub
+
+    Private Sub ResizeRegister()
+        ' The grid reaches down to 6 pixels above the buttons under it, and Description takes the width
+        ' the three 80 wide columns, the record selectors and a scroll bar leave.
+        GRRegister.Height = PBRegPurchase.Top - GRRegister.Top - 6
+        If GRRegister.Columns.Count = 5 Then GRRegister.Splits(0).DisplayColumns(1).Width = Math.Max(GRRegister.Width - 280, 100)
+    End Sub
+
+    Private Sub pnlRegister_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlRegister.Resize
+        ResizeRegister()
+    End Sub
+
+#End Region
+
 End Class

@@ -117,8 +117,8 @@ Partial Public Class FmMain
             MsgBox("An invoice must be selected.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
-        ' Invoice grid columns used throughout: 1 invoice number, 2 amount, 3 passed to
-        ' ExportInvoice, 4 client name, 7 ClientId.
+        ' Invoice grid columns used throughout: 1 invoice number, 2 amount, 3 amount owed, 4 client
+        ' name, 7 ClientId.
         RA.InvoiceNumber = GRInvoices.Columns(1).Value
         RA.rptInvoice = True
         Dim FM As New FmPreview
@@ -143,7 +143,7 @@ Partial Public Class FmMain
             MsgBox("An invoice must be selected in order to export.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
-        ExportInvoice(GRInvoices.Columns(1).Value, GRInvoices.Columns(3).Value, False, -1)
+        ExportInvoice(GRInvoices.Columns(1).Value, GRInvoices.Columns(4).Value, False, -1)
     End Sub
 
     Private Sub PBPrintBatchEnvelope_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBPrintBatchEnvelope.Click
@@ -440,5 +440,220 @@ Partial Public Class FmMain
 
     Private Sub ResizeReports()
     End Sub
+
+    ' The Reports page's ticks and range as one CReport (the sales reports for administrators only); Nothing
+    ' when no report is ticked.
+    Private Function ReportSettings() As CReport
+        Dim R As New CReport
+        R.StartDate = CmReportStartDate.Value.Date
+        R.EndDate = CmReportEndDate.Value.Date
+        R.rptCover = CBReportCover.Checked
+        R.rptActiveClientList = CBActiveClientList.Checked
+        R.rptInactiveClientList = CBInactiveClientList.Checked
+        R.rptClientMailingList = CBMailingList.Checked
+        R.rptUnscheduledClients = CBUnscheduledReport.Checked
+        R.rptMembership = CBMembershipReport.Checked
+        R.rptUnpurchased = CBReportUnpurchased.Checked
+        R.rptCanceledClass = CBReportCanceled.Checked
+        R.rptSessionStatus = CBSessionSummary.Checked Or CBClassReport.Checked
+        R.rptSessionsByTrainer = CBReportSessionsByTrainer.Checked
+        R.rptClassRoster = CBReportClassRoster.Checked
+        R.rptPriceList = CBReportPriceList.Checked
+        If GlobalAdmin Then
+            R.rptSalesDate = CBReportSalesDate.Checked
+            R.rptSalesItem = CBReportSalesItem.Checked
+            R.rptSalesTrainer = CBReportSalesTrainer.Checked
+            R.rptSalesCompare = CBReportSalesCompare.Checked
+            R.rptClientPurchases = CBReportClientPurchases.Checked
+        End If
+        If Not R.HasReport Then
+            MsgBox("At least one report must be selected.", MsgBoxStyle.OkOnly, Security.Title)
+            Return Nothing
+        End If
+        Return R
+    End Function
+
+    Private Sub PBViewReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBViewReport.Click
+        Dim R As CReport = ReportSettings()
+        If R Is Nothing Then Exit Sub
+        Dim F As New FmPreview
+        F.RptSettings = R
+        F.Show(Me)
+    End Sub
+
+    Private Sub PBPrintReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBPrintReport.Click
+        If Security.Demo Then
+            MsgBox("Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        Dim RA As CReport = ReportSettings()
+        If RA Is Nothing Then Exit Sub
+        Dim R As ActiveReport3 = RA.GetReport
+        R.Document.Name = Security.Title
+        Try
+            R.Document.Print(False, True)
+        Catch Ex As Exception
+            MsgBox("Unable to print: " & Ex.Message, MsgBoxStyle.OkOnly, Security.Title)
+        End Try
+    End Sub
+
+#Region " Postcards and e-mails "
+    ' The postcard (RTF, "P") or e-mail (HTML, "E") templates: the files of that kind in PicPath.
+    Private Sub FillDocuments(ByVal Items As IList, ByVal DType As String)
+        Dim I As Long = 0
+        Items.Clear()
+        If Not IO.Directory.Exists(PicPath) Then Exit Sub
+        For Each S As String In IO.Directory.GetFiles(PicPath, "*" & DocExtension(DType)).OrderBy(Function(X) X)
+            I += 1
+            Items.Add(New CDocument(I, IO.Path.GetFileNameWithoutExtension(S), IO.Path.GetFileName(S), DType))
+        Next
+    End Sub
+
+    Private Function DocExtension(ByVal DType As String) As String
+        Return IIf(DType = "E", ".htm", ".rtf")
+    End Function
+
+    Private Sub FillTemplates()
+        FillDocuments(LBPostcards.Items, "P")
+        FillDocuments(LBEmails.Items, "E")
+        For Each Cm As ComboBox In New ComboBox() {CmSendAll, CmSendSome, CmSendWeek}
+            FillDocuments(Cm.Items, IIf(RBClientEmails.Checked, "E", "P"))
+            If Cm.Items.Count > 0 Then Cm.SelectedIndex = 0
+        Next
+    End Sub
+
+    Private Sub RBClientPostcards_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBClientPostcards.CheckedChanged, RBClientEmails.CheckedChanged
+        If Not sender.Checked Then Exit Sub
+        FillTemplates()
+        GPostcardOptions.Visible = RBClientPostcards.Checked
+        ClientIds = ""
+    End Sub
+
+    Private Sub RBSendAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBSendAll.CheckedChanged, RBSendSome.CheckedChanged, RBSendWeek.CheckedChanged
+        If Not sender.Checked Then Exit Sub
+        CmSendAll.Enabled = RBSendAll.Checked
+        CmSendSome.Enabled = RBSendSome.Checked
+        CmSendWeek.Enabled = RBSendWeek.Checked
+        EnSendWeek.Enabled = RBSendWeek.Checked
+        If RBSendSome.Checked Then
+            Dim F As New FmAddClients
+            F.FormType = IIf(RBClientEmails.Checked, "E", "P")
+            F.ClientIds = ClientIds & ""
+            F.ShowDialog(Me)
+            If Not F.CancelFlag Then ClientIds = F.ClientIds
+        End If
+    End Sub
+
+    ' Who the postcard or e-mail goes to: the clients picked (ClientIds), or the active ones who may be contacted
+    ' (all, or those with no session or class in the last EnSendWeek weeks); each with an address or an e-mail.
+    Private Function GetRecipients() As List(Of CClient)
+        Dim L As New List(Of CClient)
+        Dim Seen As New HashSet(Of Long)
+        Dim All As New CClients
+        Dim Ids As String() = (ClientIds & "").Replace(" ", "").Split(","c)
+        If RBSendWeek.Checked Then
+            For Each CA As CAppointment In RPSessionStatus.Sessions(Today.AddDays(-7 * EnSendWeek.Value), Today)
+                For Each C As CClient In RPSessionStatus.Enrolled(CA)
+                    Seen.Add(C.ClientId)
+                Next
+            Next
+        End If
+        All.GetAllClients()
+        For Each C As CClient In All
+            C.GetClient()
+            If RBSendSome.Checked Then
+                If Not Ids.Contains(C.ClientId.ToString) Then Continue For
+            ElseIf Not C.IsActive Or C.NoMail Or Seen.Contains(C.ClientId) Then
+                Continue For
+            End If
+            If IIf(RBClientEmails.Checked, C.HasEmail, C.HasAddress) Then L.Add(C)
+        Next
+        Return L
+    End Function
+
+    Private Sub PBViewList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBViewList.Click
+        Dim F As New FmAddClients
+        F.FormType = "R"
+        F.ClientIds = String.Join(", ", GetRecipients().Select(Function(C) C.ClientId.ToString).ToArray)
+        F.ShowDialog(Me)
+        If Not F.CancelFlag And RBSendSome.Checked Then ClientIds = F.ClientIds
+    End Sub
+
+    Private Sub PBSendPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBSendPrint.Click
+        Dim D As CDocument = IIf(RBSendSome.Checked, CmSendSome, IIf(RBSendWeek.Checked, CmSendWeek, CmSendAll)).SelectedItem
+        Dim L As List(Of CClient)
+        If D Is Nothing Then
+            MsgBox("A template must be selected.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        L = GetRecipients()
+        If L.Count = 0 Then
+            MsgBox("No clients match the chosen recipients.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        If RBClientEmails.Checked Then
+            If D.EmailDocument(String.Join(", ", L.Select(Function(C) C.GetEmail).ToArray)) Then
+                MsgBox("The e-mail was sent to " & L.Count.ToString & " client(s).", MsgBoxStyle.OkOnly, Security.Title)
+            End If
+        ElseIf Security.Demo Then
+            MsgBox("Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program.", MsgBoxStyle.OkOnly, Security.Title)
+            Dim R As New CReport
+            Dim LSet As New TXTextControl.LoadSettings
+            Call New TXTextControl.TextControl().Load(PicPath & D.FileName, TXTextControl.StreamType.RichTextFormat, LSet)
+            R.FileName = D.FileName
+            R.rptPostcard46 = LSet.PageSize.Width > 500
+            R.rptPostcard35 = Not R.rptPostcard46
+            If CBPrintText.Checked Then PreviewReport(R)
+            For Each C As CClient In L
+                If CBPrintAddress.Checked Then PreviewReport(New CReport With {.Client = C, .rptPostcard = True})
+            Next
+        Else
+            If CBPrintText.Checked Then D.PrintDocument(L.Count)
+            For Each C As CClient In L
+                If CBPrintAddress.Checked Then D.PrintAddress(C)
+            Next
+        End If
+    End Sub
+
+    Private Sub PreviewReport(ByVal R As CReport)
+        Dim F As New FmPreview
+        F.RptSettings = R
+        F.Show(Me)
+    End Sub
+
+    Private Sub PBAddPostcard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAddPostcard.Click, PBAddEmails.Click
+        EditDocument(New CDocument(0, "", "", IIf(sender Is PBAddEmails, "E", "P")))
+    End Sub
+
+    Private Sub PBEditPostcard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBEditPostcard.Click, LBPostcards.DoubleClick, PBEditEmails.Click, LBEmails.DoubleClick
+        Dim LB As ListBox = IIf(sender Is PBEditEmails Or sender Is LBEmails, LBEmails, LBPostcards)
+        If LB.SelectedItem Is Nothing Then
+            MsgBox("A template must be selected to edit.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        EditDocument(LB.SelectedItem)
+    End Sub
+
+    Private Sub PBDeletePostcard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBDeletePostcard.Click, PBDeleteEmails.Click
+        Dim LB As ListBox = IIf(sender Is PBDeleteEmails, LBEmails, LBPostcards)
+        If LB.SelectedItem Is Nothing Then
+            MsgBox("A template must be selected to delete.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        If MsgBox("Are you sure you want to delete this template?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then Exit Sub
+        IO.File.Delete(PicPath & LB.SelectedItem.FileName)
+        FillTemplates()
+    End Sub
+
+    ' A postcard is saved at the size chosen on this page.
+    Private Sub EditDocument(ByVal D As CDocument)
+        Dim F As New FmTemplate
+        F.Doc = D
+        F.Extension = DocExtension(D.DocType)
+        F.PageSize = IIf(RBPostcard35.Checked, New Size(500, 350), New Size(600, 400))
+        F.ShowDialog(Me)
+        FillTemplates()
+    End Sub
+#End Region
 
 End Class

@@ -77,10 +77,19 @@ Partial Public Class FmMain
     ' closes and the start form takes over.
     If Security.Demo = False Then
       LogoffFlag = True
-      FmStart.RefreshScreen()
-      FmStart.Show()
+      FStart.RefreshScreen()
+      FStart.Show()
       Me.Close()
     End If
+  End Sub
+
+  ' Log off, or switch user: the page is saved and the login window that Sub Main started takes over again.
+  Private Sub ABLogoff_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABLogoff.Click, ABLogin.Click
+    If SaveCurrentPage() = False Then Exit Sub
+    LogoffFlag = True
+    FStart.RefreshScreen()
+    FStart.Show()
+    Me.Close()
   End Sub
 
   Private Sub ABContents_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABContents.Click

@@ -35,6 +35,8 @@ Partial Public Class FmMain
             PopulateInvoices()
         ElseIf e.Tab.Text = "Revenue Summary" Then
             PopulateRevenue()
+        ElseIf e.Tab.Text = "Admin" Then
+            LoadPage(TBAdmin.SelectedTab.Text)
         ElseIf e.Tab.Text = "Cash Register" Then
             ' force an update of the Due Today.
             e.Tab.Tag = DateTime.Now
@@ -106,6 +108,8 @@ Partial Public Class FmMain
     End Sub
 
     Public Sub RemoteModify(ByVal R As DataRow, ByVal Action As String) Handles CalSync.RemoteModify
+        ' CCalSync polls on its own thread; the schedule (bound to the views) is changed on the window's thread.
+        If InvokeRequired Then Invoke(New System.Action(Of DataRow, String)(AddressOf RemoteModify), R, Action) : Exit Sub
         If Action = "A" Then
             Try
                 Dim NewRow As DataRow = DsSchedule.Tables("Appointments").NewRow
@@ -360,6 +364,8 @@ Partial Public Class FmMain
 
     Private Sub LoadPage(ByVal S As String)
         Select Case S
+            Case "Staff"
+                LoadStaff()
             Case "Products" : PopulateItems()
             Case "Facility Info"
                 EnFacility.Text = GetReg("Facility", "") : EnSlogan.Text = GetReg("Slogan", "")
@@ -367,6 +373,7 @@ Partial Public Class FmMain
                 EnCity.Text = GetReg("City", "") : EnState.Text = GetReg("State", "") : EnZip.Text = GetReg("Zip", "")
                 EnPhone.Text = GetReg("Phone", "") : EnFax.Text = GetReg("Fax", "") : EnWebsite.Text = GetReg("Website", "")
                 EnFacilityEmail.Text = GetReg("FacilityEmail", "") : EnFacilityInfo.Text = GetReg("FacilityInfo", "")
+                ShowLogo()
             Case "Billing && Invoicing Defaults", "General Defaults"
                 EnSalesTax.Text = GetReg("SalesTax", "0") : EnOverdueDays.Text = GetReg("OverdueDays", "30")
                 EnStartInvoice.Value = CDec(GetReg("StartInvoice", "1000"))
@@ -376,14 +383,18 @@ Partial Public Class FmMain
                 CBSchedulePrompt.Checked = GetReg("SchedulePrompt", "True") = "True"
                 CBUpdates.Checked = GetReg("CheckUpdate", "True") = "True"
                 CBAutoSync.Checked = GetReg("AutoSync", "False") = "True"
+                EnDB.Text = DBMPath : EnPic.Text = PicPath : EnHelp.Text = GetReg("HelpPath", "")
             Case "Client Communications"
                 RBPostcards.Checked = GetReg("Postcards", "True") = "True" : RBEmails.Checked = Not RBPostcards.Checked
                 CBAdminPrintAddress.Checked = GetReg("PrintAddress", "False") = "True"
                 CBAdminPrintText.Checked = GetReg("PrintText", "True") = "True"
+                RBPostcard46.Checked = GetReg("PostcardSize", "46") = "46" : RBPostcard35.Checked = Not RBPostcard46.Checked
+                FillTemplates()
             Case "Email Settings"
-                EnServer.Text = GetReg("EmailServer", "") : EnEmailFrom.Text = GetReg("EmailFrom", "")
+                EnServer.Text = GetReg("MailServer", "") : EnEmailFrom.Text = GetReg("EmailFrom", "")
                 EnEmailUserName.Text = GetReg("EmailUsername", "") : EnPassword.Text = GetReg("EmailPassword", "")
                 CBPassword.Checked = EnPassword.Text <> ""
+            Case "Licenses and Network" : ShowLicenses()
         End Select
     End Sub
 
@@ -411,14 +422,223 @@ Partial Public Class FmMain
     Private Function SaveDocumentInfo() As Boolean
         SetReg("Postcards", CStr(RBPostcards.Checked))
         SetReg("PrintAddress", CStr(CBAdminPrintAddress.Checked)) : SetReg("PrintText", CStr(CBAdminPrintText.Checked))
+        SetReg("PostcardSize", IIf(RBPostcard35.Checked, "35", "46"))
         Return True
     End Function
 
     Private Function SaveEmailInfo() As Boolean
-        SetReg("EmailServer", EnServer.Text.Trim) : SetReg("EmailFrom", EnEmailFrom.Text.Trim)
+        SetReg("MailServer", EnServer.Text.Trim) : SetReg("EmailFrom", EnEmailFrom.Text.Trim)
         SetReg("EmailUsername", IIf(CBPassword.Checked, EnEmailUserName.Text.Trim, ""))
         SetReg("EmailPassword", IIf(CBPassword.Checked, EnPassword.Text, ""))
         Return True
     End Function
+
+    Private Sub ShowLogo()
+        Dim Rep As New CReport
+        Dim fh As IO.FileStream
+        ImLogo.Image = Nothing
+        If Rep.Logo <> "" AndAlso IO.File.Exists(PicPath & Rep.Logo) Then
+            fh = New IO.FileStream(PicPath & Rep.Logo, IO.FileMode.Open, IO.FileAccess.Read)
+            ImLogo.Image = Bitmap.FromStream(fh)
+            fh.Close()
+        End If
+        LNoLogo.Visible = ImLogo.Image Is Nothing
+    End Sub
+
+    ' The logo chosen becomes the default one (ListCode 30, "Name|file") that the reports print.
+    Private Sub PBLogos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBLogos.Click
+        Dim fc As New OpenFileDialog
+        Dim RS As New CADORecordset
+        Dim fn, S As String
+        fc.Title = "Select the logo to print on reports."
+        fc.Filter = "Pictures (*.bmp;*.jpg;*.gif;*.png)|*.bmp;*.jpg;*.gif;*.png"
+        fc.CheckFileExists = True
+        fc.ShowDialog()
+        If fc.FileName = "" Then Exit Sub
+        fn = IO.Path.GetFileName(fc.FileName)
+        If Not IO.File.Exists(PicPath & fn) Then FileCopy(fc.FileName, PicPath & fn)
+        S = InputBox("Enter a name for the logo:", Security.Title, IO.Path.GetFileNameWithoutExtension(fn)).Trim
+        If S = "" Then Exit Sub
+        RS.Open("Select Max(Code) from ListCode where ListCode = 30", DB)
+        Dim Cmd As New OleDb.OleDbCommand("Insert into ListCode (ListCode, Code, Description, LanguageCode, [Default]) Values (30, ?, ?, 0, True)", DB)
+        AddParam(Cmd, OleDb.OleDbType.Integer, If(IsDBNull(RS.Fields(0).Value), 1, RS.Fields(0).Value + 1))
+        AddParam(Cmd, OleDb.OleDbType.VarWChar, S & "|" & fn)
+        RS.Close()
+        DC.Execute("Update ListCode Set [Default] = False where ListCode = 30")
+        Cmd.ExecuteNonQuery()
+        ShowLogo()
+    End Sub
+
+    Private Sub AddParam(ByVal Cmd As OleDb.OleDbCommand, ByVal T As OleDb.OleDbType, ByVal V As Object)
+        Dim P As New OleDb.OleDbParameter("", T, 0, "")
+        P.Value = V
+        Cmd.Parameters.Add(P)
+    End Sub
+
+    Private Sub PBSavePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBSavePath.Click
+        Dim P() As String = {EnDB.Text.Trim, EnPic.Text.Trim, EnHelp.Text.Trim}
+        For I As Integer = 0 To 2
+            If P(I) <> "" AndAlso Not P(I).EndsWith("\") AndAlso Not P(I).EndsWith("/") Then P(I) &= IO.Path.DirectorySeparatorChar
+        Next
+        SetReg("DBMPath", P(0)) : SetReg("PicPath", P(1)) : SetReg("HelpPath", P(2))
+        Pic.SetIni("ElteTo", "DBMPath", Application.StartupPath & "\ElteTo.ini", P(0))
+        Pic.SetIni("ElteTo", "PicPath", Application.StartupPath & "\ElteTo.ini", P(1))
+        MsgBox("The new locations will be used when " & Security.Title & " is restarted.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    ' LinkPrograms asks only while LinkPrograms is not "False"; asking here sets it again.
+    Private Sub PBLinkPrograms_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBLinkPrograms.Click
+        If Not OtherElteToPrograms() Then
+            MsgBox("No other ElteTo Software programs were found to link.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        SetReg("LinkPrograms", "True")
+        LinkPrograms()
+    End Sub
+
+    ' The network row (WSFlag False) holds the number of computers, as CheckNetwork reads it.
+    Private Sub ShowLicenses()
+        Dim RS As New CADORecordset
+        Dim NC As String = ""
+        Security.GetLicenses()
+        LLicense.Text = "Licensed staff members: " & Security.Licenses
+        RS.Open("Select NetworkCode from ManageNetwork where WSFlag = False", DB)
+        If Not RS.EOF Then NC = Security.DecryptPassword(Security.HexBin(RS.Fields(0).Value))
+        RS.Close()
+        If NC.Length > 6 AndAlso NC.Substring(5, 1) = "Z" Then NC = NC.Substring(6)
+        LAddNetwork.Text = "Computers licensed on the network: " & IIf(IsNumber(NC) AndAlso Val(NC) >= 1, Val(NC), 1)
+    End Sub
+
+    Private Sub PBLicenses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBLicenses.Click
+        Dim F As New FmSerial
+        F.AddModule = True
+        F.ShowDialog(Me)
+        ShowLicenses()
+    End Sub
+
+    Private Sub PBAddNetwork_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAddNetwork.Click
+        Dim S As String = InputBox("Enter the network code for the additional computers:", Security.Title).Trim.ToUpper
+        Dim NC As String = ""
+        If S = "" Then Exit Sub
+        S = Replace(S, "-", "")
+        Try
+            NC = Security.DecryptPassword(Security.HexBin(S))
+        Catch
+        End Try
+        If NC.Length < 7 OrElse NC.Substring(0, 5) <> Security.SerialNumber OrElse NC.Substring(5, 1) <> "Z" OrElse Not IsNumber(NC.Substring(6)) Then
+            MsgBox("Invalid Code.  Please contact a " & GetReg("Supplier", "Sample Supplier, Inc.") & " representative at " & GetReg("SupplierPhone", "(800)555-0100") & ".", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
+        Dim Cmd As New OleDb.OleDbCommand("Update ManageNetwork Set NetworkCode = ? where WSFlag = False", DB)
+        AddParam(Cmd, OleDb.OleDbType.VarWChar, S)
+        Cmd.ExecuteNonQuery()
+        ShowLicenses()
+    End Sub
+
+    Private Sub PBStaffHelp3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBStaffHelp3.Click, PBStaffHelp5.Click, PBStaffHelp6.Click, PBStaffHelp7.Click, PBStaffHelp8.Click
+        Dim Topic As String = "facility"
+        If sender Is PBStaffHelp5 Then Topic = "general"
+        If sender Is PBStaffHelp6 Then Topic = "communications"
+        If sender Is PBStaffHelp7 Then Topic = "licensing"
+        If sender Is PBStaffHelp8 Then Topic = "email"
+        Help.ShowHelp(Me, HelpPath, "html\managementMakerhelp copy\admin_adminsetup_" & Topic & ".html")
+    End Sub
+
+#Region " Maintenance "
+    Private Function Sure(ByVal What As String) As Boolean
+        Return MsgBox("Are you sure you want to delete " & What & "? This cannot be undone.", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes
+    End Function
+
+    Private Sub ReloadSchedule()
+        GetScheduleData()
+        SetOwnerBindings()
+        AddOwnerInformation()
+        SetAppointmentBindings()
+        LBOwners.SelectedIndex = 0
+    End Sub
+
+    Private Sub PBAdminDeleteClients_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminDeleteClients.Click
+        If Not Sure("all clients with their purchases, invoices, payments and history") Then Exit Sub
+        For Each T As String In {"ClientLists", "Purchases", "Invoices", "Payments", "Membership", "AppointmentClients", "AppointmentStatus", "ClientTests", "ClientForms", "ClientGoals", "ClientHistory", "History", "[Plan]", "Client"}
+            DC.Execute("Delete from " & T)
+        Next
+        Client = New CClient
+        ClearClient()
+        EnableDisableClient(False)
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    ' As a cancelled invoice does, the purchases on them go back to pending.
+    Private Sub PBAdminDeleteInvoices_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminDeleteInvoices.Click
+        If Not Sure("all invoices") Then Exit Sub
+        DC.Execute("Delete from Invoices")
+        DC.Execute("Update Purchases Set InvoiceId = null")
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    Private Sub PBAdminDeleteItems_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminDeleteItems.Click
+        If Not Sure("all products with their prices") Then Exit Sub
+        For Each T As String In {"ItemPrices", "ItemsStaff", "Items"}
+            DC.Execute("Delete from " & T)
+        Next
+        Items = New CItems
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    ' Everyone but the user logged in and the unassigned column, with their work hours and appointments.
+    Private Sub PBAdminDeleteStaff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminDeleteStaff.Click
+        If Not Sure("all staff members except you, with their work hours and appointments") Then Exit Sub
+        SaveAppointments()
+        For Each SQL As String In {"Delete from PractitionerHours where PractitionerCode not in (-1, ?)", "Delete from ItemsStaff where Practitioner_Code not in (-1, ?)",
+                                   "Delete from AppointmentStaff where Practitioner_Code not in (-1, ?)", "Delete from Appointments where OwnerKey not in ('-1', ?)",
+                                   "Delete from Practitioner where Practitioner_Code not in (-1, ?)"}
+            Dim Cmd As New OleDb.OleDbCommand(SQL, DB)
+            AddParam(Cmd, OleDb.OleDbType.Integer, GlobalPractitionerCode)
+            Cmd.ExecuteNonQuery()
+        Next
+        CleanUpSchedule()
+        Staffs.GetAllStaff()
+        Staffs.PopulateCombo(CmStaff, True, False)
+        CmStaff.SelectedIndex = 0
+        StaffId = -1
+        ReloadSchedule()
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    Private Sub PBAdminDeleteSchedule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminDeleteSchedule.Click
+        If Not Sure("every appointment and class on the schedule") Then Exit Sub
+        For Each T As String In {"Appointments", "AppointmentData", "AppointmentStaff", "AppointmentClients", "AppointmentStatus"}
+            DC.Execute("Delete from " & T)
+        Next
+        ReloadSchedule()
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    ' Rows left behind by appointments that are gone.
+    Private Sub CleanUpSchedule()
+        For Each T As String In {"AppointmentData", "AppointmentStaff", "AppointmentClients", "AppointmentStatus"}
+            DC.Execute("Delete from " & T & " where DataKey not in (Select DataKey from Appointments where not DataKey is null)")
+        Next
+    End Sub
+
+    Private Sub PBAdminCleanUpSchedule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminCleanUpSchedule.Click
+        SaveAppointments()
+        CleanUpSchedule()
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+
+    Private Sub PBAdminFix_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdminFix.Click
+        Dim RS As New CADORecordset
+        Cursor.Current = Cursors.WaitCursor
+        RS.Open("Select ClientId from Client", DB)
+        Do Until RS.EOF
+            RecalcInvoices(RS.Fields(0).Value)
+            RS.MoveNext()
+        Loop
+        RS.Close()
+        Cursor.Current = Cursors.Default
+        MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
+    End Sub
+#End Region
 
 End Class

@@ -390,6 +390,12 @@ Partial Public Class FmMain
         End If
     End Sub
 
+    Private Sub ABNewClient_Click(sender As Object, e As EventArgs) Handles ABNewClient.Click
+        If Not SaveCurrentPage() Then Exit Sub
+        PBAddMembership.SelectedTab = PBAddMembership.Tabs(1)
+        PBAddClient_Click(sender, e)
+    End Sub
+
     Private Sub PBAddPhone_Click(sender As Object, e As EventArgs) _
         Handles PBAddPhone.Click
         Dim R As New CADORecordset

@@ -2430,7 +2430,7 @@ Partial Public Class FmMain
         Me.PnlStaff.Name = "PnlStaff"
         Me.PnlStaff.SetBounds(0, 38, 975, 470)
         Me.PnlStaff.AutoScroll = True
-        Me.PnlStaff.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right Or System.Windows.Forms.AnchorStyles.Bottom
+        Me.PnlStaff.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PnlStaff.AutoScrollMinSize = New System.Drawing.Size(945, 425)
         Me.PnlStaff.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label43, Me.EnStaffName, Me.Label44, Me.EnUserName, Me.PBStaffPassword, Me.Label45, Me.EnStaffAddress1, Me.EnStaffAddress2, Me.Label46, Me.EnStaffCity, Me.Label47, Me.EnStaffState, Me.Label48, Me.EnStaffZip, Me.Label49, Me.EnStaffPhone, Me.Label50, Me.EnStaffEmail, Me.Label51, Me.EnStaffEmergencyContact, Me.Label52, Me.EnStaffEmergencyPhone, Me.Label119, Me.EnStaffSSN, Me.Label53, Me.CmStaffDOB, Me.Label54, Me.CmStaffGender, Me.Label55, Me.CmStaffColor, Me.GStaffLevel, Me.Label57, Me.EnStaffNotes, Me.PBAddStaffNote, Me.GWorkHours, Me.Label58, Me.Label110, Me.EnStaffStart, Me.CBDailyAllStaff, Me.CBWeeklyAllStaff, Me.PBStaffViewSchedule, Me.PBStaffPrintSchedule, Me.PBStaffHelp})
         Me.pnlClasses.Name = "pnlClasses"
@@ -2499,6 +2499,7 @@ Partial Public Class FmMain
         Me.UltraTabPageControl7.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnlClientSchedule})
         Me.UltraTabPageControl10.Name = "UltraTabPageControl10"
         Me.UltraTabPageControl10.Size = New System.Drawing.Size(985, 518)
+        Me.UltraTabPageControl10.Padding = New System.Windows.Forms.Padding(0, 38, 0, 0)
         Me.UltraTabPageControl10.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label56, Me.CmStaff, Me.PBAddStaff, Me.PBDeleteStaff, Me.PnlStaff})
         Me.UltraTabPageControl11.Name = "UltraTabPageControl11"
         Me.UltraTabPageControl11.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnlClasses})

@@ -450,6 +450,8 @@ Public Class FmSchedule
 
     Private Sub PBAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAdd.Click
         Dim Form As New FmAddClients
+        ' The class's item is known before OK, for the purchase check of each client added.
+        appointment.ItemId = CmItems.SelectedItem.ItemId
         Form.Appointment = appointment
         Form.ShowDialog()
         Me.PopulateClients()

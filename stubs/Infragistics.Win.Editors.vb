@@ -162,6 +162,7 @@ Namespace Infragistics.Win.UltraWinEditors
         Public Event ValueChanged As EventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             AddHandler Items.Changed, Sub() BuildButtons()
         End Sub
 

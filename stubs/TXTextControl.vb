@@ -61,10 +61,16 @@ Namespace TXTextControl
             End Set
         End Property
 
-        Public Sub Load(path As String, type As StreamType)
+        ' In hundredths of an inch; RTF keeps it as \paperw and \paperh (twips).
+        Public Property PageSize As Size
+
+        Public Sub Load(path As String, type As StreamType, Optional settings As LoadSettings = Nothing)
             Select Case type
                 Case StreamType.RichTextFormat
                     Rtf = File.ReadAllText(path)
+                    Dim m As Match = Regex.Match(File.ReadAllText(path), "\\paperw(\d+)\\paperh(\d+)")
+                    If m.Success Then PageSize = New Size(CInt(m.Groups(1).Value / 14.4), CInt(m.Groups(2).Value / 14.4))
+                    If settings IsNot Nothing Then settings.PageSize = PageSize
                 Case StreamType.HTMLFormat
                     Text = FromHtml(File.ReadAllText(path))
                 Case Else
@@ -75,7 +81,7 @@ Namespace TXTextControl
         Public Sub Save(path As String, type As StreamType)
             Select Case type
                 Case StreamType.RichTextFormat
-                    File.WriteAllText(path, Rtf)
+                    File.WriteAllText(path, If(PageSize.IsEmpty, Rtf, Rtf.Insert(6, String.Format("\paperw{0}\paperh{1}", CInt(PageSize.Width * 14.4), CInt(PageSize.Height * 14.4)))))
                 Case StreamType.HTMLFormat
                     File.WriteAllText(path, ToHtml(Text))
                 Case Else

@@ -15,8 +15,11 @@ Public Class Harness
     Private Seen As New List(Of Form)
     Private WithEvents Watcher As New Timer With {.Interval = 40}
 
+    ' A new folder, and the program's settings as on a new machine.
     Public Sub New()
         Me.New(Path.Combine(Path.GetTempPath(), "manage-" & Guid.NewGuid.ToString("N")) & "/")
+        Try : DeleteSetting(Security.OldTitle, Security.Section) : Catch : End Try
+        SetReg("CheckUpdate", "False")
     End Sub
 
     ' A folder that holds a database already (a child run's) is used as it is.

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Infragistics.Win.UltraWinTabControl
 
 ' Admin > Products: the grid, adding and editing through FmItems (prices through FmAddPrice), deleting.
@@ -33,13 +34,14 @@ Public Class ItemTests
             Assert.Equal(0, M.GRItems.Splits(0).Rows.Count)
             H.Reply(Dlg(Of FmItems)(Sub(F)
                                         F.EnName.Text = "Personal Training" : F.EnPrice.Value = 60 : F.EnFee.Value = 25
-                                        F.EnDuration.Value = 45 : F.RBNo.Checked = True
+                                        F.EnDuration.Value = 45 : F.RBYes.Checked = True
+                                        F.RBUnique.Checked = True : F.EnSalesTax.Text = "0.05"
                                         H.Reply(Price(5, 275), Price(10, 500))
                                         F.PBAddPrice.PerformClick() : F.PBAddPrice.PerformClick()
                                         F.PBOk.PerformClick()
                                     End Sub))
             M.PBAddItem.PerformClick()
-            Assert.Equal({"Personal Training|Session|No|$25.00|Yes"}, Grid(M))
+            Assert.Equal({"Personal Training|Session|Manual|$25.00|Yes"}, Grid(M))
             Dim R As New CADORecordset, Prices As New List(Of String)
             R.Open("Select Quantity, Price from ItemPrices where ItemId = 1 order by Quantity", DB)
             Do Until R.EOF
@@ -47,18 +49,150 @@ Public Class ItemTests
                 R.MoveNext()
             Loop
             Assert.Equal({"1=60", "5=275", "10=500"}, Prices.ToArray)
-            R.Open("Select Duration, CancelFee from Items", DB)
-            Console.WriteLine("DUR " & R.Fields(0).Value & " " & R.Fields(1).Value)
-            Dim N As New NumericUpDown With {.Maximum = 2000}
-            N.Text = "45" : Console.WriteLine("NUD " & N.Value)
             ' Read back by the edit dialog: the single price above, the quantities in its grid.
             Dim Seen As String = ""
             H.Reply(Dlg(Of FmItems)(Sub(F)
-                                        Seen = F.EnName.Text & ";" & F.EnPrice.Value & ";" & F.GRPrices.Splits(0).Rows.Count & ";" & F.RBSession.Checked & ";" & F.EnDuration.Value
+                                        Seen = F.EnName.Text & ";" & F.EnPrice.Value & ";" & F.GRPrices.Splits(0).Rows.Count & ";" & F.RBSession.Checked & ";" & F.EnDuration.Value & ";" & F.EnFee.Value & ";" & F.RBYes.Checked & ";" & F.RBUnique.Checked & ";" & F.EnSalesTax.Text
                                         F.Close()
                                     End Sub))
             M.PBEditItem.PerformClick()
-            Assert.Equal("Personal Training;60;2;True;45", Seen)
+            Assert.Equal("Personal Training;60;2;True;45;25;True;True;0.05", Seen)
+        End Using
+    End Sub
+
+    ' Adds a session through PBAddItem (a zero price confirmed).
+    Private Shared Sub AddItem(ByVal H As Harness, ByVal M As FmMain, ByVal Name As String, Optional ByVal Menu As Boolean = False)
+        H.Reply(Dlg(Of FmItems)(Sub(F)
+                                    F.EnName.Text = Name : F.EnDuration.Value = 30
+                                    H.Reply(MsgBoxResult.Yes)
+                                    F.PBOk.PerformClick()
+                                End Sub))
+        If Menu Then M.ABAddItems.PerformClick() Else M.PBAddItem.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ItemInUseIsNotDeletedOthersAre()
+        Using H As New Harness
+            Dim M As FmMain = ProductsPage(H)
+            AddItem(H, M, "Bought")
+            AddItem(H, M, "Spare")
+            DC.Execute("Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, Quantity, Price) values (1, 1, 1, 0, 1, 10)")
+            M.GRItems.Row = 0
+            M.PBDeleteItem.PerformClick()
+            Assert.Equal("The product may not be deleted because it has been added to the Calendar or purchased.", H.Messages.Last)
+            M.GRItems.Row = 1
+            H.Reply(MsgBoxResult.Yes)
+            M.PBDeleteItem.PerformClick()
+            Assert.Equal({"Bought|Session|No|$0.00|Yes"}, Grid(M))
+            Dim R As New CADORecordset
+            R.Open("Select Name from Items", DB)
+            Assert.Equal("Bought", R.Fields("Name").Value)
+            R.MoveNext()
+            Assert.True(R.EOF)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeactivatedItemIsGoneFromThePurchaseList()
+        Using H As New Harness
+            Dim M As FmMain = ProductsPage(H)
+            AddItem(H, M, "Kept")
+            AddItem(H, M, "Retired", True)
+            M.GRItems.Row = 1
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        H.Reply(MsgBoxResult.Yes)
+                                        F.CBDeactivate.Checked = True
+                                        F.PBOk.PerformClick()
+                                    End Sub))
+            GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(M.GRItems, {EventArgs.Empty})
+            Assert.Equal({"Kept|Session|No|$0.00|Yes", "Retired|Session|No|$0.00|No"}, Grid(M))
+            Dim Listed As String() = Nothing
+            H.Reply(Dlg(Of FmPurchase)(Sub(F)
+                                           Listed = F.CmItems.Items.Cast(Of Object).Select(Function(I) I.ToString).ToArray
+                                           F.Close()
+                                       End Sub))
+            Call New FmPurchase().ShowDialog()
+            Assert.Equal({"Kept (1 Session)"}, Listed)
+        End Using
+    End Sub
+
+    ' A class's own schedule through FmItems: added, edited and removed through the schedule dialog.
+    <Fact>
+    Public Sub ClassScheduleIsAddedEditedAndRemoved()
+        Using H As New Harness
+            SetReg("SchedulePrompt", "False")
+            Dim M As FmMain = ProductsPage(H)
+            Dim Shown As New List(Of String)
+            Dim Book = Dlg(Of FmSchedule)(Sub(S)
+                                              S.CmDate.Value = Today.AddDays(1) : S.CmTime.Value = Today.AddHours(10)
+                                              S.CmStaff.SelectedIndex = 0 : S.EnDuration.Value = 45
+                                              S.PBOk.PerformClick()
+                                          End Sub)
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        F.RBClass.Checked = True : F.EnName.Text = "Spin" : F.EnPrice.Value = 12
+                                        F.EnDuration.Value = 60 : F.EnMin.Value = 2 : F.EnMax.Value = 8
+                                        H.Reply(Book)
+                                        F.PBAddSchedule.PerformClick()
+                                        Shown.Add(F.GRClasses.Columns(3).Value)
+                                        F.PBOk.PerformClick()
+                                    End Sub))
+            M.PBAddItem.PerformClick()
+            Assert.Equal(1, M.DInfo.Appointments.Count)
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        Shown.Add(F.GRClasses.Splits(0).Rows.Count)
+                                        H.Reply(Dlg(Of FmSchedule)(Sub(S)
+                                                                       S.EnDuration.Value = 30
+                                                                       S.PBOk.PerformClick()
+                                                                   End Sub))
+                                        F.PBEditSchedule.PerformClick()
+                                        Shown.Add(F.GRClasses.Columns(3).Value)
+                                        H.Reply(MsgBoxResult.Yes)
+                                        F.PBRemoveSchedule.PerformClick()
+                                        Shown.Add(F.GRClasses.Splits(0).Rows.Count)
+                                        F.PBOk.PerformClick()
+                                    End Sub))
+            M.PBEditItem.PerformClick()
+            Assert.Equal({"10:45 AM", "1", "10:30 AM", "0"}, Shown.ToArray)
+            Assert.Equal(0, M.DInfo.Appointments.Count)
+            Dim R As New CADORecordset
+            R.Open("Select Subject from Appointments", DB)
+            Assert.True(R.EOF)
+        End Using
+    End Sub
+
+    ' Nothing selected; a name taken; quantity 1 or a quantity twice; renaming, or removing a price, once purchased.
+    <Fact>
+    Public Sub RefusalsOfThePageAndTheDialogs()
+        Using H As New Harness
+            Dim M As FmMain = ProductsPage(H)
+            M.PBEditItem.PerformClick()
+            M.PBDeleteItem.PerformClick()
+            AddItem(H, M, "Kept")
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        F.EnName.Text = "KEPT" : F.EnDuration.Value = 30
+                                        H.Reply(Price(1, 5), MsgBoxResult.OK, Price(3, 12), Price(3, 10))
+                                        F.PBAddPrice.PerformClick() : F.PBAddPrice.PerformClick() : F.PBAddPrice.PerformClick()
+                                        F.PBOk.PerformClick()
+                                        F.Close()
+                                    End Sub))
+            M.PBAddItem.PerformClick()
+            DC.Execute("Insert into ItemPrices (ItemId, PriceId, Quantity, Price) values (1, 1, 4, 20)")
+            DC.Execute("Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, Quantity, Price) values (1, 1, 1, 1, 1, 20)")
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        F.PBRemovePrice.PerformClick()
+                                        F.EnName.Text = "Renamed"
+                                        F.PBOk.PerformClick()
+                                        F.Close()
+                                    End Sub))
+            M.PBEditItem.PerformClick()
+            Assert.Equal({"A product must be selected to edit.", "A product must be selected to delete.",
+                          "FmItems", "Are you sure you want this session/item to be priced at zero?",
+                          "FmItems", "FmAddPrice", "Unable to add price information. Only multiple quantities may be entered. Please specify the price for a one in the box above.",
+                          "FmAddPrice", "FmAddPrice", "Unable to add price information. This quantity already exists, please edit.",
+                          "An item with this name already exists.  Please choose a new name.",
+                          "FmItems", "This quantity can not be removed because it is used on an invoice.", "Are you sure you want this session/item to be priced at zero?",
+                          "The name may not be changed because it has been added to the Calendar or purchased."}, H.Messages.ToArray)
+            Assert.Equal({"Kept|Session|No|$0.00|Yes"}, Grid(M))
         End Using
     End Sub
 End Class
