@@ -635,25 +635,9 @@ Partial Public Class FmMain
         If GRRegister.Columns(e.Col).CellText(e.Row).StartsWith("(") Then e.CellStyle.ForeColor = Drawing.Color.Red
     End Sub
 
-    Private Sub RBCash_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCash.CheckedChanged
-        If RBCash.Checked = True Then
-            GCheck.Visible = False
-            GCreditCard.Visible = False
-        End If
-    End Sub
-
-    Private Sub RBCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCheck.CheckedChanged
-        If RBCheck.Checked = True Then
-            GCheck.Visible = True
-            GCreditCard.Visible = False
-        End If
-    End Sub
-
-    Private Sub RBCreditCard_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCreditCard.CheckedChanged
-        If RBCreditCard.Checked = True Then
-            GCheck.Visible = False
-            GCreditCard.Visible = True
-        End If
+    Private Sub RBCash_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCash.CheckedChanged, RBCheck.CheckedChanged, RBCreditCard.CheckedChanged
+        GCheck.Visible = RBCheck.Checked
+        GCreditCard.Visible = RBCreditCard.Checked
     End Sub
 
     ''' <summary>

@@ -184,7 +184,7 @@ Namespace DataDynamics.ActiveReports.Viewer
             End Get
         End Property
 
-        Private ReadOnly Property Scale As Single
+        Private Shadows ReadOnly Property Scale As Single
             Get
                 Return 96 * Zoom
             End Get
