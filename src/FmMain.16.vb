@@ -345,7 +345,6 @@ Partial Public Class FmMain
             MsgBox("The product may not be deleted because it has been added to the Calendar or purchased.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
-        If MsgBox("Are you sure you want to delete this product?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then Exit Sub
         Items.DeleteItem(CLng(GRItems.Columns(0).Value))
         PopulateItems()
     End Sub

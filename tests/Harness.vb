@@ -12,7 +12,7 @@ Public Class Harness
     Public Folder As String
     Public Messages As New List(Of String)
     Private Replies As New Queue(Of Object)
-    Private Seen As New List(Of Form)
+    Private Seen As New List(Of Form), Reached As New List(Of Form)
     Private WithEvents Watcher As New Timer With {.Interval = 40}
 
     ' A new folder, and the program's settings as on a new machine.
@@ -52,9 +52,11 @@ Public Class Harness
     End Sub
 
     Private Sub Watcher_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watcher.Tick
+        Seen.RemoveAll(Function(F) Not F.Visible)
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not F.Modal OrElse Seen.Contains(F) Then Continue For
             Seen.Add(F)
+            If Not Reached.Contains(F) Then Reached.Add(F)
             Dim Answer As Object = If(Replies.Count > 0, Replies.Dequeue(), Nothing)
             Dim Text As FieldInfo = F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If Text IsNot Nothing Then
@@ -103,7 +105,7 @@ Public Class Harness
     Public Sub Dispose() Implements IDisposable.Dispose
         Watcher.Stop()
         Dim All As New List(Of Form)
-        For Each F As Form In Application.OpenForms.Cast(Of Form).Concat(Seen).Concat({FMain, FStart}).ToList
+        For Each F As Form In Application.OpenForms.Cast(Of Form).Concat(Reached).Concat({FMain, FStart}).ToList
             Collect(F, All)
         Next
         For Each F As Form In All

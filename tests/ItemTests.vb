@@ -81,7 +81,6 @@ Public Class ItemTests
             M.PBDeleteItem.PerformClick()
             Assert.Equal("The product may not be deleted because it has been added to the Calendar or purchased.", H.Messages.Last)
             M.GRItems.Row = 1
-            H.Reply(MsgBoxResult.Yes)
             M.PBDeleteItem.PerformClick()
             Assert.Equal({"Bought|Session|No|$0.00|Yes"}, Grid(M))
             Dim R As New CADORecordset
