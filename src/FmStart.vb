@@ -387,8 +387,8 @@ ErrorHandler:
             FMain.Show()
             Do Until FMain.WindowState = FormWindowState.Normal Or FMain.WindowState = FormWindowState.Maximized
             Loop
-            Me.Hide()
             Me.ShowInTaskbar = False
+            Me.Hide()
             EnPassword.Text = ""
         Else
             MsgBox("Invalid User Id and/or Password. Please try again.", MsgBoxStyle.OkOnly, Security.Title)
