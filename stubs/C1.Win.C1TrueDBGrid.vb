@@ -513,7 +513,7 @@ Namespace C1.Win.C1TrueDBGrid
         End Sub
 
         Private Sub Table_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles Table.CellFormatting
-            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not Columns(e.ColumnIndex).FetchStyle Then Return
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse mView Is Nothing OrElse e.RowIndex >= mView.Count OrElse Not Columns(e.ColumnIndex).FetchStyle Then Return
             RaiseEvent FetchCellStyle(Me, New FetchCellStyleEventArgs(e.ColumnIndex, e.RowIndex, New Style(e.CellStyle)))
         End Sub
 

@@ -216,6 +216,24 @@ Public Class BillingTests
         End Using
     End Sub
 
+    ' The pending grid scrolled down, its line picked and removed: the grid is drawn again while it is refilled.
+    <Fact>
+    Public Sub ScrolledPendingGridIsDrawnAfterARemoval()
+        Using H As New Harness
+            Dim M As FmMain = BillingPage(H)
+            For I As Integer = 1 To 7 : Sell(H, M, "Shirt") : Next
+            Dim G As DataGridView = M.GRClientPurchaseInformation.Controls.OfType(Of DataGridView).Single
+            Dim Bar As VScrollBar = G.Controls.OfType(Of VScrollBar).Single
+            Bar.Value = 2 * G.RowTemplate.Height
+            GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Bar, {New ScrollEventArgs(ScrollEventType.SmallIncrement, Bar.Value)})
+            G.CurrentCell = G(1, 4)
+            H.Reply(MsgBoxResult.Yes)
+            M.PBClientRemoveItem.PerformClick()
+            Assert.Equal("Are you sure you want to remove this product?", H.Messages.Last)
+            Assert.Equal("$120.00", M.LClientTotal.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PaymentsTabAddsEditsAndDeletesWithItsTotals()
         Using H As New Harness
