@@ -196,6 +196,7 @@ Namespace Infragistics.Win.UltraWinSchedule
         Private mDrag As Appointment
         Private mDown As Point
         Private mDragging As Boolean
+        Private mEdge As Integer
         Public Property DrawFilter As IUIElementDrawFilter
         Public Property CreationFilter As IUIElementCreationFilter
         Public Property CalendarLook As UltraCalendarLook
@@ -303,18 +304,20 @@ Namespace Infragistics.Win.UltraWinSchedule
             mDown = e.Location
             mDragging = False
             mDrag = GetAppointmentFromPoint(e.Location)
+            mEdge = EdgeAt(e.Location)
             mInfo.SelectedAppointments.SetOnly(mDrag)
             If mDrag Is Nothing Then ClickEmpty(e.Location, (ModifierKeys And Keys.Shift) <> 0)
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             MyBase.OnMouseMove(e)
+            If e.Button = MouseButtons.None AndAlso mInfo IsNot Nothing Then Cursor = If(EdgeAt(e.Location) = 0, Cursors.Default, Cursors.SizeNS)
             If e.Button <> MouseButtons.Left OrElse mInfo Is Nothing Then Return
             If mDrag Is Nothing Then
                 ClickEmpty(e.Location, True)
             ElseIf Not mDragging AndAlso (Math.Abs(e.X - mDown.X) > 4 OrElse Math.Abs(e.Y - mDown.Y) > 4) Then
                 mDragging = True
-                Cursor = Cursors.SizeAll
+                Cursor = If(mEdge = 0, Cursors.SizeAll, Cursors.SizeNS)
             End If
         End Sub
 
@@ -322,7 +325,7 @@ Namespace Infragistics.Win.UltraWinSchedule
             MyBase.OnMouseUp(e)
             If mDragging Then
                 Cursor = Cursors.Default
-                Drop(mDrag, mDown, e.Location)
+                If mEdge = 0 Then Drop(mDrag, mDown, e.Location) Else Stretch(mDrag, mEdge, mDown, e.Location)
             End If
             mDragging = False
             mDrag = Nothing
@@ -361,6 +364,14 @@ Namespace Infragistics.Win.UltraWinSchedule
             If d Is Nothing Then Return
             Dim s = CDate(d).Add(a.StartDateTime.TimeOfDay)
             a.MoveTo(s, s + (a.EndDateTime - a.StartDateTime), Nothing)
+        End Sub
+
+        ' The edge of an appointment at p that a drag stretches (-1 its top, 1 its bottom); 0 where a drag moves it.
+        Protected Overridable Function EdgeAt(p As Point) As Integer
+            Return 0
+        End Function
+
+        Protected Overridable Sub Stretch(a As Appointment, edge As Integer, fromPoint As Point, toPoint As Point)
         End Sub
 
         ' A double-click on an empty day asks for a new all-day appointment there.
@@ -502,6 +513,23 @@ Namespace Infragistics.Win.UltraWinSchedule
             a.MoveTo(s, s + (a.EndDateTime - a.StartDateTime), GetOwnerFromPoint(toPoint))
         End Sub
 
+        ' Within 4 pixels of an appointment's top or bottom a drag stretches it.
+        Protected Overrides Function EdgeAt(p As Point) As Integer
+            Dim el = RootElement.ElementFromPoint(p)
+            While el IsNot Nothing AndAlso Not TypeOf el.Context Is Appointment
+                el = el.Parent
+            End While
+            If el Is Nothing Then Return 0
+            Return If(p.Y < el.Rect.Top + 4, -1, If(p.Y >= el.Rect.Bottom - 4, 1, 0))
+        End Function
+
+        ' Dropping an edge moves that end by whole slots, unless it would pass the other end.
+        Protected Overrides Sub Stretch(a As Appointment, edge As Integer, fromPoint As Point, toPoint As Point)
+            Dim m = 30 * CInt(Math.Round((toPoint.Y - fromPoint.Y) / SlotH))
+            If edge < 0 AndAlso a.StartDateTime.AddMinutes(m) < a.EndDateTime Then a.StartDateTime = a.StartDateTime.AddMinutes(m)
+            If edge > 0 AndAlso a.EndDateTime.AddMinutes(m) > a.StartDateTime Then a.EndDateTime = a.EndDateTime.AddMinutes(m)
+        End Sub
+
         ' A double-click on a free slot asks for a new appointment over the selected slots (or that one).
         Protected Overrides Sub NewAt(p As Point)
             Dim slot = GetTimeSlotFromPoint(p), o = GetOwnerFromPoint(p), d = GetDayFromPoint(p)
@@ -581,11 +609,12 @@ Namespace Infragistics.Win.UltraWinSchedule
         End Sub
     End Class
 
-    ' The small calendar: a month of day numbers; a click makes the day active, the arrows change the month.
+    ' The small calendar: a month of day numbers; a click makes the day active, the arrows change the month, and
+    ' an active day moved out of sight brings its own month back.
     Public Class UltraMonthViewMulti
         Inherits ScheduleViewBase
         Private mWeeks As Integer = 6
-        Private mMonth As Date
+        Private mMonth, mAct As Date
 
         Public Sub PerformAction(action As MonthViewMulti.MonthViewMultiAction)
             If action = MonthViewMulti.MonthViewMultiAction.IncreaseNumberOfWeeks Then mWeeks += 1 Else mWeeks = Math.Max(1, mWeeks - 1)
@@ -597,9 +626,10 @@ Namespace Infragistics.Win.UltraWinSchedule
 
         Protected Overrides Sub Build(root As ScheduleUIElement, info As UltraCalendarInfo)
             Dim act = info.mActiveDate
-            If mMonth = Date.MinValue OrElse act < mMonth.AddDays(-CInt(mMonth.DayOfWeek)) OrElse act >= mMonth.AddDays(-CInt(mMonth.DayOfWeek) + 7 * mWeeks) Then
+            If mMonth = Date.MinValue OrElse act <> mAct AndAlso (act < mMonth.AddDays(-CInt(mMonth.DayOfWeek)) OrElse act >= mMonth.AddDays(-CInt(mMonth.DayOfWeek) + 7 * mWeeks)) Then
                 mMonth = New Date(act.Year, act.Month, 1)
             End If
+            mAct = act
             Dim w = ClientSize.Width, colW = Math.Max(10, w \ 7), rowH = Math.Max(10, (ClientSize.Height - 40) \ mWeeks)
             Dim cap = New ScheduleUIElement(root, Nothing, New Rectangle(0, 0, w, 20), mMonth.ToString("Y")) With {.Back = SystemColors.Control, .Bold = True}
             cap.Centered()

@@ -282,6 +282,29 @@ Public Class ScheduleTests
         End Using
     End Sub
 
+    ' The bottom edge of the 9:00 session (y 124) dragged down one slot.
+    <Fact>
+    Public Sub DraggingTheBottomEdgeLengthensTheSession()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H)
+            H.Reply(Book())
+            Mouse(M.DDay, Slot(9), Twice:=True)
+            Mouse(M.DDay, Slot(9.7), Slot(10.2))
+            Assert.Equal({Today.AddHours(9) & "|" & Today.AddHours(10.5)}, Rows("Select StartDateTime, EndDateTime from Appointments"))
+        End Using
+    End Sub
+
+    ' The small calendar's arrows (">" twice, "<" once) page its month and leave the active day.
+    <Fact>
+    Public Sub MonthCalendarArrowsPageTheMonth()
+        Using H As New Harness
+            Dim C As UltraMonthViewMulti = Setup(H).DCalendar
+            For Each X As Integer In {C.Width - 11, C.Width - 11, 11} : Mouse(C, New Point(X, 10)) : Next
+            Assert.Equal(Today.AddMonths(1).ToString("Y"), C.GetDayFromPoint(New Point(C.Width \ 2, C.Height \ 2)).Date.ToString("Y"))
+            Assert.Equal(Today, C.CalendarInfo.ActiveDay.Date)
+        End Using
+    End Sub
+
     ' Another copy books and renames; the poll (woken) brings both in on the window's thread.
     <Fact>
     Public Sub AutoSyncBringsInAnotherCopysChanges()
