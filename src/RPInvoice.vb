@@ -109,7 +109,7 @@ Public Class RPInvoice
         Captions.Add("Total:") : Values.Add(Format(Amount, "currency"))
         Captions.Add("Payments Applied:") : Values.Add(Format(Applied, "currency"))
         Captions.Add("Amount Due:") : Values.Add(Format(Due, "currency"))
-        If RptSettings.Paid And RptSettings.PaymentCode <> "" Then
+        If RptSettings.PaymentCode <> "" Then
             Captions.Add("Paid By:") : Values.Add(RPPayments.TenderName(RptSettings.PaymentCode))
         End If
         If RptSettings.CheckNumber <> "" Then
@@ -118,7 +118,8 @@ Public Class RPInvoice
         ' Tendered is -1 when nothing was handed over at the register.
         If RptSettings.Tendered >= 0 Then
             Captions.Add("Tendered:") : Values.Add(Format(RptSettings.Tendered, "currency"))
-            Captions.Add("Change:") : Values.Add(Format(Math.Round(RptSettings.Tendered - Amount, 2), "currency"))
+            ' Change only where the tendered amount covers the total; else Amount Due shows what is left.
+            If RptSettings.Tendered >= Amount Then Captions.Add("Change:") : Values.Add(Format(Math.Round(RptSettings.Tendered - Amount, 2), "currency"))
         End If
         EnIssued.Text = ""
         If RptSettings.IssuedBy <> "" Then EnIssued.Text = "Issued By: " & RptSettings.IssuedBy

@@ -58,6 +58,17 @@ Public Class RegisterTests
         B.PerformClick()
     End Sub
 
+    ' Completes the sale, giving the text of its receipt's preview.
+    Private Shared Function Complete(ByVal H As Harness, ByVal M As FmMain) As String
+        Dim Receipt As String = ""
+        H.Reply(Dlg(Of FmPreview)(Sub(F)
+                                       Receipt = String.Join("|", F.VR.Document.Pages.SelectMany(Function(P) P.Items.OfType(Of TextItem)).Select(Function(I) I.Text))
+                                       F.Close()
+                                   End Sub))
+        M.PBRegComplete.PerformClick()
+        Return Receipt
+    End Function
+
     ' Whether the grid draws a cell red: the grid's own formatting of that cell, as painting asks for it.
     Private Shared Function Red(ByVal M As FmMain, ByVal Row As Integer, ByVal Col As Integer) As Boolean
         Dim T As DataGridView = M.GRRegister.Controls.OfType(Of DataGridView).First
@@ -81,12 +92,7 @@ Public Class RegisterTests
             M.EnCheckNumber.Text = "1234"
             M.EnRegPaid.Value = 70
             M.CBRegDup.Checked = True
-            Dim Receipt As String = ""
-            H.Reply(Dlg(Of FmPreview)(Sub(F)
-                                           Receipt = String.Join("|", F.VR.Document.Pages.SelectMany(Function(P) P.Items.OfType(Of TextItem)).Select(Function(I) I.Text))
-                                           F.Close()
-                                       End Sub))
-            M.PBRegComplete.PerformClick()
+            Dim Receipt As String = Complete(H, M)
             Dim Inv As Long = Value("Select InvoiceId from Invoices where ClientId = 2")
             Assert.Equal("P", Value("Select InvoiceStatus from Invoices where InvoiceId = " & Inv))
             Assert.Equal(60.0, CDbl(Value("Select Amount from Invoices where InvoiceId = " & Inv)))
@@ -144,8 +150,12 @@ Public Class RegisterTests
             Assert.True(M.GCreditCard.Visible)
             M.RBVisa.Checked = True
             H.Reply(MsgBoxResult.Yes)
-            M.PBRegComplete.PerformClick()
+            Dim Receipt As String = Complete(H, M)
             Assert.Equal("A", Value("Select InvoiceStatus from Invoices"))
+            ' Its receipt: paid by the card, $35.00 still due, and no change.
+            Assert.Contains("Amount Due:" & vbCrLf & "Paid By:" & vbCrLf & "Tendered:", Receipt)
+            Assert.Contains("$35.00" & vbCrLf & "Visa" & vbCrLf & "$20.00", Receipt)
+            Assert.DoesNotContain("Change:", Receipt)
             Assert.Equal("20 V", CStr(Value("Select Amount from Payments")) & " " & Value("Select PaymentCode from Payments"))
         End Using
     End Sub
