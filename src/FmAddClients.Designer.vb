@@ -86,6 +86,7 @@ Partial Class FmAddClients
         Me.AcceptButton = Me.PBOk
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.BackgroundImage = My.Resources.ManageRes.BGTile_Stripe
+        Me.Text = "Add Clients"
         Me.ClientSize = New System.Drawing.Size(256, 284)
         Me.ControlBox = False
         Me.Controls.Add(Me.PBCancel)
@@ -99,7 +100,6 @@ Partial Class FmAddClients
         Me.Name = "FmAddClients"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "Add Clients"
         Me.ResumeLayout(False)
 
     End Sub

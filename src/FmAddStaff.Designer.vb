@@ -261,6 +261,7 @@ Partial Class FmAddStaff
 		Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
 		Me.BackgroundImage = My.Resources.ManageRes.BGTile_Stripe
 		Me.CancelButton = Me.PBCancel
+		Me.Text = "Add Staff Member"
 		Me.ClientSize = New System.Drawing.Size(292, 393)
 		Me.ControlBox = False
 		Me.Controls.Add(Me.Label9)
@@ -289,7 +290,6 @@ Partial Class FmAddStaff
 		Me.Name = "FmAddStaff"
 		Me.ShowInTaskbar = False
 		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-		Me.Text = "Add Staff Member"
 		Me.GroupBox1.ResumeLayout(False)
 		Me.ResumeLayout(False)
 		Me.PerformLayout()

@@ -127,6 +127,7 @@ Partial Class FmPassword
     Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
     Me.BackgroundImage = My.Resources.ManageRes.BGTile_Stripe
     Me.CancelButton = Me.PBCancel
+    Me.Text = "Modify Password"
     Me.ClientSize = New System.Drawing.Size(292, 176)
     Me.ControlBox = False
     Me.Controls.Add(Me.EnPassword2)
@@ -144,7 +145,6 @@ Partial Class FmPassword
     Me.Name = "FmPassword"
     Me.ShowInTaskbar = False
     Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-    Me.Text = "Modify Password"
     Me.ResumeLayout(False)
     Me.PerformLayout()
 

@@ -165,6 +165,7 @@ Partial Class FmStart
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.BackgroundImage = My.Resources.ManageRes.BGTile_Stripe
         Me.CancelButton = Me.PBExit
+        Me.Text = "Management Maker"
         Me.ClientSize = New System.Drawing.Size(466, 417)
         Me.ControlBox = False
         Me.Controls.Add(Me.LDemo)
@@ -185,7 +186,6 @@ Partial Class FmStart
         Me.MinimizeBox = False
         Me.Name = "FmStart"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "Management Maker"
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()

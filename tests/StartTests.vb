@@ -45,6 +45,19 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' The whole bottom row of the login window lies in its client area, and the version is the plain dotted one that
+    ' About shows and the update check compares.
+    <Fact>
+    Public Sub LoginWindowShowsItsButtonsAndTheVersionIsPlain()
+        Using H As New Harness
+            Dim F As FmStart = H.Start()
+            For Each B As Control In {F.PBLogin, F.PBExit, F.PBRegister}
+                Assert.True(B.Bottom <= F.ClientSize.Height, B.Name & " " & B.Bottom & " " & F.ClientSize.Height)
+            Next
+            Assert.Matches("^[0-9]+(\.[0-9]+)*$", GetType(FmMain).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyInformationalVersionAttribute), False).Cast(Of Reflection.AssemblyInformationalVersionAttribute).Single.InformationalVersion)
+        End Using
+    End Sub
+
     ' Closing ends the program (End), so it runs in a child process: the backup is made beside the database.
     <Fact>
     Public Sub ClosingMakesTheBackupThatIsDue()
