@@ -1336,8 +1336,10 @@ ExitFunction:
                 ElseIf FrmMsgBox.Result = FrmMsgBox.Button2 Then
                     [Single] = False
                 Else
+                    FrmMsgBox.Dispose()
                     Exit Sub
                 End If
+                FrmMsgBox.Dispose()
             End If
 
             If [Single] Then
@@ -1372,6 +1374,7 @@ ExitFunction:
                         FrmMsgBox.Question = "Delete all occurances or only all future occurances?"
                         FrmMsgBox.ShowDialog()
                         RTest = FrmMsgBox.Result
+                        FrmMsgBox.Dispose()
                     End If
 
                     If RTest = "All Future Occurances" Then
@@ -1556,6 +1559,7 @@ ExitFunction:
                     F.ClientId = C.ClientId
                     F.ItemId = ItemId
                     F.ShowDialog()
+                    F.Dispose()
                 End If
             End If
 

@@ -212,6 +212,7 @@ Public Class CReport
                 rpt.rptsettings = Me
                 InsertPages(Page, rptCombined, rpt)
             End If
+            F.Dispose()
 
         End If
         If rptPriceList = True Then

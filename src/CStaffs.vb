@@ -307,9 +307,11 @@ Public Class CStaffs
                     U.ShowDialog()
                     NewUserId = U.PractitionerId
                     If NewUserId = -1 Then
+                        U.Dispose()
                         Return False
                     End If
                 Loop
+                U.Dispose()
             ElseIf Reply = MsgBoxResult.Cancel Then
                 Return False
             Else

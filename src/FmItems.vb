@@ -412,6 +412,7 @@ Public Class FmItems
             For I = 0 To GridData.Rows.Count - 1
                 If GridData.Rows(I)("Quantity") = AddPrice.Sessions Then
                     MsgBox("Unable to add price information. This quantity already exists, please edit.")
+                    AddPrice.Dispose()
                     Exit Sub
                 End If
             Next
@@ -419,6 +420,7 @@ Public Class FmItems
             ' Quantity 1 belongs in EnPrice, so the grid only holds larger quantities.
             If AddPrice.Sessions = 1 Then
                 MsgBox("Unable to add price information. Only multiple quantities may be entered. Please specify the price for a one in the box above.")
+                AddPrice.Dispose()
                 Exit Sub
             Else
                 ' Add new price with the next available PriceId. If the item hasn't been added,
@@ -452,6 +454,7 @@ Public Class FmItems
                 GridData.Rows.Add(NewRow)
             End If
         End If
+        AddPrice.Dispose()
     End Sub
 
     Private Sub PBEditPrice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBEditPrice.Click
@@ -484,6 +487,7 @@ Public Class FmItems
                         If EditPrice.Sessions = 1 Or (GridData.Rows(I)("Quantity") = EditPrice.Sessions _
                             And GridData.Rows(I)("Quantity") <> GRPrices.Columns("Quantity").Value) Then
                             MsgBox("Unable to edit price information. A quantity of this amount already exists.")
+                            EditPrice.Dispose()
                             Exit Sub
                         End If
                     Next
@@ -500,6 +504,7 @@ Public Class FmItems
                     End If
                 End If
             End If
+            EditPrice.Dispose()
         End If
 
     End Sub

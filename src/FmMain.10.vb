@@ -338,6 +338,7 @@ Partial Public Class FmMain
 		A.Client = Client
 		A.FMain = Me
         A.ShowDialog(Me)
+        A.Dispose()
         Call PopulateClientSchedule()
 	End Sub
 	

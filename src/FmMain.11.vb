@@ -60,8 +60,10 @@ Partial Class FmMain
                         Else        '  Selected Cancel
                             ' Exit Sub also skips the remaining selected rows and the grid refresh
                             ' below.
+                            MsgFm.Dispose()
                             Exit Sub
                         End If
+                        MsgFm.Dispose()
                     Else
                         If MsgBox("Are you sure you want to remove this scheduled event?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then
                             Exit Sub
@@ -292,6 +294,7 @@ Partial Class FmMain
         Dim MembershipFm As New FmMemberships
         MembershipFm.ClientId = Client.ClientId
         MembershipFm.ShowDialog(Me)
+        MembershipFm.Dispose()
         ' Membership is recounted before posting fees because AddMembershipFee exits when HasFee
         ' is False. The billing grid is refilled last so new purchases appear.
         PopulateMembership()

@@ -236,6 +236,7 @@ Partial Public Class FmMain
 
         ninvoice.ClientId = Client.ClientId
         ninvoice.ShowDialog()
+        ninvoice.Dispose()
         PopulateClientBilling()
     End Sub
 
@@ -262,6 +263,7 @@ Partial Public Class FmMain
 
         NewItem.ClientId = Client.ClientId
         NewItem.ShowDialog()
+        NewItem.Dispose()
         PopulateClientBilling()
     End Sub
 
@@ -271,6 +273,7 @@ Partial Public Class FmMain
         NewItem.Credit = True
         NewItem.ClientId = Client.ClientId
         NewItem.ShowDialog()
+        NewItem.Dispose()
         PopulateClientBilling()
     End Sub
 
@@ -397,6 +400,7 @@ Partial Public Class FmMain
             SD.Title = "Specify where to save the exported invoice:"
             SD.ValidateNames = True
             If SD.ShowDialog = DialogResult.Cancel Then
+                SD.Dispose()
                 Exit Sub
             Else
                 Cursor.Current = Cursors.WaitCursor
@@ -411,6 +415,7 @@ Partial Public Class FmMain
                 Catch ex As Exception
                     MsgBox("Unable to export. " & ex.Message, MsgBoxStyle.OkOnly, Security.Title)
                 End Try
+                SD.Dispose()
                 RPTPrt = Nothing
                 Cursor.Current = Cursors.Default
             End If
@@ -447,6 +452,7 @@ Partial Public Class FmMain
                 If CBClientEnvelopes.Checked Then PrintEnvelope(Client)
                 PopulateClientBilling()
             End If
+            PPV.Dispose()
         Else
             MsgBox("No purchases have been made since the last invoice.", MsgBoxStyle.OkOnly, Security.Title)
         End If
@@ -520,6 +526,7 @@ Partial Public Class FmMain
             PPV = New FmPreview
             PPV.RptSettings = RPT
             PPV.ShowDialog(Me)
+            PPV.Dispose()
         End If
     End Sub
 #End Region
@@ -530,8 +537,9 @@ Partial Public Class FmMain
         Dim Search As New FmClientSearch
 
         Search.ShowDialog(Me)
-        If Search.ClientId = -1 Then Exit Sub
+        If Search.ClientId = -1 Then Search.Dispose() : Exit Sub
         ClientReg = New CClient(Search.ClientId)
+        Search.Dispose()
         LRegClient.Text = ClientReg.Name
         ' Membership fees that have fallen due are part of what the client pays today.
         AddMembershipFee(ClientReg)
@@ -607,6 +615,7 @@ Partial Public Class FmMain
         If Not RegClientChosen() Then Exit Sub
         NewItem.ClientId = ClientReg.ClientId
         NewItem.ShowDialog(Me)
+        NewItem.Dispose()
         PopulateRegister()
     End Sub
 
@@ -617,6 +626,7 @@ Partial Public Class FmMain
         NewItem.Credit = sender Is PBRegCredit
         NewItem.ClientId = ClientReg.ClientId
         NewItem.ShowDialog(Me)
+        NewItem.Dispose()
         PopulateRegister()
     End Sub
 
@@ -701,6 +711,7 @@ Partial Public Class FmMain
         PPV = New FmPreview
         PPV.RptSettings = RPT
         PPV.ShowDialog(Me)
+        PPV.Dispose()
         If CBRegDup.Checked Then PrintInvoice(NewInvoice, RPT.Paid, RPT.Tendered)
 
         ClientReg = Nothing

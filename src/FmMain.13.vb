@@ -40,6 +40,7 @@ Partial Public Class FmMain
 			RecalcInvoices(Client.ClientId)
 			PopulateClientInvoices()
 		End If
+		frmP.Dispose()
 	End Sub
 	
 	Private Sub PBClientHelp3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PBClientHelp3.Click
@@ -209,6 +210,7 @@ Partial Public Class FmMain
 			RecalcInvoices(Client.ClientId)
 			PopulateClientPayments()
 		End If
+		frmP.Dispose()
 	End Sub
 	
 	
@@ -238,6 +240,7 @@ Partial Public Class FmMain
 			RecalcInvoices(Client.ClientId)
 			PopulateClientPayments()
 		End If
+		frmP.Dispose()
 	End Sub
 	
 	Private Sub PBDeleteClientPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PBDeleteClientPayment.Click

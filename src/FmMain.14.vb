@@ -125,6 +125,7 @@ Partial Public Class FmMain
         FM.RptSettings = RA
         ' Modal, so the preview must be closed before the main form can be used again.
         FM.ShowDialog(Me)
+        FM.Dispose()
     End Sub
 
     Private Sub PBInvoiceReprint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBInvoiceReprint.Click
@@ -167,6 +168,7 @@ Partial Public Class FmMain
             RecalcInvoices(GRInvoices.Columns(7).Value)
             PopulateInvoices()
         End If
+        F.Dispose()
     End Sub
 
     Private Sub RBOutstanding_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBOutstanding.CheckedChanged
@@ -357,6 +359,7 @@ Partial Public Class FmMain
         F.ClientId = -1
         F.ShowDialog(Me)
         If Not F.CancelFlag Then PopulateRevenue()
+        F.Dispose()
     End Sub
 
     Private Sub PBEditPayment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBEditPayment.Click
@@ -376,6 +379,7 @@ Partial Public Class FmMain
         F.ClientName = GRPayments.Columns(3).Value
         F.ShowDialog(Me)
         If Not F.CancelFlag Then PopulateRevenue()
+        F.Dispose()
     End Sub
 
     Private Sub GRPayments_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GRPayments.DoubleClick
@@ -541,6 +545,7 @@ Partial Public Class FmMain
             F.ClientIds = ClientIds & ""
             F.ShowDialog(Me)
             If Not F.CancelFlag Then ClientIds = F.ClientIds
+            F.Dispose()
         End If
     End Sub
 
@@ -577,6 +582,7 @@ Partial Public Class FmMain
         F.ClientIds = String.Join(", ", GetRecipients().Select(Function(C) C.ClientId.ToString).ToArray)
         F.ShowDialog(Me)
         If Not F.CancelFlag And RBSendSome.Checked Then ClientIds = F.ClientIds
+        F.Dispose()
     End Sub
 
     Private Sub PBSendPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBSendPrint.Click
@@ -652,6 +658,7 @@ Partial Public Class FmMain
         F.Extension = DocExtension(D.DocType)
         F.PageSize = IIf(RBPostcard35.Checked, New Size(500, 350), New Size(600, 400))
         F.ShowDialog(Me)
+        F.Dispose()
         FillTemplates()
     End Sub
 #End Region

@@ -29,6 +29,7 @@ Partial Public Class FmMain
         SetReg("Backup", CStr(Now))
         SetReg("BackupDir", .FileName)
       End If
+      .Dispose()
     End With
   End Sub
 
@@ -54,6 +55,7 @@ Partial Public Class FmMain
             SetReg("RestoreDir", .FileName)
           End If
         End If
+        .Dispose()
       End With
     End With
   End Sub
@@ -67,12 +69,14 @@ Partial Public Class FmMain
   Private Sub ABAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABAbout.Click
     Dim ZFmAbout As New FmAbout
     FmAbout.ShowDialog()
+    FmAbout.Dispose()
 
   End Sub
 
   Private Sub ABRegister_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABRegister.Click
     Dim FmSerial As New FmSerial
     FmSerial.ShowDialog(Me)
+    FmSerial.Dispose()
     ' Once registered, LogoffFlag keeps the database open and the process alive while this form
     ' closes and the start form takes over.
     If Security.Demo = False Then

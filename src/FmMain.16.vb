@@ -318,6 +318,7 @@ Partial Public Class FmMain
     Private Sub PBAddItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAddItem.Click, ABAddItems.Click
         Dim F As New FmItems
         F.ShowDialog(Me)
+        F.Dispose()
         PopulateItems()
     End Sub
 
@@ -329,6 +330,7 @@ Partial Public Class FmMain
         End If
         F.Item = Items.GetItem(CLng(GRItems.Columns(0).Value))
         F.ShowDialog(Me)
+        F.Dispose()
         PopulateItems()
     End Sub
 
@@ -453,9 +455,10 @@ Partial Public Class FmMain
         fc.Filter = "Pictures (*.bmp;*.jpg;*.gif;*.png)|*.bmp;*.jpg;*.gif;*.png"
         fc.CheckFileExists = True
         fc.ShowDialog()
-        If fc.FileName = "" Then Exit Sub
+        If fc.FileName = "" Then fc.Dispose() : Exit Sub
         fn = IO.Path.GetFileName(fc.FileName)
         If Not IO.File.Exists(PicPath & fn) Then FileCopy(fc.FileName, PicPath & fn)
+        fc.Dispose()
         S = InputBox("Enter a name for the logo:", Security.Title, IO.Path.GetFileNameWithoutExtension(fn)).Trim
         If S = "" Then Exit Sub
         RS.Open("Select Max(Code) from ListCode where ListCode = 30", DB)
@@ -512,6 +515,7 @@ Partial Public Class FmMain
         Dim F As New FmSerial
         F.AddModule = True
         F.ShowDialog(Me)
+        F.Dispose()
         ShowLicenses()
     End Sub
 

@@ -134,7 +134,8 @@ Partial Public Class FmMain
         Dim F As New FmAddStaff
         If StaffId <> -1 AndAlso Not Staffs.Save(StaffId, PnlStaff) Then Exit Sub
         F.ShowDialog(Me)
-        If F.Canceled Then Exit Sub
+        If F.Canceled Then F.Dispose() : Exit Sub
+        F.Dispose()
         Staffs.GetAllStaff()
         ReloadStaff()
     End Sub
@@ -170,6 +171,7 @@ Partial Public Class FmMain
             Exit Sub
         End If
         F.ShowDialog(Me)
+        F.Dispose()
     End Sub
 
     Private Sub PBAddStaffNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBAddStaffNote.Click
@@ -230,7 +232,8 @@ Partial Public Class FmMain
         F.EndTime = Today.AddHours(17)
         F.CancelFlag = True
         F.ShowDialog(Me)
-        If F.CancelFlag Then Exit Sub
+        If F.CancelFlag Then F.Dispose() : Exit Sub
+        F.Dispose()
         WorkHoursChanged()
     End Sub
 

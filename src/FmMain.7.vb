@@ -124,8 +124,10 @@ Partial Public Class FmMain
 
         If DForm.DialogResult = DialogResult.Cancel Then
             DInfo.Tag = ""
+            DForm.Dispose()
             Return
         End If
+        DForm.Dispose()
         If DlgStat = DialogStatus.NEW_DLG Then
             mscheduleAppointment.SaveAppointment()
             ' With more than one staff member, e.Appointment itself is not added. Each staff

@@ -356,6 +356,7 @@ Partial Public Class FmMain
             EnableDisableClient(False)
             LClientName.Text = "<None>"
         End If
+        SearchClient.Dispose()
     End Sub
     Private Sub PBAddClient_Click(sender As Object, e As EventArgs) _
         Handles PBAddClient.Click
@@ -388,6 +389,7 @@ Partial Public Class FmMain
             TBClient.SelectedTab = TBClient.Tabs(0)
 
         End If
+        AddClient.Dispose()
     End Sub
 
     Private Sub ABNewClient_Click(sender As Object, e As EventArgs) Handles ABNewClient.Click
@@ -427,6 +429,7 @@ Partial Public Class FmMain
             DC.Execute(SQL)
             Client.PopulateClientPhone(Me)
         End If
+        Phone.Dispose()
     End Sub
     Private Sub PBEditPhone_Click(sender As Object, e As EventArgs) _
         Handles PBEditPhone.Click
@@ -449,6 +452,7 @@ Partial Public Class FmMain
             DC.Execute(SQL)
             Client.PopulateClientPhone(Me)
         End If
+        Phone.Dispose()
     End Sub
     Private Sub GRClientPhone_DoubleClick(sender As Object, e As EventArgs) Handles GRClientPhone.DoubleClick
         ' Double-clicking an empty grid does nothing here, so the edit handler's "select a phone"

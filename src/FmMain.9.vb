@@ -46,6 +46,7 @@ Partial Public Class FmMain
             'Update the grid
             Client.PopulateClientEmail(Me)
         End If
+        Params.Dispose()
 
     End Sub
 
@@ -80,6 +81,7 @@ Partial Public Class FmMain
             'Update the grid
             Client.PopulateClientEmail(Me)
         End If
+        Params.Dispose()
 
     End Sub
 
@@ -151,6 +153,7 @@ Partial Public Class FmMain
             'Update the grid
             Client.PopulateClientDoctor(Me)
         End If
+        Params.Dispose()
 
     End Sub
 
@@ -184,6 +187,7 @@ Partial Public Class FmMain
             'Update the grid
             Client.PopulateClientDoctor(Me)
         End If
+        Params.Dispose()
 
     End Sub
 
@@ -261,6 +265,7 @@ Partial Public Class FmMain
             ImFace.Image = Bitmap.FromStream(fh)
             fh.Close()
         End If
+        fc.Dispose()
 
     End Sub
 
@@ -316,6 +321,7 @@ Partial Public Class FmMain
             ImBefore.Image = Bitmap.FromStream(fh)
             fh.Close()
         End If
+        fc.Dispose()
 
     End Sub
     Private Sub PBLoadAfter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBLoadAfter.Click
@@ -341,6 +347,7 @@ Partial Public Class FmMain
             ImAfter.Image = Bitmap.FromStream(fh)
             fh.Close()
         End If
+        fc.Dispose()
 
     End Sub
 

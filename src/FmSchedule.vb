@@ -428,6 +428,7 @@ Public Class FmSchedule
                 CmStaff.SelectedItem = Staffs.GetStaffbyOrd(0)
             End If
         End If
+        Form.Dispose()
 
     End Sub
 
@@ -454,6 +455,7 @@ Public Class FmSchedule
         appointment.ItemId = CmItems.SelectedItem.ItemId
         Form.Appointment = appointment
         Form.ShowDialog()
+        Form.Dispose()
         Me.PopulateClients()
     End Sub
 
@@ -546,7 +548,7 @@ Public Class FmSchedule
 
         Form.ShowDialog(Me)
 
-        If Not Form.DialogResult = Windows.Forms.DialogResult.OK Then Exit Sub
+        If Not Form.DialogResult = Windows.Forms.DialogResult.OK Then Form.Dispose() : Exit Sub
 
         ' set the recurrence to a new or modified recurrence depending on 
         ' whether or not the appointment was initially for a recurring appointment
@@ -564,6 +566,7 @@ Public Class FmSchedule
         Else
             LApptText.Text = recurrence.Description()
         End If
+        Form.Dispose()
 
         If recurrence Is Nothing Then
             PBEditRecurrence.Image = My.Resources.ManageRes._82X39_add_recurrence

@@ -92,12 +92,14 @@ Friend Class FmSerial
                     Dim F As New FmAddStaff
                     F.MustAdd = True
                     F.ShowDialog(Me)
+                    F.Dispose()
                 End If
                 RS.Close()
 			Else
 				Dim F As New FmAddStaff
 				F.MustAdd = True
 				F.ShowDialog(Me)
+				F.Dispose()
 			End If
 			' Set before closing so the caller can read it after the dialog returns.
 			Register = True

@@ -321,6 +321,7 @@ ErrorHandler:
                 Dim A As New FmAddStaff
                 A.MustAdd = True
                 A.ShowDialog(Me)
+                A.Dispose()
                 End
             Else
                 Do Until tRec.EOF
@@ -416,6 +417,7 @@ ErrorHandler:
     Private Sub PBRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRegister.Click
         Dim FSerial As New FmSerial
         FSerial.ShowDialog(Me)
+        FSerial.Dispose()
         RefreshScreen()
     End Sub
 

@@ -37,6 +37,7 @@ Module Module1
                         cProgressWin.Source = "http://www.updates.example/demo/manupg.exe"
                         cProgressWin.Target = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\manupg.exe"
                         cProgressWin.ShowDialog()
+                        cProgressWin.Dispose()
 
                         If Environment.OSVersion.Version.Major >= 6 Then 'Vista or 7
                             Dim processInfo As ProcessStartInfo = New ProcessStartInfo

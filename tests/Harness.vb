@@ -72,6 +72,11 @@ Public Class Harness
         Next
     End Sub
 
+    ' A child run lets go of the forms the watcher reached, so that only the program holds on to them.
+    Public Sub Release()
+        Watcher.Stop() : Seen.Clear() : Reached.Clear()
+    End Sub
+
     Public Shared Sub Pump(ByVal Done As Func(Of Boolean), Optional ByVal Seconds As Integer = 20)
         Dim Limit As Date = Now.AddSeconds(Seconds)
         Do Until Done()

@@ -56,6 +56,16 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' File > Register with a refused code leaves FmSerial and the message box it owned to the collector, which
+    ' finalizes them in any order; the process must live on (a child process, as a crash ends it).
+    <Fact>
+    Public Sub DialogsLeftByRegisteringAreCollectedSafely()
+        Using H As New Harness
+            Child.Run("register", H.Folder)
+            Assert.True(File.Exists(H.Folder & "alive"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RestoreIsMadeAtTheNextStart()
         Using H As New Harness
@@ -88,6 +98,19 @@ Public Module Child
         Dim H As New Harness(Args(1))
         Dim M As FmMain = H.Login()
         If Args(0) = "close" Then M.ABExit.PerformClick()
+        If Args(0) = "register" Then
+            ' Ten times, and collected twice over, as the order in which the finalizers run is chance.
+            For I As Integer = 1 To 10
+                H.Reply(New Action(Of Form)(Sub(F As FmSerial)
+                                                F.EnCode.Text = "12345-67890" : F.PBOk.PerformClick() : F.Close()
+                                            End Sub))
+                M.ABRegister.PerformClick()
+            Next
+            H.Release()
+            GC.Collect() : GC.WaitForPendingFinalizers() : GC.Collect() : GC.WaitForPendingFinalizers()
+            File.WriteAllText(Args(1) & "alive", "")
+            End
+        End If
         Harness.Pump(Function() False, 60)
     End Sub
 End Module
