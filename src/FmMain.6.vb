@@ -454,24 +454,24 @@ Partial Public Class FmMain
 
     End Sub
     Private Function GetRecurrenceEditType() As Int16
-        Using oMsgBox As New FmMsgBox
-            oMsgBox.Button1 = "Single Occurance"
-            oMsgBox.Button2 = "All Occurances"
-            oMsgBox.Button3 = "Cancel"
-            oMsgBox.Title = "Edit Occurances?"
-            oMsgBox.Question = "Do you want to edit just this occurance or all future occurances of this event?"
-            oMsgBox.ShowDialog(Me)
-            ' Results are matched by caption text, so the three captions must stay distinct. Single
-            ' occurrence returns 2 and all occurrences returns 1. Any other result, Cancel included,
-            ' returns -1.
-            If oMsgBox.Result = oMsgBox.Button1 Then
-                Return 2
-            ElseIf oMsgBox.Result = oMsgBox.Button2 Then
-                Return 1
-            Else
-                Return -1
-            End If
-        End Using
+        Dim oMsgBox As New FmMsgBox
+        oMsgBox.Button1 = "Single Occurance"
+        oMsgBox.Button2 = "All Occurances"
+        oMsgBox.Button3 = "Cancel"
+        oMsgBox.Title = "Edit Occurances?"
+        oMsgBox.Question = "Do you want to edit just this occurance or all future occurances of this event?"
+        oMsgBox.ShowDialog(Me)
+        oMsgBox.Dispose()
+        ' Results are matched by caption text, so the three captions must stay distinct. Single
+        ' occurrence returns 2 and all occurrences returns 1. Any other result, Cancel included,
+        ' returns -1.
+        If oMsgBox.Result = oMsgBox.Button1 Then
+            Return 2
+        ElseIf oMsgBox.Result = oMsgBox.Button2 Then
+            Return 1
+        Else
+            Return -1
+        End If
 
     End Function
 End Class

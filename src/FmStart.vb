@@ -110,6 +110,8 @@ ErrorHandler:
             End Try
             Cursor.Current = Cursors.Default
             MsgBox("Done repairing database. Please restart program.", , Security.Title)
+            ' Disposed before End, so that the message box it owns is not finalized after it under Mono.
+            Me.Dispose()
             End
         End If
     End Sub
@@ -228,6 +230,8 @@ ErrorHandler:
             End Try
             Cursor.Current = Cursors.Default
             MsgBox("Done repairing database. Please restart program.", , Security.Title)
+            ' Disposed before End, so that the message box it owns is not finalized after it under Mono.
+            Me.Dispose()
             End
         End Try
 
