@@ -466,7 +466,7 @@ Partial Public Class FmMain
             R.rptSalesCompare = CBReportSalesCompare.Checked
             R.rptClientPurchases = CBReportClientPurchases.Checked
         End If
-        If Not R.HasReport Then
+        If Not R.HasReport And Not CBScheduleAllStaff.Checked Then
             MsgBox("At least one report must be selected.", MsgBoxStyle.OkOnly, Security.Title)
             Return Nothing
         End If
@@ -476,9 +476,8 @@ Partial Public Class FmMain
     Private Sub PBViewReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBViewReport.Click
         Dim R As CReport = ReportSettings()
         If R Is Nothing Then Exit Sub
-        Dim F As New FmPreview
-        F.RptSettings = R
-        F.Show(Me)
+        If R.HasReport Then PreviewReport(R)
+        If CBScheduleAllStaff.Checked Then StaffSchedule(True, False, True, CmReportStartDate.Value)
     End Sub
 
     Private Sub PBPrintReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBPrintReport.Click
@@ -488,6 +487,8 @@ Partial Public Class FmMain
         End If
         Dim RA As CReport = ReportSettings()
         If RA Is Nothing Then Exit Sub
+        If CBScheduleAllStaff.Checked Then StaffSchedule(False, False, True, CmReportStartDate.Value)
+        If Not RA.HasReport Then Exit Sub
         Dim R As ActiveReport3 = RA.GetReport
         R.Document.Name = Security.Title
         Try

@@ -281,10 +281,10 @@ Partial Public Class FmMain
         End If
     End Sub
 
-    Private Sub StaffSchedule(ByVal View As Boolean, ByVal Daily As Boolean, ByVal AllStaff As Boolean)
+    Private Sub StaffSchedule(ByVal View As Boolean, ByVal Daily As Boolean, ByVal AllStaff As Boolean, Optional ByVal Start As Date = Nothing)
         Dim A As Appointment
         Dim Appts As AppointmentsSubsetCollection
-        Dim SD As DateTime = EnStaffStart.Value.Date
+        Dim SD As DateTime = If(Start = Nothing, EnStaffStart.Value, Start).Date
         ' A week runs Monday to Sunday, as on the client's printed calendar.
         If Not Daily Then SD = SD.AddDays(-((SD.DayOfWeek + 6) Mod 7))
         Me.INDoc.StartDate = SD

@@ -135,6 +135,21 @@ Public Class ReportTests
             Next
         End Using
     End Sub
+
+    ' The all-staff schedule ticked alone: the week of the start date previewed, each booking with its staff.
+    <Fact>
+    Public Sub ScheduleForAllStaffPreviewsTheStartDatesWeek()
+        Using H As New Harness
+            Dim M As FmMain = Login(H)
+            M.CmReportStartDate.Value = Today.AddDays(-1)
+            M.CBScheduleAllStaff.Checked = True
+            M.PBViewReport.PerformClick()
+            Assert.Equal({"UltraPrintPreviewDialog"}, H.Messages.ToArray)
+            Assert.Equal({"10 S - Demo", "12 S - Demo"}, M.DInfoReport.Appointments.Cast(Of Infragistics.Win.UltraWinSchedule.Appointment).Select(Function(A) A.StartDateTime.Hour & " " & A.Subject).ToArray)
+            Assert.Equal(Today.AddDays(-1 - (Today.AddDays(-1).DayOfWeek + 6) Mod 7), M.INDoc.StartDate)
+        End Using
+    End Sub
+
     ' A template added on the Client Communications page is listed there and on the Reports page, opens again for
     ' editing, keeps the page's postcard size (the demo's refused print previews it as the 3.5 x 5 card, laid out on a
     ' #10 envelope) and is deleted.
