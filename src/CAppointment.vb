@@ -1331,15 +1331,14 @@ ExitFunction:
                 FrmMsgBox.Title = "Delete Occurances"
                 FrmMsgBox.Question = "Delete just this occurance or all occurances of this event?"
                 FrmMsgBox.ShowDialog()
+                FrmMsgBox.Dispose()
                 If FrmMsgBox.Result = FrmMsgBox.Button1 Then
                     [Single] = True
                 ElseIf FrmMsgBox.Result = FrmMsgBox.Button2 Then
                     [Single] = False
                 Else
-                    FrmMsgBox.Dispose()
                     Exit Sub
                 End If
-                FrmMsgBox.Dispose()
             End If
 
             If [Single] Then

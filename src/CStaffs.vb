@@ -305,13 +305,12 @@ Public Class CStaffs
                 ' A -1 from the dialog means it was dismissed, so the whole delete is abandoned.
                 Do While NewUserId = -1
                     U.ShowDialog()
+                    U.Dispose()
                     NewUserId = U.PractitionerId
                     If NewUserId = -1 Then
-                        U.Dispose()
                         Return False
                     End If
                 Loop
-                U.Dispose()
             ElseIf Reply = MsgBoxResult.Cancel Then
                 Return False
             Else

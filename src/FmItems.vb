@@ -405,6 +405,7 @@ Public Class FmItems
         AddPrice.ItemType = CStr(IIf(RBClass.Checked, "C", IIf(RBSession.Checked, "S", "I")))
 
         AddPrice.ShowDialog()
+        AddPrice.Dispose()
 
         If AddPrice.Sessions > 0 Then
             ' Quantities must be unique in the grid, because removing a price finds its row by
@@ -412,7 +413,6 @@ Public Class FmItems
             For I = 0 To GridData.Rows.Count - 1
                 If GridData.Rows(I)("Quantity") = AddPrice.Sessions Then
                     MsgBox("Unable to add price information. This quantity already exists, please edit.")
-                    AddPrice.Dispose()
                     Exit Sub
                 End If
             Next
@@ -420,7 +420,6 @@ Public Class FmItems
             ' Quantity 1 belongs in EnPrice, so the grid only holds larger quantities.
             If AddPrice.Sessions = 1 Then
                 MsgBox("Unable to add price information. Only multiple quantities may be entered. Please specify the price for a one in the box above.")
-                AddPrice.Dispose()
                 Exit Sub
             Else
                 ' Add new price with the next available PriceId. If the item hasn't been added,
@@ -454,7 +453,6 @@ Public Class FmItems
                 GridData.Rows.Add(NewRow)
             End If
         End If
-        AddPrice.Dispose()
     End Sub
 
     Private Sub PBEditPrice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBEditPrice.Click
@@ -473,6 +471,7 @@ Public Class FmItems
             EditPrice.Price = CDbl(GRPrices.Columns("Price").Value)
             EditPrice.ItemType = CStr(IIf(RBClass.Checked, "C", IIf(RBSession.Checked, "S", "I")))
             EditPrice.ShowDialog()
+            EditPrice.Dispose()
 
             ' If we are editing a new item, we may change the Quantity, otherwise,
             ' they must remove the price and re-add it.
@@ -487,7 +486,6 @@ Public Class FmItems
                         If EditPrice.Sessions = 1 Or (GridData.Rows(I)("Quantity") = EditPrice.Sessions _
                             And GridData.Rows(I)("Quantity") <> GRPrices.Columns("Quantity").Value) Then
                             MsgBox("Unable to edit price information. A quantity of this amount already exists.")
-                            EditPrice.Dispose()
                             Exit Sub
                         End If
                     Next
@@ -504,7 +502,6 @@ Public Class FmItems
                     End If
                 End If
             End If
-            EditPrice.Dispose()
         End If
 
     End Sub

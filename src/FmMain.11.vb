@@ -49,6 +49,7 @@ Partial Class FmMain
                         MsgFm.Title = "Delete Occurances"
                         MsgFm.Question = "Delete just this occurance or the current and future occurances of this event?"
                         MsgFm.ShowDialog()
+                        MsgFm.Dispose()
                         If MsgFm.Result = MsgFm.Button1 Then
                             Appt.RemoveClient(Appt.GetClient(Client.ClientId))
                             ' An occurrence of a series keeps a change of its own only as a variance.
@@ -60,10 +61,8 @@ Partial Class FmMain
                         Else        '  Selected Cancel
                             ' Exit Sub also skips the remaining selected rows and the grid refresh
                             ' below.
-                            MsgFm.Dispose()
                             Exit Sub
                         End If
-                        MsgFm.Dispose()
                     Else
                         If MsgBox("Are you sure you want to remove this scheduled event?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then
                             Exit Sub

@@ -537,9 +537,9 @@ Partial Public Class FmMain
         Dim Search As New FmClientSearch
 
         Search.ShowDialog(Me)
-        If Search.ClientId = -1 Then Search.Dispose() : Exit Sub
-        ClientReg = New CClient(Search.ClientId)
         Search.Dispose()
+        If Search.ClientId = -1 Then Exit Sub
+        ClientReg = New CClient(Search.ClientId)
         LRegClient.Text = ClientReg.Name
         ' Membership fees that have fallen due are part of what the client pays today.
         AddMembershipFee(ClientReg)

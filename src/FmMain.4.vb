@@ -134,8 +134,8 @@ Partial Public Class FmMain
         Dim F As New FmAddStaff
         If StaffId <> -1 AndAlso Not Staffs.Save(StaffId, PnlStaff) Then Exit Sub
         F.ShowDialog(Me)
-        If F.Canceled Then F.Dispose() : Exit Sub
         F.Dispose()
+        If F.Canceled Then Exit Sub
         Staffs.GetAllStaff()
         ReloadStaff()
     End Sub
@@ -232,8 +232,8 @@ Partial Public Class FmMain
         F.EndTime = Today.AddHours(17)
         F.CancelFlag = True
         F.ShowDialog(Me)
-        If F.CancelFlag Then F.Dispose() : Exit Sub
         F.Dispose()
+        If F.CancelFlag Then Exit Sub
         WorkHoursChanged()
     End Sub
 

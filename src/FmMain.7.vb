@@ -121,13 +121,12 @@ Partial Public Class FmMain
         ' after saving.
         DInfo.Tag = "NoEvents"
         DForm.ShowDialog(Me)
+        DForm.Dispose()
 
         If DForm.DialogResult = DialogResult.Cancel Then
             DInfo.Tag = ""
-            DForm.Dispose()
             Return
         End If
-        DForm.Dispose()
         If DlgStat = DialogStatus.NEW_DLG Then
             mscheduleAppointment.SaveAppointment()
             ' With more than one staff member, e.Appointment itself is not added. Each staff

@@ -547,8 +547,9 @@ Public Class FmSchedule
         Form.Recurrence = recurrence
 
         Form.ShowDialog(Me)
+        Form.Dispose()
 
-        If Not Form.DialogResult = Windows.Forms.DialogResult.OK Then Form.Dispose() : Exit Sub
+        If Not Form.DialogResult = Windows.Forms.DialogResult.OK Then Exit Sub
 
         ' set the recurrence to a new or modified recurrence depending on 
         ' whether or not the appointment was initially for a recurring appointment
@@ -566,7 +567,6 @@ Public Class FmSchedule
         Else
             LApptText.Text = recurrence.Description()
         End If
-        Form.Dispose()
 
         If recurrence Is Nothing Then
             PBEditRecurrence.Image = My.Resources.ManageRes._82X39_add_recurrence
