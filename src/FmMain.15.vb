@@ -410,6 +410,8 @@ Partial Public Class FmMain
     End If
 
     'Do not end the application out the door if the user is logging off.
+    ' The login window is disposed before End, so that the message boxes it owns are not finalized after it under Mono.
+    If LogoffFlag = False Then FStart.Dispose()
     If LogoffFlag = False Then End
 
   End Sub

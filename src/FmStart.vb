@@ -402,6 +402,8 @@ ErrorHandler:
     End Sub
 
     Private Sub PBExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBExit.Click
+        ' Disposed before End, so that the message boxes it owns are not finalized after it under Mono.
+        Me.Dispose()
         End
     End Sub
 

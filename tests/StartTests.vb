@@ -1,3 +1,5 @@
+Imports Infragistics.Win.UltraWinTabControl
+
 ' The program's start: FmStart's start-up and login, the main window, and closing with its backup.
 Public Class StartTests
 
@@ -79,6 +81,15 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' File > Exit after message boxes on the main window, run as Sub Main runs the program (the login window is the
+    ' application's main form and owns them), ends with exit status 0 (a child process, as a crash ends it).
+    <Fact>
+    Public Sub ExitAfterMessageBoxesEndsCleanly()
+        Using H As New Harness
+            Assert.Equal(0, Child.Run("exit", H.Folder))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RestoreIsMadeAtTheNextStart()
         Using H As New Harness
@@ -102,13 +113,30 @@ End Class
 
 ' A job that ends the program runs in a child process of the tests: tests.exe JOB FOLDER.
 Public Module Child
-    Public Sub Run(ByVal Job As String, ByVal Folder As String)
+    Public Function Run(ByVal Job As String, ByVal Folder As String) As Integer
         Dim P As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(Child).Assembly.Location & """ " & Job & " """ & Folder & """") With {.UseShellExecute = False})
         Assert.True(P.WaitForExit(120000), "The child run did not end.")
-    End Sub
+        Return P.ExitCode
+    End Function
 
     Public Sub Main(ByVal Args() As String)
         Dim H As New Harness(Args(1))
+        If Args(0) = "exit" Then
+            ' The program's own Sub Main runs it; the user's steps start once its message loop is idle.
+            Dim Go As EventHandler = Nothing
+            Go = Sub()
+                     RemoveHandler Application.Idle, Go
+                     Harness.Pump(Function() FStart IsNot Nothing AndAlso StatusList(5) IsNot Nothing)
+                     FStart.PBLogin.PerformClick()
+                     Harness.Pump(Function() FMain IsNot Nothing AndAlso FMain.Visible)
+                     FMain.PBAddMembership.PerformTabClick(FMain.PBAddMembership.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = "Admin"))
+                     FMain.TBAdmin.PerformTabClick(FMain.TBAdmin.Tabs(0))
+                     For I As Integer = 1 To 6 : FMain.PBStaffPassword.PerformClick() : Next
+                     FMain.ABExit.PerformClick()
+                 End Sub
+            AddHandler Application.Idle, Go
+            Module1.Main()
+        End If
         Dim M As FmMain = H.Login()
         If Args(0) = "close" Then M.ABExit.PerformClick()
         If Args(0) = "register" Then
