@@ -120,7 +120,8 @@ Public Class CDocument
         Rp = Nothing
     End Sub
 
-    Public Sub PrintDocument(ByVal Count As Integer)
+    ' The postcard report of this template, at the size its page was saved with.
+    Public Function PostcardReport() As CReport
         Dim R As New CReport
         Dim LSet As New TXTextControl.LoadSettings
         Call New TXTextControl.TextControl().Load(PicPath & Me.FileName, TXTextControl.StreamType.RichTextFormat, LSet)
@@ -130,7 +131,11 @@ Public Class CDocument
         Else
             R.rptPostcard35 = True
         End If
-        Dim Rp As DataDynamics.ActiveReports.ActiveReport3 = R.GetReport
+        Return R
+    End Function
+
+    Public Sub PrintDocument(ByVal Count As Integer)
+        Dim Rp As DataDynamics.ActiveReports.ActiveReport3 = PostcardReport().GetReport
 
         Try
             Rp.Document.Name = ("Postcard")

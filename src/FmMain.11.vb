@@ -139,8 +139,6 @@ Partial Class FmMain
         Dim A As Appointment
         Dim Appt As CAppointment
         Dim AppointmentEn As Infragistics.Win.UltraWinSchedule.AppointmentSubsetEnumerator
-        Dim HeaderSectionKey As String = "FacilityInfo"
-        Dim HeaderSectionHidden As String = ""
         Dim SD As DateTime
         Dim ED As DateTime
         ' Demo mode blocks only the printer; preview is still allowed.
@@ -182,6 +180,13 @@ Partial Class FmMain
             End If
         Loop
 
+        PrintCalendar(View, "Calendar for " & Client.Name)
+    End Sub
+
+    ' Previews (View) or prints the week view of the appointments put in DInfoReport, from INDoc's start to end date.
+    Private Sub PrintCalendar(ByVal View As Boolean, ByVal Title As String)
+        Dim HeaderSectionKey As String = "FacilityInfo"
+        Dim HeaderSectionHidden As String = ""
         Me.INDoc.CalendarInfo = Me.DInfoReport
         Me.INDoc.PrintRange = SchedulePrintRange.Everything
         ' Only the hours from 05:00 to 20:00 are printed on each day.
@@ -194,7 +199,7 @@ Partial Class FmMain
         Me.INDoc.Header.Margins.Top = 1
         Me.INDoc.Header.Margins.Bottom = 1
         Me.INDoc.Header.Height = 50
-        Me.INDoc.Header.TextCenter = "Calendar for " & Client.Name
+        Me.INDoc.Header.TextCenter = Title
         Me.INDoc.Header.TextLeft = " "
         Me.INDoc.Footer.TextRight = "Copyright ElteTo Systems, Inc. 2007-10"
         Me.INDoc.Footer.TextLeft = GetReg(HeaderSectionKey, HeaderSectionHidden)

@@ -556,7 +556,7 @@ Partial Public Class FmMain
         GRRegisterGridData.Rows.Clear()
         RegTotal = 0
         If ClientReg IsNot Nothing Then
-            Dim DA As New OleDb.OleDbDataAdapter(RegCommand("Select PurchaseId, Description, Quantity, Price, " & _
+            Dim DA As New OleDb.OleDbDataAdapter(ParamCommand("Select PurchaseId, Description, Quantity, Price, " & _
                 "round((Price*Quantity)+(Price*Quantity*Tax),2) as Total from Purchases where InvoiceId is null " & _
                 "and ClientId = ? order by [DateTime], Description", ClientReg.ClientId))
             DA.Fill(GRRegisterGridData)
@@ -585,7 +585,7 @@ Partial Public Class FmMain
     End Sub
 
     ' A command on the database whose ? marks take Values in order.
-    Private Function RegCommand(ByVal SQL As String, ByVal ParamArray Values() As Object) As OleDb.OleDbCommand
+    Private Function ParamCommand(ByVal SQL As String, ByVal ParamArray Values() As Object) As OleDb.OleDbCommand
         Dim Cmd As New OleDb.OleDbCommand(SQL, DB)
         Dim T As OleDb.OleDbType
 
@@ -634,7 +634,7 @@ Partial Public Class FmMain
         If GRRegister.Splits(0).Rows.Count = 0 Or GRRegister.Row = -1 Then
             MsgBox("A valid row must be selected to remove it.", MsgBoxStyle.OkOnly, Security.Title)
         ElseIf MsgBox("Are you sure you want to remove this product?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
-            RegCommand("Delete from Purchases where PurchaseId = ? and ClientId = ? and InvoiceId is null", _
+            ParamCommand("Delete from Purchases where PurchaseId = ? and ClientId = ? and InvoiceId is null", _
                 CLng(GRRegister.Columns(0).Value), ClientReg.ClientId).ExecuteNonQuery()
             PopulateRegister()
         End If
@@ -694,9 +694,9 @@ Partial Public Class FmMain
         CheckNo = IIf(Code = "H", Trim(EnCheckNumber.Text), "")
         Paid = Math.Min(Tendered, RegTotal)
         If Paid > 0 Then
-            Id = RegCommand("Select Max(PaymentId) from Payments where ClientId = ?", ClientReg.ClientId).ExecuteScalar()
+            Id = ParamCommand("Select Max(PaymentId) from Payments where ClientId = ?", ClientReg.ClientId).ExecuteScalar()
             If Id Is Nothing OrElse IsDBNull(Id) Then Id = 1 Else Id = CLng(Id) + 1
-            RegCommand("Insert into Payments (PaymentId, ClientId, Amount, PaymentCode, PaymentDate, CheckNumber) Values (?, ?, ?, ?, ?, ?)", _
+            ParamCommand("Insert into Payments (PaymentId, ClientId, Amount, PaymentCode, PaymentDate, CheckNumber) Values (?, ?, ?, ?, ?, ?)", _
                 Id, ClientReg.ClientId, Paid, Code, Date.Now, CheckNo).ExecuteNonQuery()
         End If
         RecalcInvoices(ClientReg.ClientId)

@@ -604,13 +604,7 @@ Partial Public Class FmMain
             End If
         ElseIf Security.Demo Then
             MsgBox("Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program.", MsgBoxStyle.OkOnly, Security.Title)
-            Dim R As New CReport
-            Dim LSet As New TXTextControl.LoadSettings
-            Call New TXTextControl.TextControl().Load(PicPath & D.FileName, TXTextControl.StreamType.RichTextFormat, LSet)
-            R.FileName = D.FileName
-            R.rptPostcard46 = LSet.PageSize.Width > 500
-            R.rptPostcard35 = Not R.rptPostcard46
-            If CBPrintText.Checked Then PreviewReport(R)
+            If CBPrintText.Checked Then PreviewReport(D.PostcardReport())
             For Each C As CClient In L
                 If CBPrintAddress.Checked Then PreviewReport(New CReport With {.Client = C, .rptPostcard = True})
             Next

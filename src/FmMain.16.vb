@@ -462,19 +462,12 @@ Partial Public Class FmMain
         S = InputBox("Enter a name for the logo:", Security.Title, IO.Path.GetFileNameWithoutExtension(fn)).Trim
         If S = "" Then Exit Sub
         RS.Open("Select Max(Code) from ListCode where ListCode = 30", DB)
-        Dim Cmd As New OleDb.OleDbCommand("Insert into ListCode (ListCode, Code, Description, LanguageCode, [Default]) Values (30, ?, ?, 0, True)", DB)
-        AddParam(Cmd, OleDb.OleDbType.Integer, If(IsDBNull(RS.Fields(0).Value), 1, RS.Fields(0).Value + 1))
-        AddParam(Cmd, OleDb.OleDbType.VarWChar, S & "|" & fn)
+        Dim Cmd As OleDb.OleDbCommand = ParamCommand("Insert into ListCode (ListCode, Code, Description, LanguageCode, [Default]) Values (30, ?, ?, 0, True)",
+            If(IsDBNull(RS.Fields(0).Value), 1, RS.Fields(0).Value + 1), S & "|" & fn)
         RS.Close()
         DC.Execute("Update ListCode Set [Default] = False where ListCode = 30")
         Cmd.ExecuteNonQuery()
         ShowLogo()
-    End Sub
-
-    Private Sub AddParam(ByVal Cmd As OleDb.OleDbCommand, ByVal T As OleDb.OleDbType, ByVal V As Object)
-        Dim P As New OleDb.OleDbParameter("", T, 0, "")
-        P.Value = V
-        Cmd.Parameters.Add(P)
     End Sub
 
     Private Sub PBSavePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBSavePath.Click
@@ -532,9 +525,7 @@ Partial Public Class FmMain
             MsgBox("Invalid Code.  Please contact a " & GetReg("Supplier", "Sample Supplier, Inc.") & " representative at " & GetReg("SupplierPhone", "(800)555-0100") & ".", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
-        Dim Cmd As New OleDb.OleDbCommand("Update ManageNetwork Set NetworkCode = ? where WSFlag = False", DB)
-        AddParam(Cmd, OleDb.OleDbType.VarWChar, S)
-        Cmd.ExecuteNonQuery()
+        ParamCommand("Update ManageNetwork Set NetworkCode = ? where WSFlag = False", S).ExecuteNonQuery()
         ShowLicenses()
     End Sub
 
@@ -595,16 +586,12 @@ Partial Public Class FmMain
         For Each SQL As String In {"Delete from PractitionerHours where PractitionerCode not in (-1, ?)", "Delete from ItemsStaff where Practitioner_Code not in (-1, ?)",
                                    "Delete from AppointmentStaff where Practitioner_Code not in (-1, ?)", "Delete from Appointments where OwnerKey not in ('-1', ?)",
                                    "Delete from Practitioner where Practitioner_Code not in (-1, ?)"}
-            Dim Cmd As New OleDb.OleDbCommand(SQL, DB)
-            AddParam(Cmd, OleDb.OleDbType.Integer, GlobalPractitionerCode)
-            Cmd.ExecuteNonQuery()
+            ParamCommand(SQL, GlobalPractitionerCode).ExecuteNonQuery()
         Next
         CleanUpSchedule()
         Staffs.GetAllStaff()
-        Staffs.PopulateCombo(CmStaff, True, False)
-        CmStaff.SelectedIndex = 0
         StaffId = -1
-        ReloadSchedule()
+        ReloadStaff()
         MsgBox("Done.", MsgBoxStyle.OkOnly, Security.Title)
     End Sub
 

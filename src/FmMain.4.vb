@@ -62,18 +62,11 @@ Partial Public Class FmMain
         StaffLoading = False
     End Sub
 
-    Private Function StaffCommand(ByVal SQL As String, ByVal ParamArray Values() As Object) As OleDb.OleDbCommand
-        StaffCommand = New OleDb.OleDbCommand(SQL, DB)
-        For Each V As Object In Values
-            StaffCommand.Parameters.Add(New OleDb.OleDbParameter("", OleDb.OleDbType.Integer, 0, "") With {.Value = V})
-        Next
-    End Function
-
     ' Fills the page with the member StaffId names; with none chosen (-1) the page is blank.
     Private Sub LoadStaff()
         Dim T As New DataTable
         Dim R As DataRow
-        Dim Fill As New OleDb.OleDbDataAdapter(StaffCommand("Select Practitioner_Name, PractitionerLogin, PractitionerType, " & _
+        Dim Fill As New OleDb.OleDbDataAdapter(ParamCommand("Select Practitioner_Name, PractitionerLogin, PractitionerType, " & _
             "Email, Address1, Address2, City, State, Zip, EmergencyContact, EmergencyPhone, SSN, Notes, Phone, DOB, GenderCode, " & _
             "CalendarColor from Practitioner where Practitioner_Code = ?", StaffId))
         Fill.Fill(T)
@@ -99,7 +92,7 @@ Partial Public Class FmMain
     Private Sub PopulateWorkHours()
         Dim T As New DataTable
         Dim Row As DataRow = Nothing
-        Dim Fill As New OleDb.OleDbDataAdapter(StaffCommand("Select HourId, StartHour, EndHour, WorkDay from PractitionerHours " & _
+        Dim Fill As New OleDb.OleDbDataAdapter(ParamCommand("Select HourId, StartHour, EndHour, WorkDay from PractitionerHours " & _
             "where PractitionerCode = ? order by StartHour, EndHour, WorkDay", StaffId))
         If GRWorkHoursGridData.Columns.Count = 0 Then
             For Each C As String In New String() {"HourIds", "Days", "Start", "End"}
@@ -157,19 +150,17 @@ Partial Public Class FmMain
         If Staffs.GetStaff(StaffId) Is Nothing Then StaffId = -1
         ShowStaffInCombo()
         LoadStaff()
-        GetScheduleData()
-        SetOwnerBindings()
-        AddOwnerInformation()
-        SetAppointmentBindings()
+        ReloadSchedule()
     End Sub
 
     Private Sub PBStaffPassword_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBStaffPassword.Click
-        Dim F As New FmPassword
-        F.Staff = Staffs.GetStaff(StaffId)
-        If F.Staff Is Nothing Then
+        Dim S As CStaff = Staffs.GetStaff(StaffId)
+        If S Is Nothing Then
             MsgBox("Select a staff member first.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
+        Dim F As New FmPassword
+        F.Staff = S
         F.ShowDialog(Me)
         F.Dispose()
     End Sub
@@ -192,7 +183,7 @@ Partial Public Class FmMain
         If CC.IsColorInUse(CmStaffColor.Value, StaffId, "P") Then
             MsgBox("Calendar color is already in use. Choose another color.", MsgBoxStyle.OkOnly, Security.Title)
             StaffLoading = True
-            CmStaffColor.Value = StaffCommand("Select CalendarColor from Practitioner where Practitioner_Code = ?", StaffId).ExecuteScalar
+            CmStaffColor.Value = ParamCommand("Select CalendarColor from Practitioner where Practitioner_Code = ?", StaffId).ExecuteScalar
             StaffLoading = False
         ElseIf O IsNot Nothing Then
             O.BindingListObject.Item("CalendarColor") = CType(CmStaffColor.Value, Color).ToArgb
@@ -221,11 +212,11 @@ Partial Public Class FmMain
     End Sub
 
     Private Sub EditWorkHours(ByVal HourId As Long)
-        Dim F As New FmWorkHours
         If StaffId = -1 Then
             MsgBox("Select a staff member first.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
+        Dim F As New FmWorkHours
         F.PractitionerCode = StaffId
         F.HourId = HourId
         F.StartTime = Today.AddHours(9)
@@ -244,7 +235,7 @@ Partial Public Class FmMain
         End If
         If MsgBox("Are you sure you want to delete these work hours?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then Exit Sub
         For Each Id As String In Split(GRWorkHours.Columns(0).Value, ",")
-            StaffCommand("Delete from PractitionerHours where PractitionerCode = ? and HourId = ?", StaffId, CInt(Id)).ExecuteNonQuery()
+            ParamCommand("Delete from PractitionerHours where PractitionerCode = ? and HourId = ?", StaffId, CInt(Id)).ExecuteNonQuery()
         Next
         WorkHoursChanged()
     End Sub
@@ -300,26 +291,7 @@ Partial Public Class FmMain
                 Me.DInfoReport.Appointments.Add(A.StartDateTime, A.EndDateTime, A.Subject & " - " & A.Owner.Name)
             End If
         Next
-        Me.INDoc.CalendarInfo = Me.DInfoReport
-        Me.INDoc.PrintRange = SchedulePrintRange.Everything
-        Me.INDoc.StartTime = New TimeSpan(5, 0, 0)
-        Me.INDoc.EndTime = New TimeSpan(20, 0, 0)
-        Me.INDoc.CompressWeekends = Infragistics.Win.DefaultableBoolean.False
-        Me.INDoc.DrawFilter = Nothing
-        Me.INDoc.PrintStyle = SchedulePrintStyle.WeekView
-        Me.INDoc.WeeklyLayoutStyle = WeeklyLayoutStyle.OneRowPerDay
-        Me.INDoc.Header.TextCenter = IIf(AllStaff, IIf(Daily, "Daily", "Weekly") & " Schedule for All Staff", "Calendar for " & EnStaffName.Text)
-        Me.INDoc.Header.TextLeft = " "
-        Me.INDoc.Footer.TextLeft = GetReg("FacilityInfo", "")
-        Try
-            If View Then
-                Me.INPrintPreview.ShowDialog(Me)
-            Else
-                Me.INDoc.Print()
-            End If
-        Catch ex As Exception
-            MsgBox("Unable to print: " & ex.Message, MsgBoxStyle.OkOnly, Security.Title)
-        End Try
+        PrintCalendar(View, IIf(AllStaff, IIf(Daily, "Daily", "Weekly") & " Schedule for All Staff", "Calendar for " & EnStaffName.Text))
     End Sub
 
     ' The work hours grow with the page, no shorter than laid out; help keeps to their foot.

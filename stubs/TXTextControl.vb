@@ -67,8 +67,10 @@ Namespace TXTextControl
         Public Sub Load(path As String, type As StreamType, Optional settings As LoadSettings = Nothing)
             Select Case type
                 Case StreamType.RichTextFormat
-                    Rtf = File.ReadAllText(path)
-                    Dim m As Match = Regex.Match(File.ReadAllText(path), "\\paperw(\d+)\\paperh(\d+)")
+                    ' Read once: RichTextBox writes its own RTF back, without the page size.
+                    Dim Source As String = File.ReadAllText(path)
+                    Rtf = Source
+                    Dim m As Match = Regex.Match(Source, "\\paperw(\d+)\\paperh(\d+)")
                     If m.Success Then PageSize = New Size(CInt(m.Groups(1).Value / 14.4), CInt(m.Groups(2).Value / 14.4))
                     If settings IsNot Nothing Then settings.PageSize = PageSize
                 Case StreamType.HTMLFormat
