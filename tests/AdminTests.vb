@@ -1,4 +1,3 @@
-Imports Infragistics.Win.UltraWinTabControl
 Imports Mono.Data.Sqlite
 
 ' The Admin tab's own pages: settings kept in the registry, paths, logos, licences and network, maintenance, merge.
@@ -8,7 +7,7 @@ Public Class AdminTests
 
     Private Shared Sub Admin(ByVal M As FmMain, ByVal Page As String)
         If M.PBAddMembership.SelectedTab.Text <> "Admin" Then M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(6))
-        M.TBAdmin.PerformTabClick(M.TBAdmin.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = Page))
+        Enter(M.TBAdmin, Page)
     End Sub
 
     ' Answers an input box (or the file dialog) with S, through its own OK button.

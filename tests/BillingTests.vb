@@ -1,15 +1,10 @@
 Imports System.Reflection
-Imports Infragistics.Win.UltraWinTabControl
 Imports C1.Win.C1TrueDBGrid
 
 ' Client billing (Billing & Purchasing, Payments), Batch Invoicing and Revenue Summary, through FmMain's own buttons.
 Public Class BillingTests
     Const NoPrint As String = "Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program."
     Const NoExport As String = "Unable to export in demonstration mode.  Please use Print Preview to see the report or purchase the program."
-
-    Private Shared Sub Enter(ByVal T As UltraTabControl, ByVal Text As String)
-        T.PerformTabClick(T.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = Text))
-    End Sub
 
     ' Answers the next dialog, a T, with Act; one still open afterwards is closed.
     Private Shared Sub Fill(Of T As Form)(ByVal H As Harness, ByVal Act As Action(Of T))
@@ -19,12 +14,6 @@ Public Class BillingTests
         End Sub))
     End Sub
 
-    Private Shared Function Value(ByVal Sql As String) As Object
-        Dim R As New CADORecordset
-        R.Open(Sql, DB)
-        Return If(R.EOF, Nothing, R.Fields(0).Value)
-    End Function
-
     Private Shared Function Col(ByVal G As C1TrueDBGrid, ByVal C As Integer) As String
         Return String.Join(" ", Enumerable.Range(0, G.Splits(0).Rows.Count).Select(Function(I) G.Columns(C).CellText(I)))
     End Function
@@ -32,10 +21,6 @@ Public Class BillingTests
     Private Shared Function Text(ByVal F As FmPreview) As String
         Return String.Join("|", F.VR.Document.Pages.SelectMany(Function(P) P.Items.OfType(Of DataDynamics.ActiveReports.Document.TextItem)).Select(Function(I) I.Text)).Replace(vbCrLf, "/")
     End Function
-
-    Private Shared Sub DoubleClick(ByVal C As Control)
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
-    End Sub
 
     Private Shared Function Day(ByVal Days As Integer) As String
         Return Format(Now.AddDays(Days), "\#MM\/dd\/yyyy\#")

@@ -1,23 +1,8 @@
-Imports System.Reflection
 Imports DataDynamics.ActiveReports.Document
 
 ' The Clients page (Client Info and Schedule) and the main window's menus, through FmMain's own buttons and dialogs.
 Public Class ClientTests
     Const NoPrint As String = "Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program."
-
-    Private Shared Function Dlg(Of T As Form)(ByVal Fill As Action(Of T)) As Action(Of Form)
-        Return Sub(F) Fill(CType(F, T))
-    End Function
-
-    Private Shared Sub DoubleClick(ByVal C As Control)
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Value(ByVal Sql As String) As Object
-        Dim R As New CADORecordset
-        R.Open(Sql, DB)
-        Return If(R.EOF, Nothing, R.Fields(0).Value)
-    End Function
 
     Private Shared Function Text(ByVal F As FmPreview) As String
         Return String.Join("|", F.VR.Document.Pages.SelectMany(Function(P) P.Items.OfType(Of TextItem)).Select(Function(I) I.Text))

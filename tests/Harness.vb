@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports Infragistics.Win.UltraWinTabControl
 Imports Mono.Data.Sqlite
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -126,3 +127,28 @@ Public Class Harness
         For Each O As Form In F.OwnedForms : Collect(O, All) : Next
     End Sub
 End Class
+
+' Small steps that the tests of every page share.
+Public Module Steps
+    ' A reply (see Harness.Reply) that fills in the program's dialog, a T.
+    Public Function Dlg(Of T As Form)(ByVal Fill As Action(Of T)) As Action(Of Form)
+        Return Sub(F) Fill(CType(F, T))
+    End Function
+
+    ' The first field of the first row the query reads, or Nothing.
+    Public Function Value(ByVal Sql As String) As Object
+        Dim R As New CADORecordset
+        R.Open(Sql, DB)
+        Value = If(R.EOF, Nothing, R.Fields(0).Value)
+        R.Close()
+    End Function
+
+    Public Sub DoubleClick(ByVal C As Control)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
+    End Sub
+
+    ' Clicks the tab of T whose caption is Text.
+    Public Sub Enter(ByVal T As UltraTabControl, ByVal Text As String)
+        T.PerformTabClick(T.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = Text))
+    End Sub
+End Module

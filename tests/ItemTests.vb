@@ -1,12 +1,7 @@
 Imports System.Reflection
-Imports Infragistics.Win.UltraWinTabControl
 
 ' Admin > Products: the grid, adding and editing through FmItems (prices through FmAddPrice), deleting.
 Public Class ItemTests
-
-    Private Shared Function Dlg(Of T As Form)(ByVal Fill As Action(Of T)) As Action(Of Form)
-        Return Sub(F) Fill(CType(F, T))
-    End Function
 
     Private Shared Function Price(ByVal Quantity As Integer, ByVal Amount As Double) As Action(Of Form)
         Return Dlg(Of FmAddPrice)(Sub(F)
@@ -17,7 +12,7 @@ Public Class ItemTests
 
     Private Shared Function ProductsPage(ByVal H As Harness) As FmMain
         Dim M As FmMain = H.Login()
-        M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = "Admin"))
+        Enter(M.PBAddMembership, "Admin")
         M.TBAdmin.PerformTabClick(M.TBAdmin.Tabs(1))
         Return M
     End Function

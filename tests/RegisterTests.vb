@@ -1,24 +1,8 @@
 Imports System.Reflection
-Imports Infragistics.Win.UltraWinTabControl
 Imports DataDynamics.ActiveReports.Document
 
 ' The Cash Register page, through FmMain's own buttons: a customer's lines, the tender, the sale and its receipt.
 Public Class RegisterTests
-
-    Private Shared Function Dlg(Of T As Form)(ByVal Fill As Action(Of T)) As Action(Of Form)
-        Return Sub(F) Fill(CType(F, T))
-    End Function
-
-    Private Shared Function Value(ByVal Sql As String) As Object
-        Dim R As New CADORecordset
-        R.Open(Sql, DB)
-        Value = If(R.EOF, Nothing, R.Fields(0).Value)
-        R.Close()
-    End Function
-
-    Private Shared Sub ShowTab(ByVal M As FmMain, ByVal Text As String)
-        M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = Text))
-    End Sub
 
     ' A customer and a session (default tax 10%) for sale, the register open and (with Choose) the customer chosen.
     Private Shared Function Register(ByVal H As Harness, Optional ByVal Choose As Boolean = True) As FmMain
@@ -28,7 +12,7 @@ Public Class RegisterTests
         DC.Execute("Insert into Items (ItemId, Name, ItemCode, SalesTax, SalesTaxType, VisibleFlag) values (1, 'Session', 'S', null, 'D', True)")
         DC.Execute("Insert into ItemPrices (ItemId, PriceId, Quantity, Price) values (1, 1, 1, 50)")
         SetReg("SalesTax", "0.1")
-        ShowTab(M, "Cash Register")
+        Enter(M.PBAddMembership, "Cash Register")
         If Choose Then ChooseBob(H, M)
         Return M
     End Function
@@ -166,11 +150,11 @@ Public Class RegisterTests
             Dim M As FmMain = Register(H)
             Session(H, M)
             H.Reply(MsgBoxResult.No)
-            ShowTab(M, "Schedule")
+            Enter(M.PBAddMembership, "Schedule")
             Assert.Equal("Cash Register", M.PBAddMembership.SelectedTab.Text)
             Assert.StartsWith("A sale has been started for Bob Buyer.", H.Messages.Last)
             H.Reply(MsgBoxResult.Yes)
-            ShowTab(M, "Schedule")
+            Enter(M.PBAddMembership, "Schedule")
             Assert.Equal("Schedule", M.PBAddMembership.SelectedTab.Text)
             Assert.Equal(1L, CLng(Value("Select Count(*) from Purchases where InvoiceId is null and ClientId = 2")))
         End Using

@@ -1,16 +1,11 @@
 Imports System.Net
 Imports System.Net.Sockets
-Imports Infragistics.Win.UltraWinTabControl
 Imports DataDynamics.ActiveReports.Document
 
 ' The Reports page (view and print the ticked reports) and client communications (templates, recipients, sending).
 Public Class ReportTests
     Const NoPrint As String = "Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program."
     Shared ReadOnly Day As String = Format(Today.AddDays(-1), "MM\/dd\/yyyy")
-
-    Private Shared Sub Enter(ByVal T As UltraTabControl, ByVal Text As String)
-        T.PerformTabClick(T.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = Text))
-    End Sub
 
     ' Clients, items, a session and a class yesterday, purchases and a membership; made before the login so the
     ' calendar loads the bookings. Ann was seen yesterday; Bob is active and unseen; Cy may not be contacted; Di has

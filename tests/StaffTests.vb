@@ -1,19 +1,12 @@
-Imports System.Reflection
-Imports Infragistics.Win.UltraWinTabControl
-
 ' Admin > Staff: choosing a member (the page saved and filled), adding and deleting, the password, a note, the
 ' calendar colour, the level, work hours and the staff calendar. The demonstration copy lists only practitioner 1,
 ' the only administrator: deleting always stops there, so FmChangeUser (moving a deleted member's bookings) can't
 ' be reached from this copy.
 Public Class StaffTests
 
-    Private Shared Function Dlg(Of T As Form)(ByVal Fill As Action(Of T)) As Action(Of Form)
-        Return Sub(F) Fill(CType(F, T))
-    End Function
-
     Private Shared Function StaffPage(ByVal H As Harness) As FmMain
         Dim M As FmMain = H.Login()
-        M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = "Admin"))
+        Enter(M.PBAddMembership, "Admin")
         M.TBAdmin.PerformTabClick(M.TBAdmin.Tabs(0))
         M.CmStaff.SelectedIndex = 1
         Return M

@@ -1,5 +1,3 @@
-Imports Infragistics.Win.UltraWinTabControl
-
 ' The program's start: FmStart's start-up and login, the main window, and closing with its backup.
 Public Class StartTests
 
@@ -129,7 +127,7 @@ Public Module Child
                      Harness.Pump(Function() FStart IsNot Nothing AndAlso StatusList(5) IsNot Nothing)
                      FStart.PBLogin.PerformClick()
                      Harness.Pump(Function() FMain IsNot Nothing AndAlso FMain.Visible)
-                     FMain.PBAddMembership.PerformTabClick(FMain.PBAddMembership.Tabs.Cast(Of UltraTab).First(Function(X) X.Text = "Admin"))
+                     Enter(FMain.PBAddMembership, "Admin")
                      FMain.TBAdmin.PerformTabClick(FMain.TBAdmin.Tabs(0))
                      For I As Integer = 1 To 6 : FMain.PBStaffPassword.PerformClick() : Next
                      FMain.ABExit.PerformClick()
