@@ -16,7 +16,7 @@ Public Class CFields
 
     ''' <summary>
     ''' Returns the value as an SQL literal: numbers and booleans unquoted, dates between # marks,
-    ''' other types in single quotes, and null as Null.
+    ''' other types in single quotes (a quote doubled), and null as Null.
     ''' </summary>
     Public Function ValueType() As String
         Select Case FieldType.ToString
@@ -42,7 +42,7 @@ Public Class CFields
                 ElseIf Len(Value) = 0 And AllowDBNull = False Then
                     Return "' '"
                 Else
-                    Return "'" & Value & "'"
+                    Return "'" & Replace(Value, "'", "''") & "'"
                 End If
         End Select
     End Function

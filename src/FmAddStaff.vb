@@ -15,6 +15,7 @@ Public Class FmAddStaff
         'Make sure the User Id, Password, Name, etc. are filled...
         EnUserId.Text = DeQuote(EnUserId.Text, False)
         EnPassword.Text = DeQuote(EnPassword.Text, False)
+        EnPassword2.Text = DeQuote(EnPassword2.Text, False)
         EnReminder.Text = DeQuote(EnReminder.Text, False)
         EnName.Text = DeQuote(EnName.Text, False)
 
@@ -64,6 +65,7 @@ Public Class FmAddStaff
         RS.Open(SQL, DB)
         If RS.RecordCount > 0 Then
             MsgBox("The User Id already exists in the database. Please create a new User Id.", , Security.Title)
+            RS.Close()
             Exit Sub
         End If
         RS.Close()
