@@ -294,6 +294,7 @@ Public Class RPUnscheduledClients
         End If
         If DsItems.EOF Then
             eArgs.EOF = True
+            DsItems.Close()
         Else
             eArgs.EOF = False
         End If
@@ -345,10 +346,10 @@ Public Class RPUnscheduledClients
                 aList = FMain.DInfo.GetAppointmentsInRange(DsPDS("StartDateTime").value, DsPDS("EndDateTime").value, FMain.DInfo.Owners.Item(DsPDS("OwnerKey").value))
             Catch ex As Exception
                 WriteEvent("Unable to find appointments for report. Error: " & ex.Message)
-                Exit Sub
+                aList = Nothing
             End Try
 
-            If aList.Count > 0 Then
+            If aList IsNot Nothing AndAlso aList.Count > 0 Then
                 ' Finds the occurrence in the owner's range whose DataKey matches this row. I = -1
                 ' marks not found and sends the search on to the full Appointments collection
                 ' below.
@@ -426,11 +427,14 @@ Public Class RPUnscheduledClients
                         End If
                     Catch ex As Exception
                         Debug.Write(ex.Message)
+                        ' The rest of the series is not walked, so the same step is not run again.
+                        Apt = Nothing
                     End Try
                 Loop
             End If
             DsPDS.MoveNext()
         Loop
+        DsPDS.Close()
         ' Remaining = quantity bought minus occurrences counted, e.g. Q 10 with 3 counted gives 7.
         ' The result must fit a Short (-32768..32767), or the conversion throws OverflowException.
         NumberOfAppts = DsItems("Q").value - NumberOfAppts
