@@ -95,9 +95,9 @@ Public Class CDocument
             If InStr(ToAddress, ",") = 0 Then
                 Exit Do
             End If
-            ' Substring starts one character past the comma, so "a@x, b@y" continues with "b@y"
-            ' and the space is dropped.
-            ToAddress = ToAddress.Substring(InStr(ToAddress, ",") + 1)
+            ' Substring starts just past the comma and leading spaces are dropped, so "a@x, b@y"
+            ' and "a@x,b@y" both continue with "b@y".
+            ToAddress = ToAddress.Substring(InStr(ToAddress, ",")).TrimStart
         Loop
 
         If SMTP.IsConnected Then

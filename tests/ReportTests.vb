@@ -206,12 +206,14 @@ Public Class ReportTests
         End Using
     End Sub
 
-    ' An e-mail template sent to the two chosen clients through the mail server set on the Email Settings page.
+    ' An e-mail template sent to the two chosen clients through the mail server set on the Email Settings page; Ann's
+    ' e-mail entry holds two addresses, with no space after the comma, and each gets the message.
     <Fact>
     Public Sub EmailGoesToTheChosenClientsThroughTheMailServer()
         Using H As New Harness
             Dim M As FmMain = Login(H)
             File.WriteAllText(H.Folder & "Welcome.htm", "<html><body><p>Welcome back to Fit Place</p></body></html>")
+            DC.Execute("Update ClientLists set Value1 = 'c1@example.com,ann@example.com' where ClientId = 1 and ListType = 'E'")
             Dim L As New TcpListener(IPAddress.Loopback, 0)
             L.Start()
             Dim Mail As New List(Of String)
@@ -234,10 +236,10 @@ Public Class ReportTests
             M.RBSendSome.Checked = True
             M.CmSendSome.SelectedIndex = M.CmSendSome.FindStringExact("Welcome")
             M.PBSendPrint.PerformClick()
-            Harness.Pump(Function() Mail.Count >= 2)
+            Harness.Pump(Function() Mail.Count >= 3)
             L.Stop()
             Assert.Equal("The e-mail was sent to 2 client(s).", H.Messages.Last)
-            Assert.Equal({"c1@example.com", "c2@example.com"}, Mail.Select(Function(X) X.Split(vbLf)(0)).OrderBy(Function(X) X).ToArray)
+            Assert.Equal({"ann@example.com", "c1@example.com", "c2@example.com"}, Mail.Select(Function(X) X.Split(vbLf)(0)).OrderBy(Function(X) X).ToArray)
             Assert.All(Mail, Sub(X) Assert.Contains("Welcome back to Fit Place", X))
         End Using
     End Sub
