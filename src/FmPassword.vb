@@ -41,6 +41,8 @@ Public Class FmPassword
     EnPassword.Text = Staff.Password
     EnReminder.Text = Staff.Question
     Changed = False
+    ' Cancel closes the form itself once the user agrees; a dialog result on the button would close it even on No.
+    PBCancel.DialogResult = DialogResult.None
   End Sub
 
   Private Sub EnPassword_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnPassword.TextChanged
