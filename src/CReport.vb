@@ -73,7 +73,7 @@ Public Class CReport
     End Sub
     ''' <summary>
     ''' Page is ByRef so each report's pages go after the previous report's. If run fails, the error
-    ''' only goes to debug output, the report adds no pages and Page is unchanged.
+    ''' is shown, the report adds no pages and Page is unchanged.
     ''' </summary>
     Private Sub InsertPages(ByRef Page As Short, ByRef rptCombined As ActiveReport3, ByRef rpt As Object)
         'Insert the pages of this report onto the combined report object
@@ -81,7 +81,7 @@ Public Class CReport
         Try
             rpt.run(False)
         Catch ex As Exception
-            Debug.Write(ex.Message)
+            MsgBox("Unable to run the report: " & ex.Message, MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End Try
         For i = 0 To rpt.Document.Pages.Count - 1
@@ -303,6 +303,7 @@ Public Class CReport
             fs.Close()
             Return (logoimage)
         Catch
+            If fs IsNot Nothing Then fs.Close()
             Return (Nothing)
         End Try
     End Function
@@ -370,7 +371,11 @@ Public Class CReport
         'set smoothing mode for graphics
         g.SmoothingMode = SmoothingMode.HighQuality
         ' draw the graphic
-        g.DrawPath(New Pen(Color.Gray, 1), gp)
+        Using P As New Pen(Color.Gray, 1)
+            g.DrawPath(P, gp)
+        End Using
+        g.Dispose()
+        gp.Dispose()
         'draw the image to the print page
         If CP.Orientation = PageOrientation.Landscape Then
             ' The drawn size must match the bitmap's orientation to keep the 100 pixels per inch
