@@ -146,6 +146,7 @@ Public Class FmPaymentType
         Else
             PaymentId = RsTmp.Fields(0).Value + 1
         End If
+        RsTmp.Close()
 
         sqlStr = "Insert into Payments (PaymentId, ClientId, Amount, PaymentCode, PaymentDate, "
         sqlStr = sqlStr & "CheckNumber) Values (" & PaymentId.ToString & ", " & ClientId.ToString & ", "

@@ -30,6 +30,7 @@ Public Class RPSubList
 
         If (DsItems.EOF) Then
             eArgs.EOF = True
+            DsItems.Close()
         Else
             eArgs.EOF = False
         End If

@@ -5,8 +5,11 @@ Public Class RPPostcard35
         ' The file must already exist under PicPath, since FileMode.Open fails otherwise. Its RTF
         ' replaces the designer text on every detail pass.
         FS1 = New System.IO.FileStream(PicPath & RptSettings.FileName, IO.FileMode.Open)
-        EnText.Load(FS1, DataDynamics.ActiveReports.RichTextType.RTFText)
-        FS1.Close()
+        Try
+            EnText.Load(FS1, DataDynamics.ActiveReports.RichTextType.RTFText)
+        Finally
+            FS1.Close()
+        End Try
     End Sub
     Private Sub RPPostcard35_ReportStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ReportStart
         ' At rotation 90, 9.5 - 4.75 - 0.25 = 4.5 in, just over the 4.49 in PrintWidth.
