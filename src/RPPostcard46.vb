@@ -8,8 +8,11 @@ Public Class RPPostcard46
         Dim FS1 As System.IO.FileStream
         ' The file must already exist under PicPath, since FileMode.Open fails otherwise.
         FS1 = New System.IO.FileStream(PicPath & RptSettings.FileName, IO.FileMode.Open)
-        EnText.Load(FS1, DataDynamics.ActiveReports.RichTextType.RTFText)
-        FS1.Close()
+        Try
+            EnText.Load(FS1, DataDynamics.ActiveReports.RichTextType.RTFText)
+        Finally
+            FS1.Close()
+        End Try
     End Sub
 
 End Class
