@@ -180,6 +180,11 @@ Partial Public Class FmMain
             SourceClientId = S
         Else : Exit Sub
         End If
+        ' The source's rows are deleted once copied, so the target must be another client on file.
+        If SourceClientId = DestinationClientId OrElse ParamCommand("Select Count(*) from Client where ClientId = ?", DestinationClientId).ExecuteScalar() = 0 Then
+            MsgBox("The target must be an existing client other than the source.", MsgBoxStyle.OkOnly, Security.Title)
+            Exit Sub
+        End If
         Dim SQL As String
         SQL = "Update AppointmentClients Set ClientId = " & DestinationClientId.ToString & " where ClientId = " & SourceClientId.ToString
         DC.Execute(SQL)

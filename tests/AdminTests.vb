@@ -233,4 +233,20 @@ Public Class AdminTests
             Assert.Equal("1", Rows("Select ClientId from Client"))
         End Using
     End Sub
+
+    ' A client merged into itself, or into a ClientId that is not on file, keeps its payments and its record.
+    <Fact>
+    Public Sub MergeRefusesTheSameClientOrAMissingTarget()
+        Using H As New Harness
+            Seed(H, "Insert into Client (ClientId, Name) values (1, 'Ann')", "Insert into Payments values (0, 1, 20, 'C', '', '2024-01-01 00:00:00')")
+            Dim M As FmMain = H.Login()
+            Admin(M, "General Defaults")
+            H.Reply(Typed("1"), Typed("1"), Nothing, Typed("9"), Typed("1"))
+            M.PBMerge.PerformClick()
+            M.PBMerge.PerformClick()
+            Assert.Equal("The target must be an existing client other than the source.", H.Messages.Last)
+            Assert.Equal("0 1 20", Rows("Select PaymentId, ClientId, Amount from Payments"))
+            Assert.Equal("1", Rows("Select ClientId from Client"))
+        End Using
+    End Sub
 End Class
