@@ -365,14 +365,17 @@ Partial Class FmMain
             End Try
             ' Only one billing date per membership is posted per call: the latest one not after
             ' today. For example, a start day of 15 with today on the 10th gives the 15th of last
-            ' month. Earlier unbilled months are not filled in.
+            ' month. Earlier unbilled months are not filled in. Last month gets the start day
+            ' again where it has it, so a start on the 31st is the 31st of a 31-day month.
             If InvoiceDate > Now Then
                 InvoiceDate = InvoiceDate.AddMonths(-1)
+                InvoiceDate = InvoiceDate.AddDays(Math.Min(DD.Day, Date.DaysInMonth(InvoiceDate.Year, InvoiceDate.Month)) - InvoiceDate.Day)
             End If
             If InvoiceDate < DD.Date Then  ' Don't charge before client created membership
-                ' Exit Sub leaves the loop as well, so memberships after this one in the recordset
-                ' are not checked on this call.
-                Exit Sub
+                ' Only this membership is skipped; the ones after it in the recordset are still
+                ' checked.
+                Mbr.MoveNext()
+                Continue Do
             End If
             ' ItemId -2 with PriceId set to the membership id marks a membership fee. Matching on
             ' the billing date means each membership is charged at most once per month, so
