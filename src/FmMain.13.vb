@@ -319,11 +319,13 @@ Partial Public Class FmMain
 		If EnClientName.Enabled = False Then
 			e.Cancel = True
 			MsgBox("A client must be selected to view information. Search for client above.", MsgBoxStyle.OKOnly, Security.Title)
+			Exit Sub
 		End If
 		
 		' Edits on the tab being left are saved first. A failed save keeps the user on that tab.
 		If SavePage(TBClient.SelectedTab.Text) = False Then
 			e.Cancel = True
+			Exit Sub
 		End If
 		
 		If e.Tab.Index = 1 Then ' membership tab
@@ -433,8 +435,8 @@ Partial Public Class FmMain
 			GRClientPurchases.Splits(0).DisplayColumns(2).FetchStyle = True
 			
 		Else
-			GRInvoices.Refresh()
-			GRInvoices.SelectedRows.Clear()
+			GRClientPurchases.Refresh()
+			GRClientPurchases.SelectedRows.Clear()
 		End If
 		
 	End Sub
