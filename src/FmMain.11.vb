@@ -422,7 +422,7 @@ Partial Class FmMain
                 ' literal.
                 StrArr(4) = Descript.Replace("'", "''")
                 StrArr(5) = "', "
-                StrArr(6) = Mbr.Fields("Fee").Value.ToString
+                StrArr(6) = Convert.ToString(Mbr.Fields("Fee").Value, Globalization.CultureInfo.InvariantCulture)
                 Str = String.Concat(StrArr)
                 Str += ", 1, 0, " & Microsoft.VisualBasic.Format(InvoiceDate, "\#MM\/dd\/yyyy\#") & ")"
                 DC.Execute(Str)

@@ -321,7 +321,7 @@ Partial Public Class FmMain
             StatusMsg &= ", '"
             ' A total of zero or less, for example when credits cover the purchases, is saved as
             ' already paid ('P'). Anything above zero is saved as unpaid ('U').
-            StatusMsg &= IIf(Amount <= 0, "P", "U") & "', " & Amount.ToString & ")"
+            StatusMsg &= IIf(Amount <= 0, "P", "U") & "', " & Amount.ToString(Globalization.CultureInfo.InvariantCulture) & ")"
 
             DC.Execute(StatusMsg)
 

@@ -480,7 +480,7 @@ Partial Public Class FmMain
         Else
           ' The partial invoice takes the whole remaining credit. Subtracting its full amount then
           ' drives the credit negative, which ends any further allocation.
-          zSQL = "Update Invoices set InvoiceStatus = 'A', PartialPayment = " + zClientCredit.ToString
+          zSQL = "Update Invoices set InvoiceStatus = 'A', PartialPayment = " + zClientCredit.ToString(Globalization.CultureInfo.InvariantCulture)
           zSQL = zSQL + " where InvoiceId = " + zRst.Fields("InvoiceId").value.ToString
           DC.Execute(zSQL)
 

@@ -185,6 +185,29 @@ Public Class BillingTests
         End Using
     End Sub
 
+    ' Where 12.5 is written 12,5: a fractional fee is posted, invoiced and partly paid all the same.
+    <Fact>
+    Public Sub FractionalAmountsReachTheDatabaseUnderACommaCulture()
+        Dim Was As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using H As New Harness
+                Dim M As FmMain = BillingPage(H)
+                Fill(Of FmMemberships)(H, Sub(F)
+                    F.EnDescription.Text = "Gold" : F.EnFee.Value = 12.5
+                    F.PBSave.PerformClick()
+                End Sub)
+                M.PBAddFee.PerformClick()
+                DC.Execute("Insert into Payments values (0, " & Client.ClientId & ", 5.25, 'C', '', #01/01/2024#)")
+                Invoice(H, M)
+                Assert.Equal({12.5, 5.25}, {CDbl(Value("Select Amount from Invoices")), CDbl(Value("Select PartialPayment from Invoices"))})
+                Assert.Equal("A", Value("Select InvoiceStatus from Invoices"))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Was
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PendingLineIsRemovedOnlyWhenConfirmed()
         Using H As New Harness
