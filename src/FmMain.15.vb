@@ -294,7 +294,7 @@ Partial Public Class FmMain
       Me.Top = zDataKey
 
       zDataKey = GetReg("Width", "795")
-      If zDataKey < 1 Or zDataKey > Screen.PrimaryScreen.Bounds.Width Then zDataKey = 9540
+      If zDataKey < 1 Or zDataKey > Screen.PrimaryScreen.Bounds.Width Then zDataKey = Screen.PrimaryScreen.Bounds.Width
       Me.Width = zDataKey
 
       zDataKey = GetReg("Height", "566")
@@ -409,6 +409,7 @@ Partial Public Class FmMain
       Cursor.Current = Cursors.Default
     End If
 
+    zFmProgressMsg.Close()
     'Do not end the application out the door if the user is logging off.
     ' The login window is disposed before End, so that the message boxes it owns are not finalized after it under Mono.
     If LogoffFlag = False Then FStart.Dispose()

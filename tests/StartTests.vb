@@ -58,6 +58,16 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' A width saved wider than the screen (as closing while maximized can save) reopens within the screen.
+    <Fact>
+    Public Sub AWidthSavedWiderThanTheScreenReopensOnIt()
+        Using H As New Harness
+            SetReg("X", "10") : SetReg("Width", CStr(Screen.PrimaryScreen.Bounds.Width + 16))
+            Dim M As FmMain = H.Login()
+            Assert.True(M.Width <= Screen.PrimaryScreen.Bounds.Width, M.Width & " > " & Screen.PrimaryScreen.Bounds.Width)
+        End Using
+    End Sub
+
     ' Closing ends the program (End), so it runs in a child process: the backup is made beside the database.
     <Fact>
     Public Sub ClosingMakesTheBackupThatIsDue()
