@@ -294,7 +294,7 @@ Partial Public Class FmMain
       Me.Top = zDataKey
 
       zDataKey = GetReg("Width", "795")
-      If zDataKey < 1 Or zDataKey > Screen.PrimaryScreen.Bounds.Width Then zDataKey = 9540
+      If zDataKey < 1 Or zDataKey > Screen.PrimaryScreen.Bounds.Width Then zDataKey = Screen.PrimaryScreen.Bounds.Width
       Me.Width = zDataKey
 
       zDataKey = GetReg("Height", "566")
@@ -409,6 +409,7 @@ Partial Public Class FmMain
       Cursor.Current = Cursors.Default
     End If
 
+    zFmProgressMsg.Close()
     'Do not end the application out the door if the user is logging off.
     ' The login window is disposed before End, so that the message boxes it owns are not finalized after it under Mono.
     If LogoffFlag = False Then FStart.Dispose()
@@ -480,7 +481,7 @@ Partial Public Class FmMain
         Else
           ' The partial invoice takes the whole remaining credit. Subtracting its full amount then
           ' drives the credit negative, which ends any further allocation.
-          zSQL = "Update Invoices set InvoiceStatus = 'A', PartialPayment = " + zClientCredit.ToString
+          zSQL = "Update Invoices set InvoiceStatus = 'A', PartialPayment = " + zClientCredit.ToString(Globalization.CultureInfo.InvariantCulture)
           zSQL = zSQL + " where InvoiceId = " + zRst.Fields("InvoiceId").value.ToString
           DC.Execute(zSQL)
 
