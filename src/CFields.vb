@@ -15,8 +15,8 @@ Public Class CFields
     End Function
 
     ''' <summary>
-    ''' Returns the value as an SQL literal: numbers and booleans unquoted, dates between # marks,
-    ''' other types in single quotes (a quote doubled), and null as Null.
+    ''' Returns the value as an SQL literal: numbers (with a decimal point) and booleans unquoted, dates
+    ''' between # marks (month first), other types in single quotes (a quote doubled), and null as Null.
     ''' </summary>
     Public Function ValueType() As String
         Select Case FieldType.ToString
@@ -24,13 +24,13 @@ Public Class CFields
                 If IsDBNull(Value) Then
                     Return "Null"
                 Else
-                    Return Value
+                    Return Convert.ToString(Value, Globalization.CultureInfo.InvariantCulture)
                 End If
             Case "System.DateTime"
                 If IsDBNull(Value) Then
                     Return "Null"
                 Else
-                    Return "#" & Value & "#"
+                    Return Format(Value, "\#MM\/dd\/yyyy HH\:mm\:ss\#")
                 End If
             Case Else
                 ' For text that disallows null, both null and an empty string become a

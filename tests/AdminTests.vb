@@ -221,7 +221,7 @@ Public Class AdminTests
         Using H As New Harness
             Seed(H, "Insert into Client (ClientId, Name) values (1, 'Ann')", "Insert into Client (ClientId, Name) values (2, 'Ann A')",
                  "Insert into Payments values (0, 1, 20, 'C', '', '2024-01-01 00:00:00')", "Insert into Payments values (0, 2, 30, 'K', '101', '2024-02-01 00:00:00')",
-                 "Insert into Purchases (PurchaseId, ClientId, ItemId, InvoiceId, Description, Price, Quantity, Tax) values (1, 2, 1, 1000, 'Session', 40, 1, 0)",
+                 "Insert into Purchases (PurchaseId, ClientId, ItemId, InvoiceId, Description, Price, Quantity, Tax) values (1, 2, 1, 1000, 'Ann''s session', 40, 1, 0)",
                  "Insert into Invoices values (1000, '2024-01-01 00:00:00', null, 2, 'U', 40, 0)")
             Dim M As FmMain = H.Login()
             Admin(M, "General Defaults")
@@ -229,7 +229,7 @@ Public Class AdminTests
             M.PBMerge.PerformClick()
             Assert.Equal("Done.", H.Messages.Last)
             Assert.Equal("0 1 20, 1 1 30", Rows("Select PaymentId, ClientId, Amount from Payments order by 1"))
-            Assert.Equal("0 1 Session 1000", Rows("Select PurchaseId, ClientId, Description, InvoiceId from Purchases"))
+            Assert.Equal("0 1 Ann's session 1000", Rows("Select PurchaseId, ClientId, Description, InvoiceId from Purchases"))
             Assert.Equal("1", Rows("Select ClientId from Client"))
         End Using
     End Sub
