@@ -149,7 +149,7 @@ Partial Public Class FmMain
                     ' replaced with the stored one so the comparison with rs DataKey below can
                     ' match.
                     A.Open("Select DataKey from Appointments where RecurrenceId = '" & AppointmentItems(0).RecurrenceId.ToString & "' " & _
-                           "and StartDateTime = #" & AppointmentItems(0).StartDateTime & "# ", DB)
+                           "and StartDateTime = " & Format(AppointmentItems(0).StartDateTime, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " ", DB)
                     If Not A.EOF Then
                         If A.Fields("DataKey").Value <> AppointmentItems(0).DataKey Then
                             AppointmentItems(0).DataKey = A.Fields("DataKey").Value
@@ -167,7 +167,7 @@ Partial Public Class FmMain
                     End If
                     If AppointmentItems(I).IsVariance Then
                         A.Open("Select DataKey from Appointments where RecurrenceId = '" & AppointmentItems(I).RecurrenceId.ToString & "' " & _
-                               "and StartDateTime = #" & AppointmentItems(I).StartDateTime & "# ", DB)
+                               "and StartDateTime = " & Format(AppointmentItems(I).StartDateTime, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " ", DB)
                         If Not A.EOF Then
                             If A.Fields("DataKey").Value <> AppointmentItems(I).DataKey Then
                                 AppointmentItems(I).DataKey = A.Fields("DataKey").Value
@@ -275,10 +275,9 @@ Partial Public Class FmMain
                                 End If
                             End If
                         Catch ex As Exception
-                            ' Any failure while building a row shows the message and then ends the
-                            ' whole application.
-                            MsgBox("Err in DataSourceChanged - " & ex.Message, , Security.Title)
-                            End
+                            ' A failure while building a row shows the message, and the walk goes on
+                            ' with the next one.
+                            MsgBox("Err in PopulateClientSchedule - " & ex.Message, , Security.Title)
 						
                         End Try
                     End If
@@ -353,13 +352,17 @@ Partial Public Class FmMain
 		End If
 		
         ' Relies on the grid's first four columns being DataKey, OwnerKey, StartDate and EndDate
-        ' in that order. It also relies on the selected appointment being found in that range.
+        ' in that order. A row whose appointment is no longer in that range is refused.
         Appointment = DInfo.GetAppointmentsInRange(GRClientSchedule.Columns(2).Value, GRClientSchedule.Columns(3).Value, DInfo.Owners(GRClientSchedule.Columns(1).Value))
 		
-        Do Until Appointment(I).DataKey = GRClientSchedule.Columns(0).Value
+        Do Until I = Appointment.Count OrElse Appointment(I).DataKey = GRClientSchedule.Columns(0).Value
             I = I + 1
 
         Loop
+        If I = Appointment.Count Then
+            MsgBox("A valid row must be selected to edit.", , Security.Title)
+            Exit Sub
+        End If
 
         DInfo.DisplayAppointmentDialog(Appointment(I))
         Call PopulateClientSchedule()

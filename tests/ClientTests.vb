@@ -206,6 +206,51 @@ Public Class ClientTests
         End Using
     End Sub
 
+    ' Admin deletes the products while a session is booked: the Schedule tab still opens and says what it could not build.
+    <Fact>
+    Public Sub ScheduleStillOpensWhenASessionsProductIsDeleted()
+        Using H As New Harness
+            Dim M As FmMain = ClientPage(H, Sub() Item("Session", "S", 50))
+            M.TBClient.PerformTabClick(M.TBClient.Tabs(3))
+            H.Reply(Book(Today.AddHours(10), 0), MsgBoxResult.No)
+            M.PBClientSchAdd.PerformClick()
+            Assert.Equal({"10:00 AM,Session,Unattended"}, Rows(M.GRClientSchedule.DataSource))
+            Enter(M.PBAddMembership, "Admin")
+            Enter(M.TBAdmin, "General Defaults")
+            H.Reply(MsgBoxResult.Yes)
+            M.PBAdminDeleteItems.PerformClick()
+            Enter(M.PBAddMembership, "Clients")
+            Assert.Equal({"10:00 AM,,Unattended"}, Rows(M.GRClientSchedule.DataSource))
+            Assert.StartsWith("Err in PopulateClientSchedule - ", H.Messages.Last)
+        End Using
+    End Sub
+
+    ' Another copy moves the session (the poll brings it in); editing the row still showing the old time is refused.
+    <Fact>
+    Public Sub EditingARowAnotherCopyMovedIsRefused()
+        Using H As New Harness
+            SetReg("AutoSync", "True")
+            Dim M As FmMain = ClientPage(H, Sub() Item("Session", "S", 50))
+            M.TBClient.PerformTabClick(M.TBClient.Tabs(3))
+            H.Reply(Book(Today.AddHours(10), 0), MsgBoxResult.No)
+            M.PBClientSchAdd.PerformClick()
+            DC.Execute("Update Appointments set StartDateTime = #" & Today.AddHours(11).ToString("MM/dd/yyyy HH:mm:ss") & "#, EndDateTime = #" &
+                       Today.AddHours(12).ToString("MM/dd/yyyy HH:mm:ss") & "#")
+            Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim Sync As Object = GetType(FmMain).GetField("_CalSync", Flags).GetValue(M)
+            Try
+                CType(Sync.GetType.GetField("Paused", Flags).GetValue(Sync), Threading.ManualResetEvent).Set()
+                Harness.Pump(Function() M.DInfo.Appointments(0).StartDateTime = Today.AddHours(11))
+            Finally
+                CType(Sync.GetType.GetField("T", Flags).GetValue(Sync), Threading.Thread).Abort()
+            End Try
+            Assert.Equal({"10:00 AM,Session,Unattended"}, Rows(M.GRClientSchedule.DataSource))
+            M.GRClientSchedule.Row = 0
+            DoubleClick(M.GRClientSchedule)
+            Assert.Equal("A valid row must be selected to edit.", H.Messages.Last)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ClassEnrolmentAndRemovalFromThisOrFutureOccurrences()
         Using H As New Harness
