@@ -119,10 +119,11 @@ Partial Public Class FmMain
         Dim A As New CADORecordset
         If DA IsNot Nothing Then
             Try
-                ' A failed update is only written to debug output, and the user is not told.
+                ' A failed update is shown to the user; the rows not sent stay changed in the
+                ' dataset.
                 DA.Update(DsSchedule, "Appointments")
             Catch e As Exception
-                Debug.Write(e.Message)
+                MsgBox("Unable to save the schedule: " & e.Message, , Security.Title)
             End Try
             Exit Sub
         End If
@@ -207,7 +208,9 @@ Partial Public Class FmMain
             End If
 
         Catch ex As Exception
-            Debug.WriteLine(ex.Message)
+            ' A failed save must not leave the tag set, or every later change would be skipped.
+            DInfo.Tag = ""
+            MsgBox("Unable to save the appointment: " & ex.Message, , Security.Title)
         End Try
     End Sub
     Private Sub DDay_BeforeAppointmentEdited(sender As Object, e As Infragistics.Win.UltraWinSchedule.CancelableAppointmentEventArgs) Handles DDay.BeforeAppointmentEdited
@@ -286,6 +289,7 @@ Partial Public Class FmMain
             CmClientHeight.Items.Add(R.Fields(1).Value)
             R.MoveNext()
         End While
+        R.Close()
         Staffs.PopulateCombo(CmClientTrainer, False, True)
     End Sub
     Public Sub ClearClient()

@@ -294,6 +294,20 @@ Public Class ScheduleTests
         End Using
     End Sub
 
+    ' Another copy renamed the session; the move here cannot be saved, and the user is told.
+    <Fact>
+    Public Sub AMoveThatCannotBeSavedIsReported()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H)
+            H.Reply(Book())
+            Mouse(M.DDay, Slot(9), Twice:=True)
+            DC.Execute("Update Appointments set Subject = 'Renamed'")
+            Mouse(M.DDay, Slot(9), Slot(10))
+            Assert.StartsWith("Unable to save the schedule: ", H.Messages.Last)
+            Assert.Equal({Today.AddHours(9) & "|Renamed"}, Rows("Select StartDateTime, Subject from Appointments"))
+        End Using
+    End Sub
+
     ' The small calendar's arrows (">" twice, "<" once) page its month and leave the active day.
     <Fact>
     Public Sub MonthCalendarArrowsPageTheMonth()
