@@ -236,9 +236,8 @@ Partial Public Class FmMain
             DsSchedule.Tables.Add(Data_Table)
 
         Catch ex As Exception
-            ' A failed fill is only written to the console, and the table is then not added to
-            ' DsSchedule.
-            Console.WriteLine(ex.Message)
+            ' A failed fill is shown to the user, and the table is then not added to DsSchedule.
+            MsgBox(ex.Message, , Security.Title)
         End Try
 
         Data_Table = New DataTable
