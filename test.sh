@@ -13,6 +13,7 @@ home=$(mktemp -d)
 set +e
 HOME="$home" MONO_IOMAP=all LANG=en_US.UTF-8 timeout 1800 mono "$out/runner/xunit.console.exe" "$bin/tests.exe" -noappdomain "$@" | tee "$out/tests.log"
 rc=${PIPESTATUS[0]}
+grep -q "Total:" "$out/tests.log" || rc=1  # a test that ends the process leaves no summary
 set -e
 rm -rf "$home"
 sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' "$out/tests.log" |
