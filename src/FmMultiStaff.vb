@@ -21,10 +21,10 @@ Public Class FmMultiStaff
       Do Until RS.EOF
 
         I = 0
-        Do While LBStaff.Items(I).Id <> RS.Fields(0).Value
+        Do While I < LBStaff.Items.Count AndAlso LBStaff.Items(I).Id <> RS.Fields(0).Value
           I += 1
         Loop
-        LBStaff.SetItemChecked(I, True)
+        If I < LBStaff.Items.Count Then LBStaff.SetItemChecked(I, True)
 
         RS.MoveNext()
       Loop
