@@ -97,21 +97,21 @@ Public Class FmAddClients
                 If e.NewValue = CheckState.Unchecked Then
                     Dim iClient As Integer = 0
 
-                    ' This loop has no bound. It relies on an unticked item being a client in
-                    ' Appointment.Clients for which IsInClass is true, which is how it was ticked
-                    ' during load.
-                    Do Until LBClients.Items(e.Index).ClientId = _
+                    ' The search stops at the end of Appointment.Clients. An unticked item whose
+                    ' client is not in the class there finds none, and GetClient then gives
+                    ' Nothing, which RemoveClient ignores.
+                    Do Until iClient >= Appointment.Clients.Count OrElse LBClients.Items(e.Index).ClientId = _
                             Appointment.Clients.GetClient(iClient).ClientId And Appointment.IsInClass(Appointment.Clients.GetClient(iClient))
                         iClient += 1
                     Loop
 
-                    Appointment.RemoveClient(Appointment.Clients.GetClient(iClient))
                     If Appointment.GetStatus = DialogStatus.EDIT_RECURRING_DLG AndAlso _
                             MsgBox("Do you wish to remove the client from this and all future recurring appointments in this series?", _
                             MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then
                         ' Setting NewValue here puts the tick back after the user answers No.
                         e.NewValue = CheckState.Checked
                     Else
+                        Appointment.RemoveClient(Appointment.Clients.GetClient(iClient))
                     End If
                 Else
                     Appointment.AddClient(LBClients.Items(e.Index))
