@@ -338,6 +338,7 @@ Public Class FmRecurrence
         If GPatternFrequency.Value = "Daily" Then
             Recurrence.PatternFrequency = Infragistics.Win.UltraWinSchedule.RecurrencePatternFrequency.Daily
             If GPatternDaysOfWeek_Daily.Value = "Every" Then
+                Recurrence.PatternDaysOfWeek = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.AllDays
                 Recurrence.PatternInterval = EnPatternIntervalDaily.Value
             Else ' every weekday
                 Recurrence.PatternDaysOfWeek = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays
@@ -365,6 +366,7 @@ Public Class FmRecurrence
         If GPatternFrequency.Value = "Monthly" Then
             Recurrence.PatternFrequency = Infragistics.Win.UltraWinSchedule.RecurrencePatternFrequency.Monthly
             If GPatternType_Monthly.Value = "Day" Then
+                Recurrence.PatternType = Infragistics.Win.UltraWinSchedule.RecurrencePatternType.Explicit
                 Recurrence.PatternDayOfMonth = EnPatternDayOfMonthMonthly.Value
                 Recurrence.PatternInterval = EnPatternIntervalExplicitMonthly.Value
             Else
@@ -381,6 +383,7 @@ Public Class FmRecurrence
         If GPatternType_Yearly.Value = "Every" Then
             ' The month combos carry text only, so the month is taken from the item's position.
             ' Index 2 (the third item) becomes month 3.
+            Recurrence.PatternType = Infragistics.Win.UltraWinSchedule.RecurrencePatternType.Explicit
             Recurrence.PatternMonthOfYear = CMMonthOfYearExplicitYearly.SelectedIndex + 1
             Recurrence.PatternDayOfMonth = EnPatternDayOfMonthYearly.Value
         Else
