@@ -49,9 +49,10 @@ Public Class FmSchedule
                 CmStaff.Items.Add(Staff)
             End If
             ' A staff member whose name matches Owner is also added to the appointment, so the
-            ' staff list starts with that person.
+            ' staff list starts with that person. A front office owner is not in the box, so
+            ' nothing is selected for them.
             If Staff.Name = Owner Then
-                CmStaff.SelectedIndex = CmStaff.Items.Count - 1
+                If Not Staff.FrontOfficeFlag Then CmStaff.SelectedIndex = CmStaff.Items.Count - 1
                 appointment.AddStaff(Staff)
             End If
         Next
@@ -240,10 +241,12 @@ Public Class FmSchedule
             appointment.EndDateTime = StartDate.AddMinutes(CDec(EnDuration.Value))
             appointment.AllDayEvent = False
         Else
-            ' if there is no recurrence to save, then there is nothing lost or gained by editing
-            '
+            ' With the recurrence removed, the series becomes this one appointment, which takes
+            ' the dialog's date, time and duration.
             If recurrence Is Nothing Then
-
+                appointment.StartDateTime = StartDate
+                appointment.EndDateTime = StartDate.AddMinutes(CDec(EnDuration.Value))
+                appointment.AllDayEvent = False
             Else
                 ' the user is editing the series, but we're about to disconnect the recurrence from
                 ' this associated recurring appointment and each appointment root isn't associated
@@ -425,7 +428,7 @@ Public Class FmSchedule
                 CmStaff.SelectedIndex = 0
                 CmStaff.Tag = ""
             Else
-                CmStaff.SelectedItem = Staffs.GetStaffbyOrd(0)
+                CmStaff.SelectedItem = appointment.Staffs.GetStaffbyOrd(0)
             End If
         End If
         Form.Dispose()
