@@ -191,6 +191,96 @@ Public Class ScheduleTests
         End Using
     End Sub
 
+    ' The series made a single session: its recurrence removed and its duration changed to 90 minutes.
+    <Fact>
+    Public Sub RemovingTheRecurrenceOfASeriesKeepsTheNewDuration()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            H.Reply(Choose("All Occurances"), Answer(Of FmSchedule)(Sub(S)
+                H.Reply(MsgBoxResult.Yes)
+                S.PBDeleteRecurrence.PerformClick()
+                S.EnDuration.Value = 90
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "Edit")
+            Assert.Contains(Today.AddHours(9) & "|" & Today.AddHours(10.5) & "|", Rows("Select StartDateTime, EndDateTime, Recurrence from Appointments"))
+            Assert.Contains(Today.AddHours(10.5), Shown(Restart()).Select(Function(A) A.EndDateTime))
+        End Using
+    End Sub
+
+    ' A recurrence opened again in FmRecurrence and changed: every weekday to every day, the first day of the month
+    ' to day 15.
+    <Fact>
+    Public Sub ChangingAnExistingRecurrenceFollowsTheNewPattern()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H)
+            Dim Texts As New List(Of String)
+            Dim Edit = Sub(S As FmSchedule, Fill As Action(Of FmRecurrence))
+                           H.Reply(Answer(Of FmRecurrence)(Sub(R)
+                               R.GRangeLimit.Value = "No End Date"
+                               Fill(R)
+                               R.PBOk.PerformClick()
+                           End Sub))
+                           S.PBEditRecurrence.PerformClick()
+                           Texts.Add(S.LApptText.Text)
+                       End Sub
+            H.Reply(Answer(Of FmSchedule)(Sub(S)
+                S.CmItems.SelectedIndex = 0 : S.CmClients.SelectedIndex = 0
+                Edit(S, Sub(R)
+                            R.GPatternFrequency.Value = "Daily" : R.GPatternDaysOfWeek_Daily.Value = "Every weekday"
+                        End Sub)
+                Edit(S, Sub(R)
+                            R.GPatternDaysOfWeek_Daily.Value = "Every" : R.EnPatternIntervalDaily.Value = "1"
+                        End Sub)
+                Edit(S, Sub(R)
+                            R.GPatternFrequency.Value = "Monthly" : R.GPatternType_Monthly.Value = "The" : R.EnPatternIntervalCalculatedMonthly.Value = "1"
+                            R.CMOccurrenceOfDayInMonthMonthly.SelectedIndex = 0 : R.CMDayOfWeekMonthly.SelectedIndex = 0
+                        End Sub)
+                Edit(S, Sub(R)
+                            R.GPatternType_Monthly.Value = "Day" : R.EnPatternDayOfMonthMonthly.Value = "15" : R.EnPatternIntervalExplicitMonthly.Value = "1"
+                        End Sub)
+                S.PBCancel.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "New")
+            Assert.Equal({"Occurs every weekday", "Occurs every day", "Occurs the first day of every month", "Occurs day 15 of every month"},
+                         Texts.Select(Function(T) T.Substring(0, T.IndexOf(" effective"))))
+        End Using
+    End Sub
+
+    ' A class series edited: Ann unticked with No (she stays); Bob unticked, ticked and unticked again, with Yes.
+    <Fact>
+    Public Sub UntickingAClassClientInASeriesFollowsTheAnswer()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H, "C")
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            Dim Ticked As Boolean, Listed As New List(Of Integer)
+            H.Reply(Choose("All Occurances"), Answer(Of FmSchedule)(Sub(S)
+                H.Reply(Answer(Of FmAddClients)(Sub(A)
+                    H.Reply(MsgBoxResult.No)
+                    A.LBClients.SetItemChecked(0, False)
+                    Ticked = A.LBClients.GetItemChecked(0)
+                    A.PBOk.PerformClick()
+                End Sub))
+                S.PBAdd.PerformClick()
+                Listed.Add(S.LBClients.Items.Count)
+                H.Reply(Answer(Of FmAddClients)(Sub(A)
+                    H.Reply(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+                    For Each Tick As Boolean In {False, True, False, True, False} : A.LBClients.SetItemChecked(1, Tick) : Next
+                    A.PBOk.PerformClick()
+                End Sub))
+                S.PBAdd.PerformClick()
+                Listed.Add(S.LBClients.Items.Count)
+                S.PBCancel.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "Edit")
+            Assert.True(Ticked)
+            Assert.Equal({2, 1}, Listed)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CancelFeeStatusChargesTheFeeAndMarksTheSession()
         Using H As New Harness
