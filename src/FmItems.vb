@@ -422,9 +422,9 @@ Public Class FmItems
                 MsgBox("Unable to add price information. Only multiple quantities may be entered. Please specify the price for a one in the box above.")
                 Exit Sub
             Else
-                ' Add new price with the next available PriceId. If the item hasn't been added,
-                ' default to the rows collection count since PriceId 0 was used
-                If Item Is Nothing Then
+                ' Add new price with the next available PriceId, one above the highest in the grid
+                ' (PriceId 0 is the single price), so a removed row's id is not given out twice.
+                If Item Is Nothing And GridData.Rows.Count = 0 Then
                     NewPriceId = CShort(GridData.Rows.Count + 1)
                 ElseIf GridData.Rows.Count = 0 Then
                     NewPriceId = 1
@@ -646,6 +646,10 @@ Public Class FmItems
                 Dim apptcol As AppointmentsSubsetCollection = FMain.DInfo.GetAppointmentsInRange(DateTime.Now, DateTime.Now.AddMonths(1).Date, appt.Owner)
 
                 Dim x As Integer = 0
+                If apptcol.Count = 0 Then
+                    MsgBox("Unable to find Class.", , Security.Title)
+                    Exit Sub
+                End If
                 Do While Not (apptcol.Item(x).DataKey = GRClasses.Columns(0).Value And Not apptcol.Item(x).IsVariance)
                     x = x + 1
                     If x = apptcol.Count Then

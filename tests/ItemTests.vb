@@ -55,6 +55,35 @@ Public Class ItemTests
         End Using
     End Sub
 
+    ' A new item's price removed before saving: the price added next takes an id of its own.
+    <Fact>
+    Public Sub PriceAddedAfterOneIsRemovedIsSavedWithTheRest()
+        Using H As New Harness
+            Dim M As FmMain = ProductsPage(H)
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        F.EnName.Text = "Pilates" : F.EnPrice.Value = 40 : F.EnDuration.Value = 60
+                                        H.Reply(Price(5, 190), Price(10, 350), Price(20, 650))
+                                        F.PBAddPrice.PerformClick() : F.PBAddPrice.PerformClick()
+                                        F.GRPrices.Row = 0
+                                        F.PBRemovePrice.PerformClick()
+                                        F.PBAddPrice.PerformClick()
+                                        Try
+                                            F.PBOk.PerformClick()
+                                        Finally
+                                            If F.Visible Then F.Close()
+                                        End Try
+                                    End Sub))
+            M.PBAddItem.PerformClick()
+            Dim R As New CADORecordset, Prices As New List(Of String)
+            R.Open("Select PriceId, Quantity, Price from ItemPrices where ItemId = 1 order by Quantity", DB)
+            Do Until R.EOF
+                Prices.Add(R.Fields("PriceId").Value & ":" & R.Fields("Quantity").Value & "=" & R.Fields("Price").Value)
+                R.MoveNext()
+            Loop
+            Assert.Equal({"0:1=40", "2:10=350", "3:20=650"}, Prices.ToArray)
+        End Using
+    End Sub
+
     ' Adds a session through PBAddItem (a zero price confirmed).
     Private Shared Sub AddItem(ByVal H As Harness, ByVal M As FmMain, ByVal Name As String, Optional ByVal Menu As Boolean = False)
         H.Reply(Dlg(Of FmItems)(Sub(F)
@@ -151,6 +180,35 @@ Public Class ItemTests
             Dim R As New CADORecordset
             R.Open("Select Subject from Appointments", DB)
             Assert.True(R.EOF)
+        End Using
+    End Sub
+
+    ' A class whose only date is more than a month ahead is not found for editing, and the item says so.
+    <Fact>
+    Public Sub ClassScheduleBeyondTheNextMonthIsNotOpened()
+        Using H As New Harness
+            SetReg("SchedulePrompt", "False")
+            Dim M As FmMain = ProductsPage(H)
+            Dim Listed As Integer
+            H.Reply(Dlg(Of FmItems)(Sub(F)
+                                        F.RBClass.Checked = True : F.EnName.Text = "Spin" : F.EnPrice.Value = 12
+                                        F.EnDuration.Value = 60 : F.EnMin.Value = 2 : F.EnMax.Value = 8
+                                        H.Reply(Dlg(Of FmSchedule)(Sub(S)
+                                                                       S.CmDate.Value = Today.AddMonths(2) : S.CmTime.Value = Today.AddHours(10)
+                                                                       S.CmStaff.SelectedIndex = 0 : S.EnDuration.Value = 45
+                                                                       S.PBOk.PerformClick()
+                                                                   End Sub))
+                                        F.PBAddSchedule.PerformClick()
+                                        Listed = F.GRClasses.Splits(0).Rows.Count
+                                        Try
+                                            F.PBEditSchedule.PerformClick()
+                                        Finally
+                                            F.Close()
+                                        End Try
+                                    End Sub))
+            M.PBAddItem.PerformClick()
+            Assert.Equal(1, Listed)
+            Assert.Equal({"FmItems", "FmSchedule", "Unable to find Class."}, H.Messages.ToArray)
         End Using
     End Sub
 
