@@ -157,7 +157,7 @@ Public Class CClient
         Notes = IIf(IsDBNull(DR.Fields("Notes").value), "", DR.Fields("Notes").value)
         Country = IIf(IsDBNull(DR.Fields("Country").value), "", DR.Fields("Country").value)
         DR.Close()
-        SQL = "Select MembershipId from Membership where ClientId = " & ClientId.ToString & " and StartDate <= #" & Now & "# and EndDate >= #" & Now & "# "
+        SQL = "Select MembershipId from Membership where ClientId = " & ClientId.ToString & " and StartDate <= " & Format(Now, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " and EndDate >= " & Format(Now, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " "
         DR.Open(SQL, DB)
         If DR.EOF Then
             HasFee = False
@@ -515,9 +515,9 @@ Public Class CClient
         SQL += "Purchases.InvoiceId and InvoiceStatus = 'V' and Purchases.ItemId = "
         SQL += ItemId.ToString & " and not Purchases.Description like '"
         If GetIni("BioEx", "SQLServer", Application.StartupPath & "\BioEx.ini") = "True" Then
-            SQL += "Cancel Fee* "
+            SQL += "Cancel Fee%"
         Else
-            SQL += "Cancel Fee% "
+            SQL += "Cancel Fee%"
         End If
         SQL += "' group by [Name], Items.ItemId order by [Name] "
         DR.Open(SQL, DB)
@@ -590,7 +590,7 @@ Public Class CClient
                     Appt = FMain.DInfo.Appointments.Item(I)
                 End If
             End If
-            If Appt.StartDateTime < SDate Or Appt.EndDateTime > EDate Then
+            If I = -1 OrElse Appt.StartDateTime < SDate OrElse Appt.EndDateTime > EDate Then
                 GoTo SkipAppt
             End If
             If I > -1 Then

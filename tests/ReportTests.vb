@@ -131,6 +131,41 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ' A cancel fee on a voided invoice takes nothing back from what Ann bought: her one session covers her booking.
+    <Fact>
+    Public Sub UnpurchasedLeavesOutACancelFeeOnAVoidedInvoice()
+        Using H As New Harness
+            Dim M As FmMain = Login(H)
+            DC.Execute("Insert into ItemPrices (ItemId, PriceId, Quantity, Price) values (1, 0, 1, 45)")
+            DC.Execute("Insert into Invoices (InvoiceId, CreateDate, ClientId, InvoiceStatus, Amount) values (1, #" & Day & "#, 1, 'P', 45), (2, #" & Day & "#, 1, 'V', 15)")
+            DC.Execute("Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, InvoiceId, [DateTime], Description, Price, Quantity, Tax) values (4, 1, 1, 0, 1, #" & Day & "#, 'Session', 45, 1, 0), (5, 1, 1, 0, 2, #" & Day & "#, 'Cancel Fee for Session', 15, 1, 0)")
+            M.CBReportUnpurchased.Checked = True
+            M.PBViewReport.PerformClick()
+            Assert.DoesNotContain("Ann Able", Text(Preview()))
+        End Using
+    End Sub
+
+    ' Cy booked on another workstation since this one loaded its calendar (key 10), then here (key 3): the booking
+    ' the calendar doesn't hold is passed over, and the one it holds still counts.
+    <Fact>
+    Public Sub UnpurchasedPassesOverABookingTheCalendarDoesNotHold()
+        Using H As New Harness
+            Dim M As FmMain = Login(H)
+            For Each K As String In {"10", "3"}
+                DC.Execute("Insert into AppointmentData (DataKey, ItemId) values ('" & K & "', 1)")
+                DC.Execute("Insert into AppointmentStaff (DataKey, Practitioner_Code) values ('" & K & "', 1)")
+                DC.Execute("Insert into AppointmentClients (DataKey, ClientId, StartDate, EndDate) values ('" & K & "', 3, #1/1/2000#, #1/1/2099#)")
+            Next
+            DC.Execute("Insert into Appointments (Subject, StartDateTime, EndDateTime, OwnerKey, DataKey) values ('S', #" & Day & " 14:00:00#, #" & Day & " 14:59:00#, '1', '10')")
+            Dim A As Infragistics.Win.UltraWinSchedule.Appointment = M.DInfo.Appointments.Add(Today.AddDays(-1).AddHours(16), Today.AddDays(-1).AddHours(17), "S")
+            A.OwnerKey = "1" : A.DataKey = "3"
+            M.SaveAppointments()
+            M.CBReportUnpurchased.Checked = True
+            M.PBViewReport.PerformClick()
+            Assert.Contains("Cy Cole", Text(Preview()))
+        End Using
+    End Sub
+
     ' The all-staff schedule ticked alone: the week of the start date previewed, each booking with its staff.
     <Fact>
     Public Sub ScheduleForAllStaffPreviewsTheStartDatesWeek()
