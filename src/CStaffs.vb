@@ -100,6 +100,7 @@ Public Class CStaffs
 		PR.Open(STMP, DB)
 
 		If PR.EOF Then
+			PR.Close()
 			Exit Sub
 		End If
 
@@ -168,6 +169,7 @@ Public Class CStaffs
 			List.Add(S)
 			PR.MoveNext()
 		Loop 
+		PR.Close()
 		
 	End Sub
     Sub PopulateCombo(ByRef CM As System.Windows.Forms.ComboBox, Optional ByVal None As Boolean = True, Optional ByVal NoFrontOffice As Boolean = False)
@@ -285,12 +287,14 @@ Public Class CStaffs
 
         ' Front-office members are removed outright, and their appointments are not moved.
         If PRs.Fields(0).Value Then
+            PRs.Close()
             SQL = "Delete from Practitioner where Practitioner_Code = " & StaffId.ToString
             DC.Execute(SQL)
             List.Clear()
             GetAllStaff()
             Return True
         End If
+        PRs.Close()
 
 
         ' Future means from tomorrow to ten years ahead. Today's appointments stay with the
@@ -325,7 +329,7 @@ Public Class CStaffs
 				PRs.Open(SQL, DB)
 				
                 If Not IsDBNull(PRs.Fields(0).Value) Then
-                    If PRs.Fields(0).Value < Now.Date Then
+                    If PRs.Fields(0).Value > Now.Date Then
                         MoveSD = 1
                     Else
                         MoveSD = 0
@@ -352,6 +356,7 @@ Public Class CStaffs
 					End If
 					DC.Execute(SQL)
 				End If
+				PRs.Close()
 			End If
 			
 			' The range is queried again after every move, because a moved or split item leaves
