@@ -129,7 +129,10 @@ Public Class CClient
             SQL = SQL & "from Client, Practitioner where Practitioner.Practitioner_Code = 1 "
             SQL = SQL & "and ClientID = " & CId
             DR.Open(SQL, DB)
-            If DR.EOF Then Exit Sub
+            If DR.EOF Then
+                DR.Close()
+                Exit Sub
+            End If
         End If
         ClientId = CId
         ClientPTId = DR.Fields("ClientPTId").value
@@ -218,21 +221,21 @@ Public Class CClient
         DR.Close()
         If Dir(PicPath & "Face" & ClientId & ".jpg") <> "" Then
             Dim fs As New System.IO.FileStream(PicPath & "Face" & ClientId & ".jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Fm.ImFace.Image = System.Drawing.Image.FromStream(fs)
+            Fm.ImFace.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(fs))
             fs.Close()
         Else
             Fm.ImFace.Image = Nothing
         End If
         If Dir(PicPath & "Before" & ClientId & ".jpg") <> "" Then
             Dim fs As New System.IO.FileStream(PicPath & "Before" & ClientId & ".jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Fm.ImBefore.Image = System.Drawing.Image.FromStream(fs)
+            Fm.ImBefore.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(fs))
             fs.Close()
         Else
             Fm.ImBefore.Image = Nothing
         End If
         If Dir(PicPath & "After" & ClientId & ".jpg") <> "" Then
             Dim fs As New System.IO.FileStream(PicPath & "After" & ClientId & ".jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Fm.ImAfter.Image = System.Drawing.Image.FromStream(fs)
+            Fm.ImAfter.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(fs))
             fs.Close()
         Else
             Fm.ImAfter.Image = Nothing

@@ -40,8 +40,8 @@ Public Class CColors
     Public Function GetNextColor() As Color
         Dim i As Integer = 0
 
-        ' The loop ends at Length - 2, so the last palette entry is never offered.
-        For i = 0 To CS.Length - 2
+        ' Every palette entry, the last included, is offered in order.
+        For i = 0 To CS.Length - 1
             If List.Contains(CS(i).ToArgb) = True Then
             Else
                 Return CS(i)

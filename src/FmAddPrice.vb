@@ -13,7 +13,7 @@ Public Class FmAddPrice
             MsgBox("A valid number of Sessions/Classes must be entered.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
-        If CInt(EnNumber.Text) <= 0 Then
+        If CDbl(EnNumber.Text) <= 0 Or CDbl(EnNumber.Text) > Short.MaxValue Then
             MsgBox("A valid number of Sessions/Classes must be entered.", MsgBoxStyle.OkOnly, Security.Title)
             Exit Sub
         End If
@@ -22,11 +22,13 @@ Public Class FmAddPrice
         ' both unchanged.
         Price = EnPrice.Value
         Sessions = CInt(EnNumber.Text)
+        DialogResult = DialogResult.OK
         Close()
     End Sub
 
     Private Sub FmAddPrice_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        If e.Cancel Then
+        ' Closed without OK (Cancel, Escape or the window's close box): nothing was entered.
+        If DialogResult <> DialogResult.OK Then
             Sessions = 0
         End If
     End Sub

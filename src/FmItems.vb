@@ -348,9 +348,8 @@ Public Class FmItems
             Return False
         End If
 
-        ' If this item name does not exist, then check to see if it does,
-        ' if it does not, then this name is OK.
-        If Item Is Nothing Then
+        ' A new item, or a renamed one, may not take a name another item already has.
+        If Item Is Nothing OrElse UCase(Item.Name) <> EnName.Text.ToUpper Then
             Rs.Open("Select Name from Items where Ucase(Name) = '" & EnName.Text.ToUpper & "'", DB)
 
             If Not Rs.EOF Then
@@ -475,7 +474,7 @@ Public Class FmItems
 
             ' If we are editing a new item, we may change the Quantity, otherwise,
             ' they must remove the price and re-add it.
-            CanEdit = (EditPrice.Sessions <> GRPrices.Columns("Quantity").Value And (Not Item Is Nothing))
+            CanEdit = (EditPrice.Sessions > 0 And EditPrice.Sessions <> GRPrices.Columns("Quantity").Value And (Not Item Is Nothing))
             If CanEdit Then
                 MsgBox("The quantity can not be changed.  Remove the item and add it with the correct quantity.", , Security.Title)
             Else
