@@ -129,7 +129,10 @@ Public Class CClient
             SQL = SQL & "from Client, Practitioner where Practitioner.Practitioner_Code = 1 "
             SQL = SQL & "and ClientID = " & CId
             DR.Open(SQL, DB)
-            If DR.EOF Then Exit Sub
+            If DR.EOF Then
+                DR.Close()
+                Exit Sub
+            End If
         End If
         ClientId = CId
         ClientPTId = DR.Fields("ClientPTId").value
@@ -157,7 +160,7 @@ Public Class CClient
         Notes = IIf(IsDBNull(DR.Fields("Notes").value), "", DR.Fields("Notes").value)
         Country = IIf(IsDBNull(DR.Fields("Country").value), "", DR.Fields("Country").value)
         DR.Close()
-        SQL = "Select MembershipId from Membership where ClientId = " & ClientId.ToString & " and StartDate <= #" & Now & "# and EndDate >= #" & Now & "# "
+        SQL = "Select MembershipId from Membership where ClientId = " & ClientId.ToString & " and StartDate <= " & Format(Now, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " and EndDate >= " & Format(Now, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " "
         DR.Open(SQL, DB)
         If DR.EOF Then
             HasFee = False
@@ -218,21 +221,21 @@ Public Class CClient
         DR.Close()
         If Dir(PicPath & "Face" & ClientId & ".jpg") <> "" Then
             Dim fs As New System.IO.FileStream(PicPath & "Face" & ClientId & ".jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Fm.ImFace.Image = System.Drawing.Image.FromStream(fs)
+            Fm.ImFace.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(fs))
             fs.Close()
         Else
             Fm.ImFace.Image = Nothing
         End If
         If Dir(PicPath & "Before" & ClientId & ".jpg") <> "" Then
             Dim fs As New System.IO.FileStream(PicPath & "Before" & ClientId & ".jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Fm.ImBefore.Image = System.Drawing.Image.FromStream(fs)
+            Fm.ImBefore.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(fs))
             fs.Close()
         Else
             Fm.ImBefore.Image = Nothing
         End If
         If Dir(PicPath & "After" & ClientId & ".jpg") <> "" Then
             Dim fs As New System.IO.FileStream(PicPath & "After" & ClientId & ".jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Fm.ImAfter.Image = System.Drawing.Image.FromStream(fs)
+            Fm.ImAfter.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(fs))
             fs.Close()
         Else
             Fm.ImAfter.Image = Nothing
@@ -515,9 +518,9 @@ Public Class CClient
         SQL += "Purchases.InvoiceId and InvoiceStatus = 'V' and Purchases.ItemId = "
         SQL += ItemId.ToString & " and not Purchases.Description like '"
         If GetIni("BioEx", "SQLServer", Application.StartupPath & "\BioEx.ini") = "True" Then
-            SQL += "Cancel Fee* "
+            SQL += "Cancel Fee%"
         Else
-            SQL += "Cancel Fee% "
+            SQL += "Cancel Fee%"
         End If
         SQL += "' group by [Name], Items.ItemId order by [Name] "
         DR.Open(SQL, DB)
@@ -590,7 +593,7 @@ Public Class CClient
                     Appt = FMain.DInfo.Appointments.Item(I)
                 End If
             End If
-            If Appt.StartDateTime < SDate Or Appt.EndDateTime > EDate Then
+            If I = -1 OrElse Appt.StartDateTime < SDate OrElse Appt.EndDateTime > EDate Then
                 GoTo SkipAppt
             End If
             If I > -1 Then

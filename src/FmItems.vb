@@ -348,9 +348,8 @@ Public Class FmItems
             Return False
         End If
 
-        ' If this item name does not exist, then check to see if it does,
-        ' if it does not, then this name is OK.
-        If Item Is Nothing Then
+        ' A new item, or a renamed one, may not take a name another item already has.
+        If Item Is Nothing OrElse UCase(Item.Name) <> EnName.Text.ToUpper Then
             Rs.Open("Select Name from Items where Ucase(Name) = '" & EnName.Text.ToUpper & "'", DB)
 
             If Not Rs.EOF Then
@@ -422,9 +421,9 @@ Public Class FmItems
                 MsgBox("Unable to add price information. Only multiple quantities may be entered. Please specify the price for a one in the box above.")
                 Exit Sub
             Else
-                ' Add new price with the next available PriceId. If the item hasn't been added,
-                ' default to the rows collection count since PriceId 0 was used
-                If Item Is Nothing Then
+                ' Add new price with the next available PriceId, one above the highest in the grid
+                ' (PriceId 0 is the single price), so a removed row's id is not given out twice.
+                If Item Is Nothing And GridData.Rows.Count = 0 Then
                     NewPriceId = CShort(GridData.Rows.Count + 1)
                 ElseIf GridData.Rows.Count = 0 Then
                     NewPriceId = 1
@@ -475,7 +474,7 @@ Public Class FmItems
 
             ' If we are editing a new item, we may change the Quantity, otherwise,
             ' they must remove the price and re-add it.
-            CanEdit = (EditPrice.Sessions <> GRPrices.Columns("Quantity").Value And (Not Item Is Nothing))
+            CanEdit = (EditPrice.Sessions > 0 And EditPrice.Sessions <> GRPrices.Columns("Quantity").Value And (Not Item Is Nothing))
             If CanEdit Then
                 MsgBox("The quantity can not be changed.  Remove the item and add it with the correct quantity.", , Security.Title)
             Else
@@ -646,6 +645,10 @@ Public Class FmItems
                 Dim apptcol As AppointmentsSubsetCollection = FMain.DInfo.GetAppointmentsInRange(DateTime.Now, DateTime.Now.AddMonths(1).Date, appt.Owner)
 
                 Dim x As Integer = 0
+                If apptcol.Count = 0 Then
+                    MsgBox("Unable to find Class.", , Security.Title)
+                    Exit Sub
+                End If
                 Do While Not (apptcol.Item(x).DataKey = GRClasses.Columns(0).Value And Not apptcol.Item(x).IsVariance)
                     x = x + 1
                     If x = apptcol.Count Then
