@@ -83,7 +83,7 @@ Namespace Infragistics.Win.UltraWinSchedule
         End Sub
 
         Private Sub Changed()
-            If mRoot IsNot Nothing Then mRoot.Modify(Sub()
+            If mRoot IsNot Nothing AndAlso mRoot.Recurrence Is Me Then mRoot.Modify(Sub()
                                                      End Sub, PropertyIds.Recurrence)
         End Sub
 

@@ -325,7 +325,6 @@ Namespace Infragistics.Win.UltraWinSchedule
                 For Each v In mRecurrence.Variances.ToArray
                     If mInfo IsNot Nothing Then mInfo.Appointments.Detach(v)
                 Next
-                mRecurrence.mRoot = Nothing
             End If
             mRecurrence = value
             If value Is Nothing Then

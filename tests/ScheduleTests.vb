@@ -205,8 +205,8 @@ Public Class ScheduleTests
                 S.PBOk.PerformClick()
             End Sub))
             Menu(M, M.DDay, Slot(9), "Edit")
-            Assert.Contains(Today.AddHours(9) & "|" & Today.AddHours(10.5) & "|", Rows("Select StartDateTime, EndDateTime, Recurrence from Appointments"))
-            Assert.Contains(Today.AddHours(10.5), Shown(Restart()).Select(Function(A) A.EndDateTime))
+            Assert.Equal(Today.AddHours(9) & "|" & Today.AddHours(10.5) & "|", Assert.Single(Rows("Select StartDateTime, EndDateTime, Recurrence from Appointments")))
+            Assert.Equal(Today.AddHours(10.5), Assert.Single(Shown(Restart())).EndDateTime)
         End Using
     End Sub
 
