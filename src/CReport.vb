@@ -299,7 +299,7 @@ Public Class CReport
         Dim fs As FileStream
         Try
             fs = New FileStream(Logo, FileMode.Open, FileAccess.Read)
-            Dim logoimage As Image = Image.FromStream(fs)
+            Dim logoimage As Image = New Bitmap(Image.FromStream(fs))
             fs.Close()
             Return (logoimage)
         Catch

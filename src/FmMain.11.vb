@@ -309,10 +309,9 @@ Partial Class FmMain
         Dim Mbr As New CADORecordset
         Dim Str As String
 
-        Str = "Select Count(MembershipId) from Membership where ClientId = " & Client.ClientId.ToString & " and StartDate <= #"
-        ' Now.ToString goes between # delimiters, so the query depends on the database parsing the
-        ' current culture's date format.
-        Str = Str & Now.ToString & "# and EndDate >= #" & Now.ToString & "# "
+        Str = "Select Count(MembershipId) from Membership where ClientId = " & Client.ClientId.ToString & " and StartDate <= "
+        ' The date goes month first between # delimiters, as the database reads it whatever the culture.
+        Str = Str & Microsoft.VisualBasic.Format(Now, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " and EndDate >= " & Microsoft.VisualBasic.Format(Now, "\#MM\/dd\/yyyy HH\:mm\:ss\#") & " "
         Mbr.Open(Str, DB)
         If Mbr.EOF OrElse Mbr.Fields(0).Value = 0 Then
             LMembership.Text = "This client has no active memberships."

@@ -445,7 +445,7 @@ Partial Public Class FmMain
         ImLogo.Image = Nothing
         If Rep.Logo <> "" AndAlso IO.File.Exists(PicPath & Rep.Logo) Then
             fh = New IO.FileStream(PicPath & Rep.Logo, IO.FileMode.Open, IO.FileAccess.Read)
-            ImLogo.Image = Bitmap.FromStream(fh)
+            ImLogo.Image = New Bitmap(Bitmap.FromStream(fh))
             fh.Close()
         End If
         LNoLogo.Visible = ImLogo.Image Is Nothing

@@ -262,7 +262,7 @@ Partial Public Class FmMain
             FileCopy(fc.FileName, fn)
             'Load the file into the image field
             fh = New FileStream(fn, FileMode.Open, FileAccess.Read)
-            ImFace.Image = Bitmap.FromStream(fh)
+            ImFace.Image = New Bitmap(Bitmap.FromStream(fh))
             fh.Close()
         End If
         fc.Dispose()
@@ -318,7 +318,7 @@ Partial Public Class FmMain
             FileCopy(fc.FileName, fn)
             'Load the file into the image field
             fh = New FileStream(fn, FileMode.Open, FileAccess.Read)
-            ImBefore.Image = Bitmap.FromStream(fh)
+            ImBefore.Image = New Bitmap(Bitmap.FromStream(fh))
             fh.Close()
         End If
         fc.Dispose()
@@ -344,7 +344,7 @@ Partial Public Class FmMain
             FileCopy(fc.FileName, fn)
             'Load the file into the image field
             fh = New FileStream(fn, FileMode.Open, FileAccess.Read)
-            ImAfter.Image = Bitmap.FromStream(fh)
+            ImAfter.Image = New Bitmap(Bitmap.FromStream(fh))
             fh.Close()
         End If
         fc.Dispose()
