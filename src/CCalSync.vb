@@ -27,6 +27,8 @@ Public Class CCalSync
     Public Sub SpinUp()
         Dim TS As New ThreadStart(AddressOf StartSync)
         T = New Thread(TS)
+        ' A background thread, so that the wait between passes does not keep the process alive.
+        T.IsBackground = True
         T.Start()
     End Sub
 

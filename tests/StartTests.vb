@@ -88,6 +88,16 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' With AutoSync on, File > Log Off and then closing the login window end the program: Sub Main returns (a child
+    ' process, as a thread left waiting would keep it alive).
+    <Fact>
+    Public Sub ExitAfterLoggingOffWithAutoSyncEndsTheProgram()
+        Using H As New Harness
+            SetReg("AutoSync", "True")
+            Assert.Equal(0, Child.Run("logoff", H.Folder))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RestoreIsMadeAtTheNextStart()
         Using H As New Harness
@@ -119,7 +129,7 @@ Public Module Child
 
     Public Sub Main(ByVal Args() As String)
         Dim H As New Harness(Args(1))
-        If Args(0) = "exit" Then
+        If Args(0) = "exit" Or Args(0) = "logoff" Then
             ' The program's own Sub Main runs it; the user's steps start once its message loop is idle.
             Dim Go As EventHandler = Nothing
             Go = Sub()
@@ -127,6 +137,11 @@ Public Module Child
                      Harness.Pump(Function() FStart IsNot Nothing AndAlso StatusList(5) IsNot Nothing)
                      FStart.PBLogin.PerformClick()
                      Harness.Pump(Function() FMain IsNot Nothing AndAlso FMain.Visible)
+                     If Args(0) = "logoff" Then
+                         FMain.ABLogoff.PerformClick()
+                         FStart.Close()
+                         Exit Sub
+                     End If
                      Enter(FMain.PBAddMembership, "Admin")
                      FMain.TBAdmin.PerformTabClick(FMain.TBAdmin.Tabs(0))
                      For I As Integer = 1 To 6 : FMain.PBStaffPassword.PerformClick() : Next
@@ -134,6 +149,7 @@ Public Module Child
                  End Sub
             AddHandler Application.Idle, Go
             Module1.Main()
+            If Args(0) = "logoff" Then Exit Sub
         End If
         Dim M As FmMain = H.Login()
         If Args(0) = "close" Then M.ABExit.PerformClick()
