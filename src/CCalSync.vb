@@ -61,7 +61,8 @@ Public Class CCalSync
                         Y = False
                         For J = 0 To DT.Rows.Count - 1
                             If J >= DT.Rows.Count Then Exit For
-                            If DT.Rows(J).RowState <> DataRowState.Deleted Then
+                            ' A local row with no Key yet is not saved, so it matches no fetched row.
+                            If DT.Rows(J).RowState <> DataRowState.Deleted AndAlso Not IsDBNull(DT.Rows(J).Item("Key")) Then
                                 If TDT.Rows(I).Item("Key") = DT.Rows(J).Item("Key") Then
                                     Y = True
                                     For C = 0 To TDT.Columns.Count - 1
@@ -120,7 +121,7 @@ Public Class CCalSync
                             If J >= TDT.Rows.Count Then Exit For
                             If TDT.Rows(J).RowState <> DataRowState.Deleted Then
                                 ' A local row with no Key yet counts as present, so it is not
-                                ' reported deleted while the fetched table has rows.
+                                ' reported deleted.
                                 If IsDBNull(DT.Rows(I).Item("Key")) = True Then
                                     Y = True
                                     Exit For
@@ -132,7 +133,7 @@ Public Class CCalSync
                                 End If
                             End If
                         Next
-                        If Y = False Then
+                        If Y = False And Not IsDBNull(DT.Rows(I).Item("Key")) Then
                             SQL = "Select [Key] from Appointments where [Key] = " & DT.Rows(I).Item("Key").ToString
                             TRs.Open(SQL, TDB)
                             If TRs.EOF = True Then

@@ -328,4 +328,30 @@ Public Class ScheduleTests
             End Try
         End Using
     End Sub
+
+    ' A session booked here but not saved yet (its row has no Key): a poll while nothing is saved, then another copy's
+    ' booking, which the next poll still brings in.
+    <Fact>
+    Public Sub AutoSyncGoesOnWhileABookingIsNotSavedYet()
+        Using H As New Harness
+            SetReg("AutoSync", "True")
+            Dim M As FmMain = Setup(H)
+            Dim Sync As Object = GetType(FmMain).GetField("_CalSync", Flags).GetValue(M)
+            Dim Paused As Threading.ManualResetEvent = Sync.GetType.GetField("Paused", Flags).GetValue(Sync)
+            Dim T As Threading.Thread = Sync.GetType.GetField("T", Flags).GetValue(Sync)
+            Try
+                M.DInfo.Appointments.Add(Today.AddHours(9), Today.AddHours(10), "Ann Able - Session")
+                Paused.Set()
+                Harness.Pump(Function() Not Paused.WaitOne(0))
+                Harness.Pump(Function() Not T.IsAlive OrElse (T.ThreadState And Threading.ThreadState.WaitSleepJoin) <> 0)
+                Dim At = Function(Hour As Integer) "#" & Today.AddHours(Hour).ToString("MM/dd/yyyy HH:mm:ss") & "#"
+                DC.Execute("Insert into Appointments (Subject, StartDateTime, EndDateTime, OwnerKey, DataKey) values ('Bob Best - Session', " & At(12) & ", " & At(13) & ", '1', '7')")
+                Paused.Set()
+                Harness.Pump(Function() M.DInfo.Appointments.Count = 2)
+                Assert.Equal("Bob Best - Session", M.DInfo.Appointments(1).Subject)
+            Finally
+                T.Abort()
+            End Try
+        End Using
+    End Sub
 End Class
