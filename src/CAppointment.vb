@@ -619,11 +619,12 @@ ExitFunction:
                 Else
                     For Each C In Clients
                         S = "Delete from AppointmentStatus Where DataKey = '" & A.DataKey & "' and "
-                        ' Only the non-SQL Server branch strips the time with DateValue. The SQL
-                        ' Server branch compares StartDateTime directly with a date-only literal.
+                        ' Both branches take every row of this occurrence's day: DateValue strips
+                        ' the time, and the SQL Server branch takes the day's range.
                         If Pic.GetIni("ElteTo", "SQLServer", Application.StartupPath & "\ElteTo.ini") = "True" Then
-                            S += "ClientId = " & C.ClientId.ToString & " and StartDateTime = "
-                            S &= Format(A.StartDateTime.Date, "\#MM\/dd\/yyyy\#")
+                            S += "ClientId = " & C.ClientId.ToString & " and StartDateTime >= "
+                            S &= Format(A.StartDateTime.Date, "\#MM\/dd\/yyyy\#") & " and StartDateTime < "
+                            S &= Format(A.StartDateTime.Date.AddDays(1), "\#MM\/dd\/yyyy\#")
                         Else
                             S += "ClientId = " & C.ClientId.ToString & " and Datevalue(StartDateTime) = "
                             S &= Format(A.StartDateTime.Date, "\#MM\/dd\/yyyy\#")
@@ -659,8 +660,9 @@ ExitFunction:
             S = "Delete from AppointmentClients where DataKey = '" & A.DataKey & "'"
             DC.Execute(S)
             If Pic.GetIni("ElteTo", "SQLServer", Application.StartupPath & "\ElteTo.ini") = "True" Then
-                S = "Delete from AppointmentStatus where StartDateTime = "
-                S &= Format(A.StartDateTime, "\#MM\/dd\/yyyy\#")
+                S = "Delete from AppointmentStatus where StartDateTime >= "
+                S &= Format(A.StartDateTime, "\#MM\/dd\/yyyy\#") & " and StartDateTime < "
+                S &= Format(A.StartDateTime.AddDays(1), "\#MM\/dd\/yyyy\#")
             Else
                 S = "Delete from AppointmentStatus where Datevalue(StartDateTime) = "
                 S &= Format(A.StartDateTime, "\#MM\/dd\/yyyy\#")

@@ -305,6 +305,23 @@ Public Class ScheduleTests
         End Using
     End Sub
 
+    ' With the SQL Server setting, a status set again on a 9:00 occurrence replaces the one before (Unattended is not kept).
+    <Fact>
+    Public Sub AStatusSetAgainOnAnOccurrenceReplacesTheOldOneWithTheSqlServerSetting()
+        Using H As New Harness
+            File.AppendAllText(Path.Combine(Application.StartupPath, "ElteTo.ini"),
+                               "SQLServer=True" & vbLf & "SQLDSN=Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & H.Folder & "expro4.mdb;" & vbLf)
+            Dim M As FmMain = Setup(H)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            NextDay(M, 7)
+            Menu(M, M.DDay, Slot(9), "Status", "Attended")
+            Assert.Equal({"1|1"}, Rows("Select ClientId, StatusId from AppointmentStatus"))
+            Menu(M, M.DDay, Slot(9), "Status", "Unattended")
+            Assert.Empty(Rows("Select ClientId, StatusId from AppointmentStatus"))
+        End Using
+    End Sub
+
     ' Another copy books and renames; the poll (woken) brings both in on the window's thread.
     <Fact>
     Public Sub AutoSyncBringsInAnotherCopysChanges()
