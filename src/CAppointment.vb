@@ -856,7 +856,7 @@ ExitFunction:
                 DR.EndDateTime = A.EndDateTime.AddMonths(R.PatternInterval * -1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, R.PatternDaysOfWeek)
+                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, R.PatternDaysOfWeek) - 1
                 If R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Second Then
                     Ord += 7
                 ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Third Then
@@ -878,8 +878,8 @@ ExitFunction:
                 DR.EndDateTime = A.EndDateTime.AddMonths(R.PatternInterval * -1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth - 1)
             End If
         End If
 
@@ -911,8 +911,8 @@ ExitFunction:
                 DR.EndDateTime = A.EndDateTime.AddYears(-1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth - 1)
             End If
         End If
         If R.RootAppointment.StartDateTime > DR.StartDateTime Then
@@ -1109,8 +1109,8 @@ ExitFunction:
                 DR.EndDateTime = EDate.AddMonths(Root.PatternInterval)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth - 1)
             End If
         End If
 
@@ -1142,8 +1142,8 @@ ExitFunction:
                 DR.EndDateTime = EDate.AddYears(1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth - 1)
             End If
 
         End If

@@ -247,6 +247,31 @@ Public Class ClientTests
         End Using
     End Sub
 
+    ' A monthly session on day 15 of each month, booked from the Schedule page, is listed on the 15th of each month.
+    <Fact>
+    Public Sub AMonthlySessionIsListedOnItsDayOfTheMonth()
+        Using H As New Harness
+            Dim M As FmMain = ClientPage(H, Sub() Item("Session", "S", 0))
+            Dim Start As Date = New Date(Today.Year, Today.Month, 15).AddMonths(1).AddHours(9)
+            M.TBClient.PerformTabClick(M.TBClient.Tabs(3))
+            H.Reply(Dlg(Of FmSchedule)(Sub(F)
+                F.CmItems.SelectedIndex = 0 : F.CmStaff.SelectedIndex = 0 : F.CmTime.Value = Start
+                F.PBEditRecurrence.PerformClick()
+                F.PBOk.PerformClick()
+            End Sub),
+                    Dlg(Of FmRecurrence)(Sub(F)
+                F.GPatternFrequency.Value = "Monthly" : F.GPatternType_Monthly.Value = "Day"
+                F.EnPatternDayOfMonthMonthly.Value = "15" : F.EnPatternIntervalExplicitMonthly.Value = "1"
+                F.GRangeLimit.Value = "End after" : F.EnRangeMaxOccurrences.Value = "3"
+                F.PBOk.PerformClick()
+            End Sub))
+            M.PBClientSchAdd.PerformClick()
+            M.CmClientEnd.Value = Start.AddMonths(3)
+            Assert.Equal({Start, Start.AddMonths(1), Start.AddMonths(2)},
+                         CType(M.GRClientSchedule.DataSource, DataTable).DefaultView.Cast(Of DataRowView).Select(Function(R) CDate(R("StartDate"))))
+        End Using
+    End Sub
+
     ' File > Log Off and Switch User close the main window and bring back the one login window; logging in opens a new one.
     <Fact>
     Public Sub LogOffAndSwitchUserReuseTheLoginWindow()
