@@ -1908,39 +1908,41 @@ AskUser:
     Public Function ClassNameandTime() As String
         Dim App As Appointment
         Dim Temp As String = ""
+        ' An occurrence or variance has no recurrence of its own, so the series root's is read.
+        Dim R As AppointmentRecurrence = GetFirstAppointment().Recurrence
         ClassNameandTime = A.Subject
         If IsRecurringAppointment Then
-            If Recurrence.PatternFrequency = RecurrencePatternFrequency.Weekly Then
+            If R.PatternFrequency = RecurrencePatternFrequency.Weekly Then
                 ' 127 is all seven day bits below, 62 is the Monday–Friday bits (2+4+8+16+32), and
                 ' 65 is Sunday+Saturday (1+64).
-                If (Recurrence.PatternDaysOfWeek And 127) = 127 Then
+                If (R.PatternDaysOfWeek And 127) = 127 Then
                     Temp = "Su,M,Tu,W,Th,F,Sa,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 62) = 62 Then
+                If (R.PatternDaysOfWeek And 62) = 62 Then
                     Temp = "M,Tu,W,Th,F,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 65) = 65 Then
+                If (R.PatternDaysOfWeek And 65) = 65 Then
                     Temp = "Su,Sa,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 1) = 1 Then
+                If (R.PatternDaysOfWeek And 1) = 1 Then
                     Temp &= "Su,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 2) = 2 Then
+                If (R.PatternDaysOfWeek And 2) = 2 Then
                     Temp &= "M,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 4) = 4 Then
+                If (R.PatternDaysOfWeek And 4) = 4 Then
                     Temp &= "Tu,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 8) = 8 Then
+                If (R.PatternDaysOfWeek And 8) = 8 Then
                     Temp &= "W,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 16) = 16 Then
+                If (R.PatternDaysOfWeek And 16) = 16 Then
                     Temp &= "Th,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 32) = 32 Then
+                If (R.PatternDaysOfWeek And 32) = 32 Then
                     Temp &= "F,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 64) = 64 Then
+                If (R.PatternDaysOfWeek And 64) = 64 Then
                     Temp &= "Sa,"
                 End If
                 ' This drops the trailing comma. At least one day bit must be set, or Substring
