@@ -619,11 +619,12 @@ ExitFunction:
                 Else
                     For Each C In Clients
                         S = "Delete from AppointmentStatus Where DataKey = '" & A.DataKey & "' and "
-                        ' Only the non-SQL Server branch strips the time with DateValue. The SQL
-                        ' Server branch compares StartDateTime directly with a date-only literal.
+                        ' Both branches take every row of this occurrence's day: DateValue strips
+                        ' the time, and the SQL Server branch takes the day's range.
                         If Pic.GetIni("ElteTo", "SQLServer", Application.StartupPath & "\ElteTo.ini") = "True" Then
-                            S += "ClientId = " & C.ClientId.ToString & " and StartDateTime = "
-                            S &= Format(A.StartDateTime.Date, "\#MM\/dd\/yyyy\#")
+                            S += "ClientId = " & C.ClientId.ToString & " and StartDateTime >= "
+                            S &= Format(A.StartDateTime.Date, "\#MM\/dd\/yyyy\#") & " and StartDateTime < "
+                            S &= Format(A.StartDateTime.Date.AddDays(1), "\#MM\/dd\/yyyy\#")
                         Else
                             S += "ClientId = " & C.ClientId.ToString & " and Datevalue(StartDateTime) = "
                             S &= Format(A.StartDateTime.Date, "\#MM\/dd\/yyyy\#")
@@ -659,8 +660,9 @@ ExitFunction:
             S = "Delete from AppointmentClients where DataKey = '" & A.DataKey & "'"
             DC.Execute(S)
             If Pic.GetIni("ElteTo", "SQLServer", Application.StartupPath & "\ElteTo.ini") = "True" Then
-                S = "Delete from AppointmentStatus where StartDateTime = "
-                S &= Format(A.StartDateTime, "\#MM\/dd\/yyyy\#")
+                S = "Delete from AppointmentStatus where StartDateTime >= "
+                S &= Format(A.StartDateTime, "\#MM\/dd\/yyyy\#") & " and StartDateTime < "
+                S &= Format(A.StartDateTime.AddDays(1), "\#MM\/dd\/yyyy\#")
             Else
                 S = "Delete from AppointmentStatus where Datevalue(StartDateTime) = "
                 S &= Format(A.StartDateTime, "\#MM\/dd\/yyyy\#")
@@ -854,7 +856,7 @@ ExitFunction:
                 DR.EndDateTime = A.EndDateTime.AddMonths(R.PatternInterval * -1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, R.PatternDaysOfWeek)
+                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, R.PatternDaysOfWeek) - 1
                 If R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Second Then
                     Ord += 7
                 ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Third Then
@@ -876,8 +878,8 @@ ExitFunction:
                 DR.EndDateTime = A.EndDateTime.AddMonths(R.PatternInterval * -1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth - 1)
             End If
         End If
 
@@ -909,8 +911,8 @@ ExitFunction:
                 DR.EndDateTime = A.EndDateTime.AddYears(-1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth - 1)
             End If
         End If
         If R.RootAppointment.StartDateTime > DR.StartDateTime Then
@@ -1107,8 +1109,8 @@ ExitFunction:
                 DR.EndDateTime = EDate.AddMonths(Root.PatternInterval)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth - 1)
             End If
         End If
 
@@ -1140,8 +1142,8 @@ ExitFunction:
                 DR.EndDateTime = EDate.AddYears(1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth)
-                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth)
+                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth - 1)
             End If
 
         End If
@@ -1906,39 +1908,41 @@ AskUser:
     Public Function ClassNameandTime() As String
         Dim App As Appointment
         Dim Temp As String = ""
+        ' An occurrence or variance has no recurrence of its own, so the series root's is read.
+        Dim R As AppointmentRecurrence = GetFirstAppointment().Recurrence
         ClassNameandTime = A.Subject
         If IsRecurringAppointment Then
-            If Recurrence.PatternFrequency = RecurrencePatternFrequency.Weekly Then
+            If R.PatternFrequency = RecurrencePatternFrequency.Weekly Then
                 ' 127 is all seven day bits below, 62 is the Monday–Friday bits (2+4+8+16+32), and
                 ' 65 is Sunday+Saturday (1+64).
-                If (Recurrence.PatternDaysOfWeek And 127) = 127 Then
+                If (R.PatternDaysOfWeek And 127) = 127 Then
                     Temp = "Su,M,Tu,W,Th,F,Sa,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 62) = 62 Then
+                If (R.PatternDaysOfWeek And 62) = 62 Then
                     Temp = "M,Tu,W,Th,F,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 65) = 65 Then
+                If (R.PatternDaysOfWeek And 65) = 65 Then
                     Temp = "Su,Sa,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 1) = 1 Then
+                If (R.PatternDaysOfWeek And 1) = 1 Then
                     Temp &= "Su,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 2) = 2 Then
+                If (R.PatternDaysOfWeek And 2) = 2 Then
                     Temp &= "M,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 4) = 4 Then
+                If (R.PatternDaysOfWeek And 4) = 4 Then
                     Temp &= "Tu,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 8) = 8 Then
+                If (R.PatternDaysOfWeek And 8) = 8 Then
                     Temp &= "W,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 16) = 16 Then
+                If (R.PatternDaysOfWeek And 16) = 16 Then
                     Temp &= "Th,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 32) = 32 Then
+                If (R.PatternDaysOfWeek And 32) = 32 Then
                     Temp &= "F,"
                 End If
-                If (Recurrence.PatternDaysOfWeek And 64) = 64 Then
+                If (R.PatternDaysOfWeek And 64) = 64 Then
                     Temp &= "Sa,"
                 End If
                 ' This drops the trailing comma. At least one day bit must be set, or Substring

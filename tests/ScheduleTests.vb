@@ -409,6 +409,23 @@ Public Class ScheduleTests
         End Using
     End Sub
 
+    ' With the SQL Server setting, a status set again on a 9:00 occurrence replaces the one before (Unattended is not kept).
+    <Fact>
+    Public Sub AStatusSetAgainOnAnOccurrenceReplacesTheOldOneWithTheSqlServerSetting()
+        Using H As New Harness
+            File.AppendAllText(Path.Combine(Application.StartupPath, "ElteTo.ini"),
+                               "SQLServer=True" & vbLf & "SQLDSN=Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & H.Folder & "expro4.mdb;" & vbLf)
+            Dim M As FmMain = Setup(H)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            NextDay(M, 7)
+            Menu(M, M.DDay, Slot(9), "Status", "Attended")
+            Assert.Equal({"1|1"}, Rows("Select ClientId, StatusId from AppointmentStatus"))
+            Menu(M, M.DDay, Slot(9), "Status", "Unattended")
+            Assert.Empty(Rows("Select ClientId, StatusId from AppointmentStatus"))
+        End Using
+    End Sub
+
     ' Another copy books and renames; the poll (woken) brings both in on the window's thread.
     <Fact>
     Public Sub AutoSyncBringsInAnotherCopysChanges()
@@ -429,6 +446,32 @@ Public Class ScheduleTests
                 Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, Threads.Distinct)
             Finally
                 CType(Sync.GetType.GetField("T", Flags).GetValue(Sync), Threading.Thread).Abort()
+            End Try
+        End Using
+    End Sub
+
+    ' A session booked here but not saved yet (its row has no Key): a poll while nothing is saved, then another copy's
+    ' booking, which the next poll still brings in.
+    <Fact>
+    Public Sub AutoSyncGoesOnWhileABookingIsNotSavedYet()
+        Using H As New Harness
+            SetReg("AutoSync", "True")
+            Dim M As FmMain = Setup(H)
+            Dim Sync As Object = GetType(FmMain).GetField("_CalSync", Flags).GetValue(M)
+            Dim Paused As Threading.ManualResetEvent = Sync.GetType.GetField("Paused", Flags).GetValue(Sync)
+            Dim T As Threading.Thread = Sync.GetType.GetField("T", Flags).GetValue(Sync)
+            Try
+                M.DInfo.Appointments.Add(Today.AddHours(9), Today.AddHours(10), "Ann Able - Session")
+                Paused.Set()
+                Harness.Pump(Function() Not Paused.WaitOne(0))
+                Harness.Pump(Function() Not T.IsAlive OrElse (T.ThreadState And Threading.ThreadState.WaitSleepJoin) <> 0)
+                Dim At = Function(Hour As Integer) "#" & Today.AddHours(Hour).ToString("MM/dd/yyyy HH:mm:ss") & "#"
+                DC.Execute("Insert into Appointments (Subject, StartDateTime, EndDateTime, OwnerKey, DataKey) values ('Bob Best - Session', " & At(12) & ", " & At(13) & ", '1', '7')")
+                Paused.Set()
+                Harness.Pump(Function() M.DInfo.Appointments.Count = 2)
+                Assert.Equal("Bob Best - Session", M.DInfo.Appointments(1).Subject)
+            Finally
+                T.Abort()
             End Try
         End Using
     End Sub
