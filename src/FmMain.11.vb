@@ -345,9 +345,9 @@ Partial Class FmMain
         Str = "Select MembershipId, StartDate, Description, Fee from Membership where ClientId = " & C.ClientId.ToString
         StrArr(0) = Str
         StrArr(1) = " and StartDate <= #"
-        StrArr(2) = CType(Now, String)
+        StrArr(2) = Microsoft.VisualBasic.Format(Now, "MM\/dd\/yyyy HH\:mm\:ss")
         StrArr(3) = "# and EndDate >= #"
-        StrArr(4) = CType(Now, String)
+        StrArr(4) = Microsoft.VisualBasic.Format(Now, "MM\/dd\/yyyy HH\:mm\:ss")
         StrArr(5) = "# "
         Str = String.Concat(StrArr)
 
@@ -429,6 +429,7 @@ Partial Class FmMain
             InvOrd.Close()
             Mbr.MoveNext()
         Loop
+        Mbr.Close()
     End Sub
     Private Function GetInvoiceStatus(ByVal S As String) As String
         If S = "P" Then
