@@ -1624,7 +1624,7 @@ ExitFunction:
             ' Weekday-only daily series: drop the partial first and last weeks, keep 5 of every 7
             ' days, then add back the weekdays of the two partial weeks. Example, Mon 1st to Fri
             ' 12th: 12-6-6=0, then 0+5+5=10.
-            Count = R.RangeEndDate.Subtract(R.RangeStartDate).Days + 1
+            Count = R.RangeEndDate.Date.Subtract(R.RangeStartDate.Date).Days + 1
             If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekday Then
                 Count = Count - (7 - R.RangeStartDate.DayOfWeek)
                 Count = Count - (R.RangeEndDate.DayOfWeek + 1)
@@ -1633,9 +1633,9 @@ ExitFunction:
                 Count += IIf(R.RangeEndDate.DayOfWeek = DayOfWeek.Saturday, 5, R.RangeEndDate.DayOfWeek)
                 Return Count
             Else
-                ' Example: the 1st to the 10th with interval 3 gives 10\3+1=4, that is the 1st,
-                ' 4th, 7th and 10th.
-                Return Count \ R.PatternInterval + 1
+                ' Example: the 1st to the 10th with interval 3 gives (10-1)\3+1=4, that is the
+                ' 1st, 4th, 7th and 10th.
+                Return (Count - 1) \ R.PatternInterval + 1
             End If
         End If
 

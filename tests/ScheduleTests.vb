@@ -281,6 +281,38 @@ Public Class ScheduleTests
         End Using
     End Sub
 
+    ' The item priced, and Ann and Bob buying these numbers of it.
+    Private Shared Sub Buy(ByVal Ann As Integer, ByVal Bob As Integer)
+        DC.Execute("Update ItemPrices set Price = 50")
+        For Each C As Integer In {1, 2}
+            DC.Execute("Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, [DateTime], Description, Price, Quantity, Tax) values (" & C & ", " & C &
+                       ", " & Value("Select ItemId from Items") & ", 1, #1/1/2026#, 'Bought', 50, " & If(C = 1, Ann, Bob) & ", 0)")
+        Next
+    End Sub
+
+    ' A daily session from midnight today to the ninth day after is ten sessions, as many as Ann bought.
+    <Fact>
+    Public Sub ADailySeriesEndingOnADateCountsItsDays()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H)
+            SetReg("SchedulePrompt", "False")
+            Buy(10, 0)
+            H.Reply(Answer(Of FmSchedule)(Sub(S)
+                S.CmItems.SelectedIndex = 0 : S.CmClients.SelectedIndex = 0 : S.CmTime.Value = Today
+                H.Reply(Answer(Of FmRecurrence)(Sub(R)
+                    R.GPatternFrequency.Value = "Daily" : R.GPatternDaysOfWeek_Daily.Value = "Every" : R.EnPatternIntervalDaily.Value = "1"
+                    R.GRangeLimit.Value = "End by" : R.CmEndDateRange.Value = Today.AddDays(9)
+                    R.PBOk.PerformClick()
+                End Sub))
+                S.PBEditRecurrence.PerformClick()
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "New")
+            Assert.Equal(10, Shown(M).Count)
+            Assert.Equal({"FmSchedule", "FmRecurrence"}, H.Messages)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CancelFeeStatusChargesTheFeeAndMarksTheSession()
         Using H As New Harness
