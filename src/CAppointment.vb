@@ -1731,9 +1731,11 @@ ExitFunction:
                         If NextApp Is Nothing = False Then C = New CAppointment(NextApp, DialogStatus.UNKNOWN)
                     Loop
                 End If
+                ' A removed slot is taken off the whole-series count only; the walk up to EndDate
+                ' has already skipped it.
                 For Each V As Appointment In R.Variances
                     If V.IsRemoved Then
-                        Count -= 1
+                        If EndDate = "1/1/2099" Then Count -= 1
                     ElseIf V.DataKey <> Me.A.DataKey Then
                         Count -= 1
                         S = "Select ClientId from AppointmentClients where ClientId = " & ClientId.ToString

@@ -290,6 +290,35 @@ Public Class ScheduleTests
         Next
     End Sub
 
+    Private Shared ReadOnly AnnShortOne As Predicate(Of String) = Function(T) T.StartsWith("Ann Able is scheduled for more") AndAlso T.Contains(" short 1 ")
+
+    ' A weekly class for four weeks; Ann leaves it from the third week, and the fourth week's class is called off.
+    ' The first two classes were hers: with two bought, one more class is one too many.
+    <Fact>
+    Public Sub AClassCalledOffIsNotTakenOffAClientWhoLeftTheSeriesBefore()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H, "C")
+            Buy(100, 100)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            NextDay(M, 14)
+            H.Reply(Choose("All Occurances"), Answer(Of FmSchedule)(Sub(S)
+                H.Reply(MsgBoxResult.Yes)
+                S.LBClients.SelectedIndex = 0
+                S.PBRemove.PerformClick()
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "Edit")
+            NextDay(M, 7)
+            H.Reply(Choose("Single Occurance"))
+            Menu(M, M.DDay, Slot(9), "Delete")
+            DC.Execute("Update Purchases set Quantity = 2 where ClientId = 1")
+            H.Reply(Book(H))
+            Menu(M, M.DDay, Slot(11), "New")
+            Assert.Contains(H.Messages, AnnShortOne)
+        End Using
+    End Sub
+
     ' A daily session from midnight today to the ninth day after is ten sessions, as many as Ann bought.
     <Fact>
     Public Sub ADailySeriesEndingOnADateCountsItsDays()
