@@ -1732,16 +1732,17 @@ ExitFunction:
                     Loop
                 End If
                 ' A removed slot is taken off the whole-series count only; the walk up to EndDate
-                ' has already skipped it.
+                ' has already skipped it. A variance with a key of its own leaves the series count
+                ' once: a client in it is counted on the variance's own AppointmentClients row, and
+                ' a client not in it does not have that slot.
                 For Each V As Appointment In R.Variances
                     If V.IsRemoved Then
                         If EndDate = "1/1/2099" Then Count -= 1
-                    ElseIf V.DataKey <> Me.A.DataKey Then
-                        Count -= 1
+                    ElseIf V.DataKey <> App.DataKey Then
                         S = "Select ClientId from AppointmentClients where ClientId = " & ClientId.ToString
                         S += " and DataKey = '" & V.DataKey & "' "
                         DB.Open(S, Module1.DB)
-                        If DB.EOF Then Count -= 1
+                        If DB.EOF Then Count -= 1 Else Count -= 1
                         DB.Close()
                     End If
                 Next

@@ -292,6 +292,29 @@ Public Class ScheduleTests
 
     Private Shared ReadOnly AnnShortOne As Predicate(Of String) = Function(T) T.StartsWith("Ann Able is scheduled for more") AndAlso T.Contains(" short 1 ")
 
+    ' A weekly class for four weeks; Ann is taken off next week's class only, so three are hers. With three bought,
+    ' one more class is one too many.
+    <Fact>
+    Public Sub AClientTakenOffOneClassOfASeriesIsShortOnceTheOthersAreUsed()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H, "C")
+            Buy(100, 100)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            NextDay(M, 7)
+            H.Reply(Choose("Single Occurance"), Answer(Of FmSchedule)(Sub(S)
+                S.LBClients.SelectedIndex = 0
+                S.PBRemove.PerformClick()
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "Edit")
+            DC.Execute("Update Purchases set Quantity = 3 where ClientId = 1")
+            H.Reply(Book(H))
+            Menu(M, M.DDay, Slot(11), "New")
+            Assert.Contains(H.Messages, AnnShortOne)
+        End Using
+    End Sub
+
     ' A weekly class for four weeks; Ann leaves it from the third week, and the fourth week's class is called off.
     ' The first two classes were hers: with two bought, one more class is one too many.
     <Fact>
