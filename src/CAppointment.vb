@@ -551,13 +551,14 @@ ExitFunction:
     End Sub
 
     ''' <summary>
-    ''' Enrolment starts at this occurrence. In EDIT_SINGLE_RECURRING_DLG the end is set to
-    ''' 1/1/2099, which GetCount reads as the whole series; otherwise AppEndDate stays as the caller
-    ''' set it.
+    ''' Enrolment starts at this occurrence. In EDIT_SINGLE_RECURRING_DLG and EDIT_RECURRING_DLG
+    ''' the end is set to 1/1/2099, which GetCount reads as the whole series, so a client that
+    ''' RemoveClient ended in a series edit is enrolled again; otherwise AppEndDate stays as the
+    ''' caller set it.
     ''' </summary>
     Public Sub AddClient(ByRef C As CClient)
         C.AppStartDate = A.StartDateTime
-        If DStatus = DialogStatus.EDIT_SINGLE_RECURRING_DLG Then
+        If DStatus = DialogStatus.EDIT_SINGLE_RECURRING_DLG Or DStatus = DialogStatus.EDIT_RECURRING_DLG Then
             C.AppEndDate = "1/1/2099"
         End If
         Clients.Add(C)

@@ -249,7 +249,8 @@ Public Class ScheduleTests
         End Using
     End Sub
 
-    ' A class series edited: Ann unticked with No (she stays); Bob unticked, ticked and unticked again, with Yes.
+    ' A class series edited: Ann unticked with No (she stays); Bob unticked, ticked and unticked again, with Yes;
+    ' then, in the dialog opened again, ticked, unticked with Yes and ticked again (he is back).
     <Fact>
     Public Sub UntickingAClassClientInASeriesFollowsTheAnswer()
         Using H As New Harness
@@ -273,11 +274,18 @@ Public Class ScheduleTests
                 End Sub))
                 S.PBAdd.PerformClick()
                 Listed.Add(S.LBClients.Items.Count)
+                H.Reply(Answer(Of FmAddClients)(Sub(A)
+                    H.Reply(MsgBoxResult.Yes)
+                    For Each Tick As Boolean In {True, False, True} : A.LBClients.SetItemChecked(1, Tick) : Next
+                    A.PBOk.PerformClick()
+                End Sub))
+                S.PBAdd.PerformClick()
+                Listed.Add(S.LBClients.Items.Count)
                 S.PBCancel.PerformClick()
             End Sub))
             Menu(M, M.DDay, Slot(9), "Edit")
             Assert.True(Ticked)
-            Assert.Equal({2, 1}, Listed)
+            Assert.Equal({2, 1, 2}, Listed)
         End Using
     End Sub
 
