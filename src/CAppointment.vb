@@ -551,13 +551,14 @@ ExitFunction:
     End Sub
 
     ''' <summary>
-    ''' Enrolment starts at this occurrence. In EDIT_SINGLE_RECURRING_DLG the end is set to
-    ''' 1/1/2099, which GetCount reads as the whole series; otherwise AppEndDate stays as the caller
-    ''' set it.
+    ''' Enrolment starts at this occurrence. In EDIT_SINGLE_RECURRING_DLG and EDIT_RECURRING_DLG
+    ''' the end is set to 1/1/2099, which GetCount reads as the whole series, so a client that
+    ''' RemoveClient ended in a series edit is enrolled again; otherwise AppEndDate stays as the
+    ''' caller set it.
     ''' </summary>
     Public Sub AddClient(ByRef C As CClient)
         C.AppStartDate = A.StartDateTime
-        If DStatus = DialogStatus.EDIT_SINGLE_RECURRING_DLG Then
+        If DStatus = DialogStatus.EDIT_SINGLE_RECURRING_DLG Or DStatus = DialogStatus.EDIT_RECURRING_DLG Then
             C.AppEndDate = "1/1/2099"
         End If
         Clients.Add(C)
@@ -1624,7 +1625,7 @@ ExitFunction:
             ' Weekday-only daily series: drop the partial first and last weeks, keep 5 of every 7
             ' days, then add back the weekdays of the two partial weeks. Example, Mon 1st to Fri
             ' 12th: 12-6-6=0, then 0+5+5=10.
-            Count = R.RangeEndDate.Subtract(R.RangeStartDate).Days + 1
+            Count = R.RangeEndDate.Date.Subtract(R.RangeStartDate.Date).Days + 1
             If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekday Then
                 Count = Count - (7 - R.RangeStartDate.DayOfWeek)
                 Count = Count - (R.RangeEndDate.DayOfWeek + 1)
@@ -1633,9 +1634,9 @@ ExitFunction:
                 Count += IIf(R.RangeEndDate.DayOfWeek = DayOfWeek.Saturday, 5, R.RangeEndDate.DayOfWeek)
                 Return Count
             Else
-                ' Example: the 1st to the 10th with interval 3 gives 10\3+1=4, that is the 1st,
-                ' 4th, 7th and 10th.
-                Return Count \ R.PatternInterval + 1
+                ' Example: the 1st to the 10th with interval 3 gives (10-1)\3+1=4, that is the
+                ' 1st, 4th, 7th and 10th.
+                Return (Count - 1) \ R.PatternInterval + 1
             End If
         End If
 
@@ -1731,15 +1732,18 @@ ExitFunction:
                         If NextApp Is Nothing = False Then C = New CAppointment(NextApp, DialogStatus.UNKNOWN)
                     Loop
                 End If
+                ' A removed slot is taken off the whole-series count only; the walk up to EndDate
+                ' has already skipped it. A variance with a key of its own leaves the series count
+                ' once: a client in it is counted on the variance's own AppointmentClients row, and
+                ' a client not in it does not have that slot.
                 For Each V As Appointment In R.Variances
                     If V.IsRemoved Then
-                        Count -= 1
-                    ElseIf V.DataKey <> Me.A.DataKey Then
-                        Count -= 1
+                        If EndDate = "1/1/2099" Then Count -= 1
+                    ElseIf V.DataKey <> App.DataKey Then
                         S = "Select ClientId from AppointmentClients where ClientId = " & ClientId.ToString
                         S += " and DataKey = '" & V.DataKey & "' "
                         DB.Open(S, Module1.DB)
-                        If DB.EOF Then Count -= 1
+                        If DB.EOF Then Count -= 1 Else Count -= 1
                         DB.Close()
                     End If
                 Next

@@ -249,7 +249,8 @@ Public Class ScheduleTests
         End Using
     End Sub
 
-    ' A class series edited: Ann unticked with No (she stays); Bob unticked, ticked and unticked again, with Yes.
+    ' A class series edited: Ann unticked with No (she stays); Bob unticked, ticked and unticked again, with Yes;
+    ' then, in the dialog opened again, ticked, unticked with Yes and ticked again (he is back).
     <Fact>
     Public Sub UntickingAClassClientInASeriesFollowsTheAnswer()
         Using H As New Harness
@@ -273,11 +274,102 @@ Public Class ScheduleTests
                 End Sub))
                 S.PBAdd.PerformClick()
                 Listed.Add(S.LBClients.Items.Count)
+                H.Reply(Answer(Of FmAddClients)(Sub(A)
+                    H.Reply(MsgBoxResult.Yes)
+                    For Each Tick As Boolean In {True, False, True} : A.LBClients.SetItemChecked(1, Tick) : Next
+                    A.PBOk.PerformClick()
+                End Sub))
+                S.PBAdd.PerformClick()
+                Listed.Add(S.LBClients.Items.Count)
                 S.PBCancel.PerformClick()
             End Sub))
             Menu(M, M.DDay, Slot(9), "Edit")
             Assert.True(Ticked)
-            Assert.Equal({2, 1}, Listed)
+            Assert.Equal({2, 1, 2}, Listed)
+        End Using
+    End Sub
+
+    ' The item priced, and Ann and Bob buying these numbers of it.
+    Private Shared Sub Buy(ByVal Ann As Integer, ByVal Bob As Integer)
+        DC.Execute("Update ItemPrices set Price = 50")
+        For Each C As Integer In {1, 2}
+            DC.Execute("Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, [DateTime], Description, Price, Quantity, Tax) values (" & C & ", " & C &
+                       ", " & Value("Select ItemId from Items") & ", 1, #1/1/2026#, 'Bought', 50, " & If(C = 1, Ann, Bob) & ", 0)")
+        Next
+    End Sub
+
+    Private Shared ReadOnly AnnShortOne As Predicate(Of String) = Function(T) T.StartsWith("Ann Able is scheduled for more") AndAlso T.Contains(" short 1 ")
+
+    ' A weekly class for four weeks; Ann is taken off next week's class only, so three are hers. With three bought,
+    ' one more class is one too many.
+    <Fact>
+    Public Sub AClientTakenOffOneClassOfASeriesIsShortOnceTheOthersAreUsed()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H, "C")
+            Buy(100, 100)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            NextDay(M, 7)
+            H.Reply(Choose("Single Occurance"), Answer(Of FmSchedule)(Sub(S)
+                S.LBClients.SelectedIndex = 0
+                S.PBRemove.PerformClick()
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "Edit")
+            DC.Execute("Update Purchases set Quantity = 3 where ClientId = 1")
+            H.Reply(Book(H))
+            Menu(M, M.DDay, Slot(11), "New")
+            Assert.Contains(H.Messages, AnnShortOne)
+        End Using
+    End Sub
+
+    ' A weekly class for four weeks; Ann leaves it from the third week, and the fourth week's class is called off.
+    ' The first two classes were hers: with two bought, one more class is one too many.
+    <Fact>
+    Public Sub AClassCalledOffIsNotTakenOffAClientWhoLeftTheSeriesBefore()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H, "C")
+            Buy(100, 100)
+            H.Reply(Book(H, 4))
+            Menu(M, M.DDay, Slot(9), "New")
+            NextDay(M, 14)
+            H.Reply(Choose("All Occurances"), Answer(Of FmSchedule)(Sub(S)
+                H.Reply(MsgBoxResult.Yes)
+                S.LBClients.SelectedIndex = 0
+                S.PBRemove.PerformClick()
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "Edit")
+            NextDay(M, 7)
+            H.Reply(Choose("Single Occurance"))
+            Menu(M, M.DDay, Slot(9), "Delete")
+            DC.Execute("Update Purchases set Quantity = 2 where ClientId = 1")
+            H.Reply(Book(H))
+            Menu(M, M.DDay, Slot(11), "New")
+            Assert.Contains(H.Messages, AnnShortOne)
+        End Using
+    End Sub
+
+    ' A daily session from midnight today to the ninth day after is ten sessions, as many as Ann bought.
+    <Fact>
+    Public Sub ADailySeriesEndingOnADateCountsItsDays()
+        Using H As New Harness
+            Dim M As FmMain = Setup(H)
+            SetReg("SchedulePrompt", "False")
+            Buy(10, 0)
+            H.Reply(Answer(Of FmSchedule)(Sub(S)
+                S.CmItems.SelectedIndex = 0 : S.CmClients.SelectedIndex = 0 : S.CmTime.Value = Today
+                H.Reply(Answer(Of FmRecurrence)(Sub(R)
+                    R.GPatternFrequency.Value = "Daily" : R.GPatternDaysOfWeek_Daily.Value = "Every" : R.EnPatternIntervalDaily.Value = "1"
+                    R.GRangeLimit.Value = "End by" : R.CmEndDateRange.Value = Today.AddDays(9)
+                    R.PBOk.PerformClick()
+                End Sub))
+                S.PBEditRecurrence.PerformClick()
+                S.PBOk.PerformClick()
+            End Sub))
+            Menu(M, M.DDay, Slot(9), "New")
+            Assert.Equal(10, Shown(M).Count)
+            Assert.Equal({"FmSchedule", "FmRecurrence"}, H.Messages)
         End Using
     End Sub
 
