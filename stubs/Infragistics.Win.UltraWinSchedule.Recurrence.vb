@@ -182,7 +182,7 @@ Namespace Infragistics.Win.UltraWinSchedule
                 Return mRangeStart
             End Get
             Set(value As Date)
-                SetP(mRangeStart, value)
+                SetP(mRangeStart, value.Date)
             End Set
         End Property
 
