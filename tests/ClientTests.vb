@@ -251,21 +251,29 @@ Public Class ClientTests
         End Using
     End Sub
 
+    ' The booking dialog's replies for a series of the first item with the first staff member at Start: the recurrence
+    ' dialog is filled by Pattern, then confirmed.
+    Private Shared Function Series(ByVal Start As Date, ByVal Pattern As Action(Of FmRecurrence)) As Object()
+        Return {Dlg(Of FmSchedule)(Sub(F)
+                    F.CmItems.SelectedIndex = 0 : F.CmStaff.SelectedIndex = 0 : F.CmTime.Value = Start
+                    F.PBEditRecurrence.PerformClick()
+                    F.PBOk.PerformClick()
+                End Sub),
+                Dlg(Of FmRecurrence)(Sub(F)
+                    Pattern(F)
+                    F.PBOk.PerformClick()
+                End Sub)}
+    End Function
+
     <Fact>
     Public Sub ClassEnrolmentAndRemovalFromThisOrFutureOccurrences()
         Using H As New Harness
             Dim M As FmMain = H.Login()
             Item("Spin", "C", 0)
             Dim Start As Date = Today.AddDays(1).AddHours(9)
-            H.Reply(Dlg(Of FmSchedule)(Sub(F)
-                F.CmItems.SelectedIndex = 0 : F.CmStaff.SelectedIndex = 0 : F.CmTime.Value = Start
-                F.PBEditRecurrence.PerformClick()
-                F.PBOk.PerformClick()
-            End Sub),
-                    Dlg(Of FmRecurrence)(Sub(F)
+            H.Reply(Series(Start, Sub(F)
                 F.GPatternFrequency.Value = "Daily" : F.GPatternDaysOfWeek_Daily.Value = "Every" : F.EnPatternIntervalDaily.Value = "1"
                 F.GRangeLimit.Value = "End after" : F.EnRangeMaxOccurrences.Value = "4"
-                F.PBOk.PerformClick()
             End Sub))
             M.DInfo.DisplayAppointmentDialog(Start, Start.AddHours(1), False, M.DInfo.Owners(1))
             M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(1))
@@ -299,16 +307,10 @@ Public Class ClientTests
             Dim M As FmMain = ClientPage(H, Sub() Item("Session", "S", 0))
             Dim Start As Date = New Date(Today.Year, Today.Month, 15).AddMonths(1).AddHours(9)
             M.TBClient.PerformTabClick(M.TBClient.Tabs(3))
-            H.Reply(Dlg(Of FmSchedule)(Sub(F)
-                F.CmItems.SelectedIndex = 0 : F.CmStaff.SelectedIndex = 0 : F.CmTime.Value = Start
-                F.PBEditRecurrence.PerformClick()
-                F.PBOk.PerformClick()
-            End Sub),
-                    Dlg(Of FmRecurrence)(Sub(F)
+            H.Reply(Series(Start, Sub(F)
                 F.GPatternFrequency.Value = "Monthly" : F.GPatternType_Monthly.Value = "Day"
                 F.EnPatternDayOfMonthMonthly.Value = "15" : F.EnPatternIntervalExplicitMonthly.Value = "1"
                 F.GRangeLimit.Value = "End after" : F.EnRangeMaxOccurrences.Value = "3"
-                F.PBOk.PerformClick()
             End Sub))
             M.PBClientSchAdd.PerformClick()
             M.CmClientEnd.Value = Start.AddMonths(3)
