@@ -210,7 +210,7 @@ CREATE TABLE AppointmentStatus (
     PRIMARY KEY (DataKey, ClientId, StartDateTime)
 );
 
--- Tables the client merge (FmMain.16) moves rows in.
+-- Tables the client merge (FmMain.AdminPages) moves rows in.
 CREATE TABLE ClientTests (
     TestId INTEGER NOT NULL,
     TestCode VARCHAR(50) COLLATE NOCASE NOT NULL,
@@ -242,7 +242,7 @@ INSERT INTO Practitioner (Practitioner_Code, Practitioner_Name, PractitionerType
 -- The network row (WSFlag False) with the program's own reset value (FmStart.CheckNetwork).
 INSERT INTO ManageNetwork (NetworkCode, WSFlag) VALUES ('6E525354', 0);
 
--- List 1: height units (CClient, FmMain.8).
+-- List 1: height units (CClient, FmMain.CalendarAndClientInfo).
 INSERT INTO ListCode (ListCode, Code, Description, LanguageCode, SubList, Conversion, [Default])
     VALUES (1, 1, 'Inches', 0, 0, 1, -1);
 INSERT INTO ListCode (ListCode, Code, Description, LanguageCode, SubList, Conversion, [Default])
