@@ -830,7 +830,7 @@ ExitFunction:
 
         'Daily pattern
         If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Daily Then
-            If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekday Then
+            If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
                 Ord = GetPrevDayofWeek(CDate(A.StartDateTime.AddDays(-1)).DayOfWeek, R.PatternDaysOfWeek)
             Else
                 Ord = R.PatternInterval * -1
@@ -852,7 +852,7 @@ ExitFunction:
         'Monthly Pattern
         If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Monthly Then
             'By weekday and ordinal number
-            If R.PatternType = UltraWinSchedule.RecurrencePatternType.Ordinal Then
+            If R.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
                 DR.StartDateTime = A.StartDateTime.AddMonths(R.PatternInterval * -1)
                 DR.EndDateTime = A.EndDateTime.AddMonths(R.PatternInterval * -1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
@@ -886,7 +886,7 @@ ExitFunction:
 
         'Yearly Pattern
         If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Yearly Then
-            If R.PatternType = UltraWinSchedule.RecurrencePatternType.Ordinal Then
+            If R.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
                 DR.StartDateTime = A.StartDateTime.AddYears(-1)
                 DR.EndDateTime = A.EndDateTime.AddYears(-1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
@@ -1046,7 +1046,7 @@ ExitFunction:
 
         'Daily pattern
         If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Daily Then
-            If Root.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekday Then
+            If Root.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
                 Ord = GetNextDayofWeek(SDate.AddDays(1).DayOfWeek, Root.PatternDaysOfWeek)
             Else
                 Ord = Root.PatternInterval
@@ -1074,7 +1074,7 @@ ExitFunction:
         'Monthly Pattern
         If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Monthly Then
             'By weekday and ordinal number
-            If Root.PatternType = UltraWinSchedule.RecurrencePatternType.Ordinal Then
+            If Root.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
                 DR.StartDateTime = SDate.AddMonths(Root.PatternInterval)
                 DR.EndDateTime = EDate.AddMonths(Root.PatternInterval)
                 ' Subtracting Day-1 days moves to the 1st of the month. For example, the 17th
@@ -1117,7 +1117,7 @@ ExitFunction:
 
         'Yearly Pattern
         If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Yearly Then
-            If Root.PatternType = UltraWinSchedule.RecurrencePatternType.Ordinal Then
+            If Root.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
                 DR.StartDateTime = SDate.AddYears(1)
                 DR.EndDateTime = EDate.AddYears(1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
@@ -1157,10 +1157,10 @@ ExitFunction:
 
         ' Both limits are enforced by date only: an occurrence whose date passes RangeEndDate ends
         ' the series.
-        If Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.None Then
-        ElseIf Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.MaxOccurrences Then
+        If Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.NoLimit Then
+        ElseIf Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
             If DR.StartDateTime.Date > Root.RangeEndDate.Date Then DR = Nothing
-        ElseIf Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.EndByDate Then
+        ElseIf Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate Then
             If DR.StartDateTime.Date > Root.RangeEndDate Then DR = Nothing
         End If
 
@@ -1205,7 +1205,7 @@ ExitFunction:
             End If
         End If
 
-        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.None Then
+        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.NoLimit Then
             Return Nothing
         Else
             DR.StartDateTime = A.StartDateTime
@@ -1225,19 +1225,19 @@ ExitFunction:
     End Function
 
     ''' <summary>
-    ''' Returns 1–7, counting Start itself as 1, up to the first day in the pattern. Both Weekday
-    ''' and Weekend together match any day. For example, from Saturday with a Monday pattern: Sat 1,
+    ''' Returns 1–7, counting Start itself as 1, up to the first day in the pattern. Both Weekdays
+    ''' and WeekendDays together match any day. For example, from Saturday with a Monday pattern: Sat 1,
     ''' Sun 2, Mon 3.
     ''' </summary>
     Private Function GetNextDayofWeek(ByVal Start As DayOfWeek, ByVal P As RecurrencePatternDaysOfWeek) As Int16
         Dim DOW As DayOfWeek = Start
         Dim Ord As Integer = 1
         Do While Ord <> 8
-            If P = RecurrencePatternDaysOfWeek.Weekday + RecurrencePatternDaysOfWeek.Weekend Then
+            If P = RecurrencePatternDaysOfWeek.Weekdays + RecurrencePatternDaysOfWeek.WeekendDays Then
                 Return Ord
-            ElseIf (P And RecurrencePatternDaysOfWeek.Weekday) = RecurrencePatternDaysOfWeek.Weekday And DOW > 0 And DOW < 6 Then
+            ElseIf (P And RecurrencePatternDaysOfWeek.Weekdays) = RecurrencePatternDaysOfWeek.Weekdays And DOW > 0 And DOW < 6 Then
                 Return Ord
-            ElseIf (P And RecurrencePatternDaysOfWeek.Weekend) = RecurrencePatternDaysOfWeek.Weekend _
+            ElseIf (P And RecurrencePatternDaysOfWeek.WeekendDays) = RecurrencePatternDaysOfWeek.WeekendDays _
                         And (DOW = DayOfWeek.Saturday Or DOW = DayOfWeek.Sunday) Then
                 Return Ord
             ElseIf (P And RecurrencePatternDaysOfWeek.Sunday) = RecurrencePatternDaysOfWeek.Sunday And DOW = DayOfWeek.Sunday Then
@@ -1267,18 +1267,18 @@ ExitFunction:
     End Function
 
     ''' <summary>
-    ''' Counts backwards from -1. P is compared by equality, so only a single day, exactly Weekday,
-    ''' exactly Weekend, or both together can match.
+    ''' Counts backwards from -1. P is compared by equality, so only a single day, exactly Weekdays,
+    ''' exactly WeekendDays, or both together can match.
     ''' </summary>
     Private Function GetPrevDayofWeek(ByVal Start As DayOfWeek, ByVal P As RecurrencePatternDaysOfWeek) As Int16
         Dim DOW As DayOfWeek = Start
         Dim Ord As Integer = -1
         Do While Ord <> -8
-            If P = RecurrencePatternDaysOfWeek.Weekday + RecurrencePatternDaysOfWeek.Weekend Then
+            If P = RecurrencePatternDaysOfWeek.Weekdays + RecurrencePatternDaysOfWeek.WeekendDays Then
                 Return Ord
-            ElseIf P = RecurrencePatternDaysOfWeek.Weekday And DOW > 0 And DOW < 6 Then
+            ElseIf P = RecurrencePatternDaysOfWeek.Weekdays And DOW > 0 And DOW < 6 Then
                 Return Ord
-            ElseIf P = RecurrencePatternDaysOfWeek.Weekend _
+            ElseIf P = RecurrencePatternDaysOfWeek.WeekendDays _
                         And (DOW = DayOfWeek.Saturday Or DOW = DayOfWeek.Sunday) Then
                 Return Ord
             ElseIf P = RecurrencePatternDaysOfWeek.Sunday And DOW = DayOfWeek.Sunday Then
@@ -1383,7 +1383,7 @@ ExitFunction:
                         ' The series now ends 5 hours after this occurrence's start. Variances
                         ' starting at or after that end lose their rows and are flagged removed,
                         ' while this occurrence's own variance starts before it.
-                        R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.EndByDate
+                        R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
                         R.RangeEndDate = Me.A.StartDateTime.AddHours(5)
                         If Recurrence Is Nothing Then
                             ' The changed recurrence is written back to whichever appointment owns
@@ -1605,8 +1605,8 @@ ExitFunction:
 
     ''' <summary>
     ''' Number of occurrences in the series. An unlimited series returns 9999999, which GetCount and
-    ''' CheckIfPurchased treat as a sentinel. A MaxOccurrences series returns its stored maximum,
-    ''' and EndByDate is computed below.
+    ''' CheckIfPurchased treat as a sentinel. A LimitByNumberOfOccurrences series returns its stored maximum,
+    ''' and LimitByDate is computed below.
     ''' </summary>
     Private Function GetRecurrenceCount(ByRef R As AppointmentRecurrence) As Long
         Dim Complete As Boolean
@@ -1614,9 +1614,9 @@ ExitFunction:
         Dim DR As CDateRange
 
 
-        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.None Then
+        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.NoLimit Then
             Return 9999999
-        ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.MaxOccurrences Then
+        ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
             Return R.RangeMaxOccurrences
         End If
 
@@ -1626,7 +1626,7 @@ ExitFunction:
             ' days, then add back the weekdays of the two partial weeks. Example, Mon 1st to Fri
             ' 12th: 12-6-6=0, then 0+5+5=10.
             Count = R.RangeEndDate.Date.Subtract(R.RangeStartDate.Date).Days + 1
-            If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekday Then
+            If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
                 Count = Count - (7 - R.RangeStartDate.DayOfWeek)
                 Count = Count - (R.RangeEndDate.DayOfWeek + 1)
                 Count = Count - Count \ 7 * 2
@@ -1996,24 +1996,24 @@ AskUser:
 
         If IsRecurringAppointment = False Then Exit Sub
         R = RecurringAppointmentRoot.Recurrence
-        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.None Then
+        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.NoLimit Then
             NewA = CopyAppointment(A)
             NewA.OwnerKey = NewOwnerId
             NewA.Recurrence = CopyRecurrence(R)
             NewA.Recurrence.RangeStartDate = CDate(DDate).AddDays(1)
-            R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.EndByDate
+            R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
             R.RangeEndDate = DDate
-        ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.MaxOccurrences Then
+        ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
             NewA = CopyAppointment(A)
             NewA.OwnerKey = NewOwnerId
             NewA.Recurrence = CopyRecurrence(R)
             NewA.Recurrence.RangeStartDate = CDate(DDate).AddDays(1)
-            NewA.Recurrence.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.EndByDate
+            NewA.Recurrence.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
             NewA.Recurrence.RangeEndDate = R.RangeEndDate
-            R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.EndByDate
+            R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
             R.RangeEndDate = DDate
         Else
-            ' An EndByDate series ending on or before DDate has nothing to split off.
+            ' A LimitByDate series ending on or before DDate has nothing to split off.
             If R.RangeEndDate <= DDate Then
                 Exit Sub
             End If

@@ -1,6 +1,5 @@
 Imports MailBee.Pop3Mail
 Imports MailBee
-Imports manage.CDate
 Imports Infragistics.Win
 
 Partial Public Class FmMain

@@ -1,5 +1,4 @@
 Imports Microsoft.Win32
-Imports PdfExportNameSpace
 Imports DataDynamics.ActiveReports
 Imports DataDynamics.ActiveReports.Document
 Imports DataDynamics.ActiveReports.Export.Pdf

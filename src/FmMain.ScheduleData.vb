@@ -4,7 +4,7 @@ Partial Public Class FmMain
 
 
 
-    'Configures ADO.NET's DataAdaptor to match table schema,
+    'Configures ADO.NET's DataAdapter to match table schema,
     'including mappings and datatypes, for UPDATE statement
     Private Function GetUpdateCommand() As OleDb.OleDbCommand
         Dim command As New OleDb.OleDbCommand
@@ -104,7 +104,7 @@ Partial Public Class FmMain
     End Function
 
 
-    'Configures ADO.NET's DataAdaptor to match table schema,
+    'Configures ADO.NET's DataAdapter to match table schema,
     'including mappings and datatypes, for INSERT statement
     Public Function GetInsertCommand() As OleDb.OleDbCommand
         Dim command As New OleDb.OleDbCommand
@@ -149,7 +149,7 @@ Partial Public Class FmMain
     End Function
 
 
-    'Configures ADO.NET's DataAdaptor to match table schema,
+    'Configures ADO.NET's DataAdapter to match table schema,
     'including mappings and datatypes, for DELETE statement
     Private Function GetDeleteCommand() As OleDb.OleDbCommand
         Dim command As New OleDb.OleDbCommand

@@ -18,8 +18,6 @@ Namespace Infragistics.Win.UltraWinSchedule
         Weekdays = 62
         WeekendDays = 65
         AllDays = 127
-        Weekday = 62
-        Weekend = 65
     End Enum
 
     Public Enum RecurrencePatternFrequency
@@ -40,16 +38,12 @@ Namespace Infragistics.Win.UltraWinSchedule
     Public Enum RecurrencePatternType
         Explicit = 0
         Calculated = 1
-        Ordinal = 1
     End Enum
 
     Public Enum RecurrenceRangeLimit
         NoLimit = 0
         LimitByNumberOfOccurrences = 1
         LimitByDate = 2
-        None = 0
-        MaxOccurrences = 1
-        EndByDate = 2
     End Enum
 
     Public Enum RecurrenceEditType
@@ -73,7 +67,7 @@ Namespace Infragistics.Win.UltraWinSchedule
         Appearance
     End Enum
 
-    ' Same numbers as System.DayOfWeek, so code that means System.DayOfWeek compiles against it (notes 2.5).
+    ' Same numbers as System.DayOfWeek, so code that means System.DayOfWeek compiles against it.
     Public Enum DayOfWeek
         Sunday
         Monday
