@@ -320,7 +320,7 @@ ExitFunction:
     ''' their defaults, IsClass is false, and Staffs and Clients stay empty.
     ''' </summary>
     Public Sub New(ByRef App As Appointment, ByVal DStat As DialogStatus)
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim S As String
         A = App
         DStatus = DStat
@@ -338,15 +338,15 @@ ExitFunction:
         If A.IsVariance Then
             S = "Select DataKey from Appointments where RecurrenceId = '" & A.RecurrenceId.ToString & "' "
             S += "and StartDateTime = " & Format(A.StartDateTime, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#")
-            DB.Open(S, Module1.DB)
+            RS.Open(S, DB)
             ' When there is no stored key, the one on the appointment is kept.
-            If DB.EOF OrElse IsDBNull(DB.Fields("DataKey").value) Then
-            ElseIf Not DB.EOF AndAlso DB.Fields("DataKey").Value <> A.DataKey AndAlso A.IsRemoved = False Then
+            If RS.EOF OrElse IsDBNull(RS.Fields("DataKey").value) Then
+            ElseIf Not RS.EOF AndAlso RS.Fields("DataKey").Value <> A.DataKey AndAlso A.IsRemoved = False Then
                 'This is the "shredder" - the bad DataKey is replaced by the good one.
-                A.DataKey = DB.Fields("DataKey").Value
+                A.DataKey = RS.Fields("DataKey").Value
                 App.BindingListObject.row.acceptchanges()
             End If
-            DB.Close()
+            RS.Close()
         End If
         'end of timing dependent data correction
         '----------------------------------------
@@ -355,24 +355,24 @@ ExitFunction:
             S = "Select AppointmentData.ItemId, ItemCode, Name, AttendanceCode, MinSize, MaxSize from "
             S += "AppointmentData, Items where DataKey = '" & A.DataKey & "' and "
             S += "AppointmentData.ItemId = Items.ItemId "
-            DB.Open(S, Module1.DB)
-            If DB.EOF = False Then
-                ItemCode = DB.Fields("ItemCode").value
-                ItemId = DB.Fields("ItemId").value
-                SesName = DB.Fields("Name").value
-                AttCode = DB.Fields("AttendanceCode").value
-                MaxSize = DB.Fields("MaxSize").value
-                MinSize = DB.Fields("MinSize").value
+            RS.Open(S, DB)
+            If RS.EOF = False Then
+                ItemCode = RS.Fields("ItemCode").value
+                ItemId = RS.Fields("ItemId").value
+                SesName = RS.Fields("Name").value
+                AttCode = RS.Fields("AttendanceCode").value
+                MaxSize = RS.Fields("MaxSize").value
+                MinSize = RS.Fields("MinSize").value
             End If
-            DB.Close()
+            RS.Close()
             S = "Select Practitioner_Code from AppointmentStaff "
             S += "where DataKey = '" & A.DataKey & "'"
-            DB.Open(S, Module1.DB)
-            Do Until DB.EOF
-                Staffs.Add(DB.Fields("Practitioner_Code").value)
-                DB.MoveNext()
+            RS.Open(S, DB)
+            Do Until RS.EOF
+                Staffs.Add(RS.Fields("Practitioner_Code").value)
+                RS.MoveNext()
             Loop
-            DB.Close()
+            RS.Close()
             ' With no AppointmentStaff rows the owner becomes the only staff, so a loaded
             ' appointment always has at least one staff.
             If Staffs.Count = 0 Then Staffs.Add(A.OwnerKey)
@@ -383,16 +383,16 @@ ExitFunction:
             S = "Select distinct Client.ClientId, Name, AppointmentClients.StartDate, "
             S += "AppointmentClients.EndDate from AppointmentClients, Client where DataKey = '"
             S += A.DataKey & "' and Client.ClientId = AppointmentClients.ClientId order by Name"
-            DB.Open(S, Module1.DB)
-            Do Until DB.EOF
-                C = New CClient(DB.Fields("ClientId").Value)
+            RS.Open(S, DB)
+            Do Until RS.EOF
+                C = New CClient(RS.Fields("ClientId").Value)
                 C.GetAppStatusId(A.StartDateTime, A.DataKey)
-                C.AppStartDate = DB.Fields("StartDate").value
-                C.AppEndDate = DB.Fields("EndDate").value
+                C.AppStartDate = RS.Fields("StartDate").value
+                C.AppEndDate = RS.Fields("EndDate").value
                 Clients.Add(C)
-                DB.MoveNext()
+                RS.MoveNext()
             Loop
-            DB.Close()
+            RS.Close()
         End If
     End Sub
 
@@ -403,19 +403,19 @@ ExitFunction:
     ''' </summary>
     Public Function ClientIsInAppointment(ByVal ClientId As Long) As Boolean
         Dim S As String
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         S = "Select distinct Client.ClientId from AppointmentClients, Client where DataKey = '"
         S += A.DataKey & "' and Client.ClientId = " & ClientId.ToString
         S += " and AppointmentClients.ClientId = Client.ClientId "
         S += "and AppointmentClients.StartDate <= " & Format(A.StartDateTime, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#") & " and "
         S += "AppointmentClients.EndDate >= " & Format(A.StartDateTime, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#")
-        DB.Open(S, Module1.DB)
-        If DB.EOF Then
+        RS.Open(S, DB)
+        If RS.EOF Then
             ClientIsInAppointment = False
         Else
             ClientIsInAppointment = True
         End If
-        DB.Close()
+        RS.Close()
 
     End Function
 
@@ -599,7 +599,7 @@ ExitFunction:
     End Sub
 
     Public Sub SaveAppointment()
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim C As CClient
         Dim S As String
         Dim ST As CStaff
@@ -614,8 +614,8 @@ ExitFunction:
             If Not A.IsVariance Then
                 S = "Select ItemId from AppointmentData where DataKey = '"
                 S += A.DataKey & "' "
-                DB.Open(S, Module1.DB)
-                If DB.Fields("ItemId").value <> ItemId Then
+                RS.Open(S, DB)
+                If RS.Fields("ItemId").value <> ItemId Then
                     ForceVariance()
                 Else
                     For Each C In Clients
@@ -643,7 +643,7 @@ ExitFunction:
                     Next
                     Exit Sub
                 End If
-                DB.Close()
+                RS.Close()
             End If
         End If
 
@@ -682,13 +682,13 @@ ExitFunction:
             Else
                 S = "Select Max(cint(DataKey)) from AppointmentData"
             End If
-            DB.Open(S, Module1.DB)
-            If IsDBNull(DB.Fields(0).Value) Then
+            RS.Open(S, DB)
+            If IsDBNull(RS.Fields(0).Value) Then
                 A.DataKey = "1"
             Else
-                A.DataKey = CStr(CInt(DB.Fields(0).Value) + 1)
+                A.DataKey = CStr(CInt(RS.Fields(0).Value) + 1)
             End If
-            DB.Close()
+            RS.Close()
         End If
 
         ' A single staff left after ClearStaff or AddStaff becomes the owner. Otherwise the staff
@@ -772,8 +772,6 @@ ExitFunction:
     ''' </summary>
     Public Sub RemoveClient(ByRef C As CClient)
         If C Is Nothing Then Exit Sub
-        ' This local shadows the DStatus field.
-        Dim DStatus As DialogStatus = GetStatus()
         If DStatus = DialogStatus.EDIT_RECURRING_DLG Then
             C.AppEndDate = A.StartDateTime.AddMinutes(-1)
         ElseIf DStatus = DialogStatus.EDIT_SINGLE_RECURRING_DLG Then
@@ -1028,7 +1026,7 @@ ExitFunction:
     ''' the range limit. A variance counts from its original start with its current duration. For
     ''' example, a one-hour variance originally at 10:00 and moved to 14:00 steps from 10:00–11:00.
     ''' </summary>
-    Private Function GetNextAppointmentInternal(ByRef Root As AppointmentRecurrence, Optional ByVal SDate As Date = Nothing, Optional ByVal EDate As Date = Nothing, Optional ByVal IgnoreVariances As Boolean = False) As CDateRange
+    Private Function GetNextAppointmentInternal(ByRef R As AppointmentRecurrence, Optional ByVal SDate As Date = Nothing, Optional ByVal EDate As Date = Nothing, Optional ByVal IgnoreVariances As Boolean = False) As CDateRange
         Dim Ord As Integer
         Dim DR As New CDateRange
 
@@ -1041,42 +1039,42 @@ ExitFunction:
         End If
 
         ' The Nothing check comes after the defaults, so SDate and EDate are always filled even
-        ' when Root is missing.
-        If Root Is Nothing Then Return Nothing
+        ' when R is missing.
+        If R Is Nothing Then Return Nothing
 
         'Daily pattern
-        If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Daily Then
-            If Root.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
-                Ord = GetNextDayofWeek(SDate.AddDays(1).DayOfWeek, Root.PatternDaysOfWeek)
+        If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Daily Then
+            If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
+                Ord = GetNextDayofWeek(SDate.AddDays(1).DayOfWeek, R.PatternDaysOfWeek)
             Else
-                Ord = Root.PatternInterval
+                Ord = R.PatternInterval
             End If
             DR.StartDateTime = CDate(SDate.AddDays(Ord))
             DR.EndDateTime = CDate(EDate.AddDays(Ord))
         End If
 
         'Weekly Pattern
-        If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Weekly Then
+        If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Weekly Then
             ' Ord is the number of days to the next pattern day. If that stays within the same
             ' Sunday–Saturday week, no weeks are skipped; if it wraps, interval-1 whole weeks are
             ' added. Example, Tue+Thu every 2 weeks: from Tuesday the next is Thursday (Ord 2,
             ' 2+2<7). From Thursday, Ord 5 wraps (5+4≥7), becoming 12, the Tuesday of the week
             ' after next.
-            Ord = GetNextDayofWeek(SDate.AddDays(1).DayOfWeek, Root.PatternDaysOfWeek)
+            Ord = GetNextDayofWeek(SDate.AddDays(1).DayOfWeek, R.PatternDaysOfWeek)
             If Ord + CDate(SDate).DayOfWeek < 7 Then
             Else
-                Ord = Ord + ((Root.PatternInterval - 1) * 7)
+                Ord = Ord + ((R.PatternInterval - 1) * 7)
             End If
             DR.StartDateTime = CDate(SDate.AddDays(Ord))
             DR.EndDateTime = CDate(EDate.AddDays(Ord))
         End If
 
         'Monthly Pattern
-        If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Monthly Then
+        If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Monthly Then
             'By weekday and ordinal number
-            If Root.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
-                DR.StartDateTime = SDate.AddMonths(Root.PatternInterval)
-                DR.EndDateTime = EDate.AddMonths(Root.PatternInterval)
+            If R.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
+                DR.StartDateTime = SDate.AddMonths(R.PatternInterval)
+                DR.EndDateTime = EDate.AddMonths(R.PatternInterval)
                 ' Subtracting Day-1 days moves to the 1st of the month. For example, the 17th
                 ' minus 16 days is the 1st.
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
@@ -1084,14 +1082,14 @@ ExitFunction:
                 ' The -1 turns the 1-based count from GetNextDayofWeek into a day offset. For
                 ' example, if the 1st is a Wednesday and the pattern is the second Wednesday, Ord
                 ' is 0+7, which gives the 8th.
-                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, Root.PatternDaysOfWeek) - 1
-                If Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Second Then
+                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, R.PatternDaysOfWeek) - 1
+                If R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Second Then
                     Ord += 7
-                ElseIf Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Third Then
+                ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Third Then
                     Ord += 14
-                ElseIf Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Fourth Then
+                ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Fourth Then
                     Ord += 21
-                ElseIf Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Last Then
+                ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Last Then
                     ' For "Last", the fifth matching weekday is used when adding 28 stays within
                     ' the month's day count; otherwise the fourth is used. For example, an offset
                     ' of 0 in a 30-day month gives 28, which is not more than 30, so the 29th is
@@ -1106,30 +1104,30 @@ ExitFunction:
                 DR.EndDateTime = DR.EndDateTime.AddDays(Ord)
             Else
                 'By numerical date
-                DR.StartDateTime = SDate.AddMonths(Root.PatternInterval)
-                DR.EndDateTime = EDate.AddMonths(Root.PatternInterval)
+                DR.StartDateTime = SDate.AddMonths(R.PatternInterval)
+                DR.EndDateTime = EDate.AddMonths(R.PatternInterval)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth - 1)
-                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth - 1)
+                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth - 1)
             End If
         End If
 
         'Yearly Pattern
-        If Root.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Yearly Then
-            If Root.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
+        If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Yearly Then
+            If R.PatternType = UltraWinSchedule.RecurrencePatternType.Calculated Then
                 DR.StartDateTime = SDate.AddYears(1)
                 DR.EndDateTime = EDate.AddYears(1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, Root.PatternDaysOfWeek) - 1
-                If Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Second Then
+                Ord = GetNextDayofWeek(DR.StartDateTime.DayOfWeek, R.PatternDaysOfWeek) - 1
+                If R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Second Then
                     Ord += 7
-                ElseIf Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Third Then
+                ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Third Then
                     Ord += 14
-                ElseIf Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Fourth Then
+                ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Fourth Then
                     Ord += 21
-                ElseIf Root.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Last Then
+                ElseIf R.PatternOccurrenceOfDayInMonth = UltraWinSchedule.RecurrencePatternOccurrenceOfDayInMonth.Last Then
                     If (Ord + 28) > Date.DaysInMonth(DR.StartDateTime.Year, DR.StartDateTime.Month) Then
                         Ord += 21
                     Else
@@ -1143,8 +1141,8 @@ ExitFunction:
                 DR.EndDateTime = EDate.AddYears(1)
                 DR.StartDateTime = DR.StartDateTime.AddDays(DR.StartDateTime.Day * -1 + 1)
                 DR.EndDateTime = DR.EndDateTime.AddDays(DR.EndDateTime.Day * -1 + 1)
-                DR.StartDateTime = DR.StartDateTime.AddDays(Root.PatternDayOfMonth - 1)
-                DR.EndDateTime = DR.EndDateTime.AddDays(Root.PatternDayOfMonth - 1)
+                DR.StartDateTime = DR.StartDateTime.AddDays(R.PatternDayOfMonth - 1)
+                DR.EndDateTime = DR.EndDateTime.AddDays(R.PatternDayOfMonth - 1)
             End If
 
         End If
@@ -1157,25 +1155,25 @@ ExitFunction:
 
         ' Both limits are enforced by date only: an occurrence whose date passes RangeEndDate ends
         ' the series.
-        If Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.NoLimit Then
-        ElseIf Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
-            If DR.StartDateTime.Date > Root.RangeEndDate.Date Then DR = Nothing
-        ElseIf Root.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate Then
-            If DR.StartDateTime.Date > Root.RangeEndDate Then DR = Nothing
+        If R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.NoLimit Then
+        ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
+            If DR.StartDateTime.Date > R.RangeEndDate.Date Then DR = Nothing
+        ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate Then
+            If DR.StartDateTime.Date > R.RangeEndDate Then DR = Nothing
         End If
 
         ' A removed variance at the computed slot is skipped by recursing from that slot, so each
         ' run of consecutive removed occurrences adds one call level. A removed slot on the last
         ' range date ends the series.
         If Not DR Is Nothing And IgnoreVariances = False Then
-            Dim V As Appointment = Root.Variances.Item(DR.StartDateTime)
-            If V IsNot Nothing AndAlso V.IsRemoved AndAlso DR.StartDateTime.Date = Root.RangeEndDate Then
+            Dim V As Appointment = R.Variances.Item(DR.StartDateTime)
+            If V IsNot Nothing AndAlso V.IsRemoved AndAlso DR.StartDateTime.Date = R.RangeEndDate Then
                 DR = Nothing
             Else
                 If Not V Is Nothing AndAlso V.IsRemoved Then
                     Dim ST As Date = DR.StartDateTime
                     Dim ET As Date = DR.EndDateTime
-                    DR = GetNextAppointmentInternal(Root, ST, ET)
+                    DR = GetNextAppointmentInternal(R, ST, ET)
                 End If
             End If
         End If
@@ -1450,7 +1448,7 @@ ExitFunction:
     ''' opening the purchase form, still returns True whether or not anything was bought.
     ''' </summary>
     Public Function CheckIfPurchased(Optional ByRef SingleClient As CClient = Nothing, Optional ByVal AlwaysCheck As Boolean = False) As Boolean
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim F As FmPurchase
         Dim X As MsgBoxResult
         Dim S As String
@@ -1464,12 +1462,12 @@ ExitFunction:
         End If
 
         S = "Select Price from ItemPrices where Quantity = 1 and ItemId = " & ItemId.ToString
-        DB.Open(S, Module1.DB)
+        RS.Open(S, DB)
         'Don't check on free items or customized ones with no specific size.
-        If DB.Fields(0).Value = 0 Then
+        If RS.Fields(0).Value = 0 Then
             Return True
         End If
-        DB.Close()
+        RS.Close()
 
         For Each C As CClient In Clients
             'Find out if the combination Client/Item exists in the Purchases table
@@ -1480,13 +1478,13 @@ ExitFunction:
             S += "where Purchases.ItemId = ItemPrices.ItemId and Purchases.PriceId = "
             S += "ItemPrices.PriceId and ClientId = " & C.ClientId.ToString & " and "
             S += "ItemPrices.ItemId = " & ItemId.ToString
-            DB.Open(S, Module1.DB)
-            If DB.EOF OrElse IsDBNull(DB.Fields(0).Value) Then
+            RS.Open(S, DB)
+            If RS.EOF OrElse IsDBNull(RS.Fields(0).Value) Then
                 Q = 0
             Else
-                Q = DB.Fields(0).Value
+                Q = RS.Fields(0).Value
             End If
-            DB.Close()
+            RS.Close()
 
             ' Units on invoices whose InvoiceStatus is 'V' for this item, excluding items with
             ' code 'I', are taken off Q.
@@ -1498,11 +1496,11 @@ ExitFunction:
             S += "Purchases.InvoiceId and InvoiceStatus = 'V' and Purchases.ItemId = "
             S += ItemId.ToString
             S += " group by [Name], Items.ItemId order by [Name] "
-            DB.Open(S, Module1.DB)
-            If Not DB.EOF AndAlso Not IsDBNull(DB.Fields(1).value) Then
-                Q -= DB.Fields(1).Value
+            RS.Open(S, DB)
+            If Not RS.EOF AndAlso Not IsDBNull(RS.Fields(1).value) Then
+                Q -= RS.Fields(1).Value
             End If
-            DB.Close()
+            RS.Close()
 
             Used = 0
             If Q > 0 Then
@@ -1510,23 +1508,23 @@ ExitFunction:
                     & C.ClientId
                 S += " and DataKey in (Select DataKey from AppointmentData Where ItemId = "
                 S &= ItemId.ToString & ") "
-                DB.Open(S, Module1.DB)
-                If DB.EOF Then
+                RS.Open(S, DB)
+                If RS.EOF Then
                     Used = 0
                 Else
-                    Do Until DB.EOF
+                    Do Until RS.EOF
                         ' Every calendar appointment with a matching DataKey is counted. The Exit
                         ' For stops the scan for the current row only.
                         For Each App In FMain.DInfo.Appointments
-                            If App.DataKey = DB.Fields("DataKey").value Then
-                                Used += GetCount(App, C.ClientId, DB.Fields("EndDate").value)
+                            If App.DataKey = RS.Fields("DataKey").value Then
+                                Used += GetCount(App, C.ClientId, RS.Fields("EndDate").value)
                                 If Used >= Q Then Exit For
                             End If
                         Next
-                        DB.MoveNext()
+                        RS.MoveNext()
                     Loop
                 End If
-                DB.Close()
+                RS.Close()
             End If
 
             ' This appointment is added on top: 1 for a single appointment, or the full series
@@ -1681,17 +1679,17 @@ ExitFunction:
     End Function
 
     Public Function GetScheduleStatusCount(ByVal Sid As Int16, ByVal Cid As Long) As Long
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim S As String
         S = "Select ClientId from AppointmentStatus where DataKey = '" & A.DataKey
         S += "' and ClientId = " & Cid.ToString & " and StatusId = " & Sid.ToString
-        DB.Open(S, Module1.DB)
-        If DB.EOF Then
+        RS.Open(S, DB)
+        If RS.EOF Then
             GetScheduleStatusCount = 0
         Else
-            GetScheduleStatusCount = DB.RecordCount
+            GetScheduleStatusCount = RS.RecordCount
         End If
-        DB.Close()
+        RS.Close()
     End Function
 
     ''' <summary>
@@ -1701,7 +1699,7 @@ ExitFunction:
     ''' subtraction.
     ''' </summary>
     Private Function GetCount(ByRef App As Appointment, ByVal ClientId As Long, ByVal EndDate As Date) As Long
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim R As AppointmentRecurrence
         Dim NextApp As Appointment
         Dim S As String
@@ -1742,9 +1740,9 @@ ExitFunction:
                     ElseIf V.DataKey <> App.DataKey Then
                         S = "Select ClientId from AppointmentClients where ClientId = " & ClientId.ToString
                         S += " and DataKey = '" & V.DataKey & "' "
-                        DB.Open(S, Module1.DB)
-                        If DB.EOF Then Count -= 1 Else Count -= 1
-                        DB.Close()
+                        RS.Open(S, DB)
+                        If RS.EOF Then Count -= 1 Else Count -= 1
+                        RS.Close()
                     End If
                 Next
 
@@ -1752,9 +1750,9 @@ ExitFunction:
         End If
 
         S = "Select Count(ClientId) from AppointmentStatus where DataKey = '" & App.DataKey & "' and ClientId = " & ClientId.ToString & " and StatusId in (2,4,5) "
-        DB.Open(S, Module1.DB)
-        If Not IsDBNull(DB.Fields(0).Value) Then Count -= DB.Fields(0).Value
-        DB.Close()
+        RS.Open(S, DB)
+        If Not IsDBNull(RS.Fields(0).Value) Then Count -= RS.Fields(0).Value
+        RS.Close()
 
         Return Count
     End Function
@@ -1786,14 +1784,14 @@ ExitFunction:
     ''' </summary>
     Public Function CheckIfWorkHour() As Boolean
         Dim ST As CStaff
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim S As String
         Dim Working As Boolean
         Dim End1 As Date
         Dim Start1 As Date
         Dim CA As CAppointment
-        Dim Apps(7) As Date
-        Dim AppDates(7) As Date
+        Dim AppStarts(7) As Date
+        Dim AppEnds(7) As Date
         Dim Filled As Int16
         Dim I As Int16
         Dim App As Appointment = Nothing
@@ -1807,8 +1805,8 @@ ExitFunction:
             App = GetFirstAppointment()
             Filled = 0
             For I = 0 To 6
-                Apps(Filled) = CDate(App.StartDateTime)
-                AppDates(Filled) = CDate(App.EndDateTime)
+                AppStarts(Filled) = CDate(App.StartDateTime)
+                AppEnds(Filled) = CDate(App.EndDateTime)
                 CA = New CAppointment(App, DialogStatus.UNKNOWN)
                 App = CA.GetNextAppointment("1/1/2099")
                 If App Is Nothing Then Exit For
@@ -1824,8 +1822,8 @@ ExitFunction:
             End If
 
         Else
-            Apps(0) = A.StartDateTime
-            AppDates(0) = A.EndDateTime
+            AppStarts(0) = A.StartDateTime
+            AppEnds(0) = A.EndDateTime
             Filled = 1
         End If
 
@@ -1837,11 +1835,11 @@ ExitFunction:
                 'Look up the staff work hours
                 S = "Select StartHour, EndHour from PractitionerHours where PractitionerCode = "
                 ' WorkDay uses .NET DayOfWeek numbering, where 0 is Sunday.
-                S += ST.Id.ToString & " and WorkDay = " & CInt(Apps(I).DayOfWeek).ToString
-                DB.Open(S, Module1.DB)
+                S += ST.Id.ToString & " and WorkDay = " & CInt(AppStarts(I).DayOfWeek).ToString
+                RS.Open(S, DB)
                 'Incase the staff doesn't work one day of the week
                 'we need to ask if they still want to schedule it.
-                If DB.EOF Then
+                If RS.EOF Then
                     If Staffs.Count > 1 Then
                         If MsgBox("At least one staff member is not scheduled to work during this appointment. Do you want to schedule it anyway?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
                             CheckIfWorkHour = True
@@ -1860,16 +1858,16 @@ ExitFunction:
                     'Always set the working variable.. it stays true
                     Working = False
 
-                    Do Until DB.EOF
+                    Do Until RS.EOF
                         'Check the appointment hours against the work hours.
                         'The user is asked if the appointment
                         'is not fully contained within the work hours.
-                        Start1 = DB.Fields("StartHour").value
-                        End1 = DB.Fields("EndHour").value
-                        If Apps(I).TimeOfDay < Start1.TimeOfDay Then
+                        Start1 = RS.Fields("StartHour").value
+                        End1 = RS.Fields("EndHour").value
+                        If AppStarts(I).TimeOfDay < Start1.TimeOfDay Then
                             Working = False
                             GoTo AskUser
-                        ElseIf AppDates(I).TimeOfDay > End1.TimeOfDay Then
+                        ElseIf AppEnds(I).TimeOfDay > End1.TimeOfDay Then
                             Working = False
                             GoTo AskUser
                         Else
@@ -1877,7 +1875,7 @@ ExitFunction:
                             Exit Do
                         End If
                     Loop
-                    DB.Close()
+                    RS.Close()
                 End If
             Next
 
@@ -1987,7 +1985,7 @@ AskUser:
     ''' root, because R comes from RecurringAppointmentRoot.
     ''' </summary>
     Public Sub DivideRecurrence(ByVal DDate As Date, ByVal NewOwnerId As Long)
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim NewDKey As Long
         Dim NewApp As CAppointment
         Dim NewA As Appointment
@@ -2035,45 +2033,45 @@ AskUser:
         Else
             S = "Select Max(cint(DataKey)) from AppointmentData"
         End If
-        DB.Open(S, Module1.DB)
-        NewDKey = DB.Fields(0).Value + 1
+        RS.Open(S, DB)
+        NewDKey = RS.Fields(0).Value + 1
         NewA.DataKey = NewDKey
-        DB.Close()
+        RS.Close()
 
 
         S = "Select ClientId, DataKey, StartDate, EndDate from AppointmentClients where DataKey = '" & A.DataKey.ToString & "'"
-        DB.Open(S, Module1.DB)
-        Do Until DB.EOF
+        RS.Open(S, DB)
+        Do Until RS.EOF
             S = "Insert into AppointmentClients (ClientId, DataKey, StartDate, EndDate) Values ("
-            S += DB.Fields("ClientId").Value.ToString & ", '" & NewDKey.ToString & "', "
-            S += Format(DB.Fields("StartDate").Value, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#")
-            S += ", " & Format(DB.Fields("EndDate").Value, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#")
+            S += RS.Fields("ClientId").Value.ToString & ", '" & NewDKey.ToString & "', "
+            S += Format(RS.Fields("StartDate").Value, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#")
+            S += ", " & Format(RS.Fields("EndDate").Value, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#")
             S += ")"
             DC.Execute(S)
-            DB.MoveNext()
+            RS.MoveNext()
         Loop
-        DB.Close()
+        RS.Close()
 
         S = "Select DataKey, ItemId from AppointmentData where DataKey = '" & A.DataKey.ToString & "'"
-        DB.Open(S, Module1.DB)
-        Do Until DB.EOF
+        RS.Open(S, DB)
+        Do Until RS.EOF
             S = "Insert into AppointmentData (DataKey, ItemId) Values ('" & NewDKey.ToString
-            S += "', " & DB.Fields("ItemId").Value.ToString & ")"
+            S += "', " & RS.Fields("ItemId").Value.ToString & ")"
             DC.Execute(S)
-            DB.MoveNext()
+            RS.MoveNext()
         Loop
-        DB.Close()
+        RS.Close()
 
         S = "Select DataKey, Practitioner_Code from AppointmentStaff where DataKey = '" & A.DataKey.ToString & "'"
-        DB.Open(S, Module1.DB)
-        Do Until DB.EOF
+        RS.Open(S, DB)
+        Do Until RS.EOF
             S = "Insert into AppointmentStaff (DataKey, Practitioner_Code) Values ('" & NewDKey.ToString
             ' Every copied staff row carries NewOwnerId rather than the original practitioner.
             S += "', " & NewOwnerId.ToString & ")"
             DC.Execute(S)
-            DB.MoveNext()
+            RS.MoveNext()
         Loop
-        DB.Close()
+        RS.Close()
 
         FMain.DInfo.Appointments.Add(NewA)
 
@@ -2084,37 +2082,36 @@ AskUser:
     ''' <summary>
     ''' Counts status rows for this key and client whose start matches a live calendar appointment
     ''' with the same key. Rows whose time has no calendar appointment at all are deleted as a side
-    ''' effect. Inside this function "A" is the loop variable, while DataKey still reads the field
-    ''' A.
+    ''' effect.
     ''' </summary>
     Public Function GetTotalStatus(ByVal StatusId As Int16, ByVal ClientId As Long) As Long
-        Dim DB As New CADORecordset
+        Dim RS As New CADORecordset
         Dim S As String
-        Dim A As Appointment
+        Dim App As Appointment
         Dim AC As Infragistics.Win.UltraWinSchedule.AppointmentsSubsetCollection
         S = "Select StartDateTime from AppointmentStatus where DataKey = '" & DataKey.ToString
         S += "' and ClientId = " & ClientId.ToString & " and StatusId = "
         S += StatusId.ToString
-        DB.Open(S, Module1.DB)
+        RS.Open(S, DB)
         GetTotalStatus = 0
-        Do Until DB.EOF
-            AC = FMain.DInfo.GetAppointmentsInRange(DB.Fields(0).value, DB.Fields(0).value)
+        Do Until RS.EOF
+            AC = FMain.DInfo.GetAppointmentsInRange(RS.Fields(0).value, RS.Fields(0).value)
             If AC.Count = 0 Then
                 S = "Delete from AppointmentStatus where StartDateTime = "
-                S &= Format(DB.Fields(0).value, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#") & " and DataKey = '" & DataKey.ToString
+                S &= Format(RS.Fields(0).value, "\#MM\/dd\/yyyy hh\:mm\:ss tt\#") & " and DataKey = '" & DataKey.ToString
                 S += "' and ClientId = " & ClientId.ToString & " and StatusId = "
                 S += StatusId.ToString
                 DC.Execute(S)
             End If
-            For Each A In AC
-                If A.DataKey = DataKey AndAlso A.StartDateTime = DB.Fields(0).value AndAlso Not A.IsRemoved Then
+            For Each App In AC
+                If App.DataKey = DataKey AndAlso App.StartDateTime = RS.Fields(0).value AndAlso Not App.IsRemoved Then
                     GetTotalStatus += 1
                     Exit For
                 End If
             Next
-            DB.MoveNext()
+            RS.MoveNext()
         Loop
-        DB.Close()
+        RS.Close()
     End Function
 
     Public Sub SetDataKey(ByVal K As String)

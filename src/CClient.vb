@@ -626,15 +626,15 @@ SkipAppt:
     End Function
     Public Function GetHeight() As String
         Dim DR As New CADORecordset
-        Dim m_Height As String = Height.ToString
+        Dim HeightText As String = Height.ToString
         Dim SQL As String = "Select Description from ListCode where ListCode = 1 and LanguageCode = 0 and "
         SQL += "Code = " & HeightUnitsCode.ToString
         DR.Open(SQL, DB)
         If DR.EOF = False Then
-            m_Height += " " & DR.Fields(0).Value
+            HeightText += " " & DR.Fields(0).Value
         End If
         DR.Close()
-        Return m_Height
+        Return HeightText
     End Function
     Public Function GetEmail() As String
         Dim DR As New CADORecordset

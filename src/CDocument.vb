@@ -18,8 +18,8 @@ Public Class CDocument
     Public Function EmailDocument(ByVal ToAddress As String) As Boolean
         MailBee.SmtpMail.Smtp.LicenseKey = "YOUR-MAILBEE-LICENSE-KEY"
 
-        Dim Add As MailBee.Mime.EmailAddress
-        Dim Text As System.IO.FileStream
+        Dim Address As MailBee.Mime.EmailAddress
+        Dim FS As System.IO.FileStream
         Dim SMTP As New MailBee.SmtpMail.Smtp()
 
         'clear out the email settings.
@@ -29,17 +29,17 @@ Public Class CDocument
         Dim i As Integer = 0
         ' The file is opened read-only with ReadWrite sharing, so it can still be read while
         ' another process has it open.
-        Text = New System.IO.FileStream(PicPath & FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-        Dim sr As System.Text.StringBuilder = New System.Text.StringBuilder
-        sr.Length = 0
-        Dim NSR As New System.IO.StreamReader(Text)
-        NSR.BaseStream.Seek(0, IO.SeekOrigin.Begin)
+        FS = New System.IO.FileStream(PicPath & FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+        Dim Body As System.Text.StringBuilder = New System.Text.StringBuilder
+        Body.Length = 0
+        Dim SR As New System.IO.StreamReader(FS)
+        SR.BaseStream.Seek(0, IO.SeekOrigin.Begin)
         ' ReadLine drops line breaks, so the lines are joined with nothing between them before
         ' being sent as the HTML body.
-        Do While NSR.Peek() > -1
-            sr.Append(NSR.ReadLine)
+        Do While SR.Peek() > -1
+            Body.Append(SR.ReadLine)
         Loop
-        NSR.Close()
+        SR.Close()
 
 
         'set email options and send the email
@@ -66,14 +66,14 @@ Public Class CDocument
 
             Dim AdCollection As New MailBee.Mime.EmailAddressCollection
             If InStr(ToAddress, ",") = 0 Then
-                Add = New MailBee.Mime.EmailAddress(ToAddress)
+                Address = New MailBee.Mime.EmailAddress(ToAddress)
             Else
-                Add = New MailBee.Mime.EmailAddress(ToAddress.Substring(0, InStr(ToAddress, ",") - 1))
+                Address = New MailBee.Mime.EmailAddress(ToAddress.Substring(0, InStr(ToAddress, ",") - 1))
             End If
-            AdCollection.Add(Add)
+            AdCollection.Add(Address)
             SMTP.To = AdCollection
             SMTP.Subject = Me.DocName
-            SMTP.BodyHtmlText = sr.ToString
+            SMTP.BodyHtmlText = Body.ToString
 
 
             ' send it.

@@ -311,16 +311,16 @@ Public Class CReport
         'Get the Printer Margins for Winspool Device
         'P = Printer name ie: Epson
         'M = min margin to use (absolute min varies for different printers with 1/4 in a good bet
-        Dim HCC As IntPtr
+        Dim hDC As IntPtr
         Dim TM As Single
         Dim BM As Single
         Dim RM As Single
         Dim LM As Single
         ' If the printer's device context cannot be read, all four margins fall back to 0.25.
         Try
-            HCC = Pic.CreateDC("WINSPOOL", P.PrinterName, Nothing, Nothing)
-            Pic.GetHardMargins(HCC, LM, TM, RM, BM)
-            Pic.DeleteDC(HCC)
+            hDC = Pic.CreateDC("WINSPOOL", P.PrinterName, Nothing, Nothing)
+            Pic.GetHardMargins(hDC, LM, TM, RM, BM)
+            Pic.DeleteDC(hDC)
         Catch ex As Exception
             PS.Margins.Top = 0.25
             PS.Margins.Bottom = 0.25

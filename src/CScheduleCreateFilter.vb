@@ -21,7 +21,7 @@ Public Class CScheduleCreateFilter
         ' It makes sure that the updated child branch gets linked into the main tree and when the refresh is
         ' completed all the old child elements that were not used are uncreated.
         If TypeOf parent Is Infragistics.Win.UltraWinSchedule.DayView.HeadingAreaUIElement Then
-            Dim tCalIn As Infragistics.Win.UltraWinSchedule.UltraDayView = CType(parent.Control, Infragistics.Win.UltraWinSchedule.UltraDayView)
+            Dim tDayView As Infragistics.Win.UltraWinSchedule.UltraDayView = CType(parent.Control, Infragistics.Win.UltraWinSchedule.UltraDayView)
             Try
 
                 ' The buttons are rebuilt each time the heading's children are created, so they
@@ -29,7 +29,7 @@ Public Class CScheduleCreateFilter
                 ' x = 59. Any error is swallowed so the heading still draws.
                 Dim pB As New Infragistics.Win.ButtonUIElement(parent)
                 pB.Text = ">>"
-                pB.Rect = New Rectangle(tCalIn.Width - 42, 1, 25, 20)
+                pB.Rect = New Rectangle(tDayView.Width - 42, 1, 25, 20)
                 AddHandler pB.ElementClick, AddressOf PB_Click
                 parent.ChildElements.Add(pB)
 

@@ -456,7 +456,7 @@ Public Class FmItems
 
     Private Sub PBEditPrice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBEditPrice.Click
 
-        Dim EditPrice As New FmAddPrice, CanEdit As Boolean
+        Dim EditPrice As New FmAddPrice, QuantityChanged As Boolean
         Dim I As Integer
 
         If GRPrices.Row = -1 Or GRPrices.Splits(0).Rows.Count = 0 Then
@@ -474,8 +474,8 @@ Public Class FmItems
 
             ' If we are editing a new item, we may change the Quantity, otherwise,
             ' they must remove the price and re-add it.
-            CanEdit = (EditPrice.Sessions > 0 And EditPrice.Sessions <> GRPrices.Columns("Quantity").Value And (Not Item Is Nothing))
-            If CanEdit Then
+            QuantityChanged = (EditPrice.Sessions > 0 And EditPrice.Sessions <> GRPrices.Columns("Quantity").Value And (Not Item Is Nothing))
+            If QuantityChanged Then
                 MsgBox("The quantity can not be changed.  Remove the item and add it with the correct quantity.", , Security.Title)
             Else
                 If EditPrice.Sessions > 0 Then

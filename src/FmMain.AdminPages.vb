@@ -5,13 +5,13 @@ Imports Infragistics.Win
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub TBMain_ActiveTabChanging(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTabControl.ActiveTabChangingEventArgs) Handles PBAddMembership.ActiveTabChanging
+    Private Sub TBMain_ActiveTabChanging(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTabControl.ActiveTabChangingEventArgs) Handles TBMain.ActiveTabChanging
         If OnStart Then Exit Sub
-        If PBAddMembership.SelectedTab.Text = "Admin" Then
+        If TBMain.SelectedTab.Text = "Admin" Then
             If Not SavePage(TBAdmin.SelectedTab.Text) Then e.Cancel = True
-        ElseIf PBAddMembership.SelectedTab.Text = "Clients" Then
+        ElseIf TBMain.SelectedTab.Text = "Clients" Then
             If Not SavePage(TBClient.SelectedTab.Text) Then e.Cancel = True
-        ElseIf PBAddMembership.SelectedTab.Text = "Cash Register" Then
+        ElseIf TBMain.SelectedTab.Text = "Cash Register" Then
             If Not ChangeRegisterPage() Then e.Cancel = True
         End If
         ' Also check if they can go to this tab
@@ -56,9 +56,9 @@ Partial Public Class FmMain
     End Sub
     Private Function SaveCurrentPage() As Boolean
         Dim Rtn As Boolean = True
-        If PBAddMembership.SelectedTab.Text = "Admin" Then
+        If TBMain.SelectedTab.Text = "Admin" Then
             If Not SavePage(TBAdmin.SelectedTab.Text) Then Rtn = False
-        ElseIf PBAddMembership.SelectedTab.Text = "Clients" Then
+        ElseIf TBMain.SelectedTab.Text = "Clients" Then
             If Not SavePage(TBClient.SelectedTab.Text) Then Rtn = False
         End If
         Return Rtn
@@ -254,16 +254,16 @@ Partial Public Class FmMain
         ' Merge Purchases
         SQL = "Select * from Purchases where ClientId = " & SourceClientId.ToString
         Rsrc.Open(SQL, DB)
-        Dim NewPayId As Long
+        Dim NewPurchaseId As Long
         Do Until Rsrc.EOF
             SQL = "Select Max(PurchaseId) from Purchases where ClientId = " & DestinationClientId.ToString
             Rdst.Open(SQL, DB)
             If Rdst.EOF OrElse IsDBNull(Rdst.Fields(0).Value) Then
-                NewPayId = 0
-            Else : NewPayId = Rdst.Fields(0).Value + 1
+                NewPurchaseId = 0
+            Else : NewPurchaseId = Rdst.Fields(0).Value + 1
             End If
             SQL = "Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, InvoiceId, [DateTime], [Description], [Price], "
-            SQL += "[Quantity], Tax, MembershipDate) Values (" & NewPayId.ToString & ", " & DestinationClientId.ToString & ", "
+            SQL += "[Quantity], Tax, MembershipDate) Values (" & NewPurchaseId.ToString & ", " & DestinationClientId.ToString & ", "
             SQL += Rsrc.Fields("ItemId").valuetype & ", " & Rsrc.Fields("PriceId").ValueType & ", "
             SQL += Rsrc.Fields("InvoiceId").ValueType & ", " & Rsrc.Fields("DateTime").ValueType & ", "
             SQL += Rsrc.Fields("Description").ValueType & ", " & Rsrc.Fields("Price").valueType & ", "

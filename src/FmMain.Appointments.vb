@@ -19,14 +19,14 @@ Partial Public Class FmMain
 
 #Region " Calendar items "
 
-#Region " ABNewAppointment_Click "
+#Region " DInfo_BeforeDisplayAppointmentDialog "
     Private Sub DInfo_BeforeDisplayAppointmentDialog(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinSchedule.DisplayAppointmentDialogEventArgs) Handles DInfo.BeforeDisplayAppointmentDialog
         Dim mscheduleAppointment As CAppointment
         Dim App As Infragistics.Win.UltraWinSchedule.Appointment
         Dim DlgStat As DialogStatus
         Dim DForm As FmSchedule
         Dim Ndx As Integer
-        Dim IDate As String
+        Dim SavedDataKey As String
         Dim Owner As String
         Dim Ar As AppointmentRecurrence = Nothing
 
@@ -101,9 +101,9 @@ Partial Public Class FmMain
 
             DlgStat = DialogStatus.NEW_DLG
             mscheduleAppointment = New CAppointment(e.Appointment, DlgStat)
-            ' The current client is attached only when tab 1 of PBAddMembership and tab 3 of
+            ' The current client is attached only when tab 1 of TBMain and tab 3 of
             ' TBClient are both selected.
-            If PBAddMembership.SelectedTab.Index = 1 And TBClient.SelectedTab.Index = 3 Then
+            If TBMain.SelectedTab.Index = 1 And TBClient.SelectedTab.Index = 3 Then
                 mscheduleAppointment.Clients.Add(Client)
             End If
 
@@ -204,11 +204,11 @@ Partial Public Class FmMain
 
         ' The data key is kept as text across SaveAppointments and written back if the save
         ' changed it.
-        IDate = CStr(mscheduleAppointment.DataKey)
+        SavedDataKey = CStr(mscheduleAppointment.DataKey)
         SaveAppointments()
 
-        If Not mscheduleAppointment.DataKey = CDbl(IDate) Then
-            mscheduleAppointment.SetDataKey(IDate)
+        If Not mscheduleAppointment.DataKey = CDbl(SavedDataKey) Then
+            mscheduleAppointment.SetDataKey(SavedDataKey)
         End If
         DInfo.Tag = ""
 

@@ -172,14 +172,14 @@ Partial Public Class FmMain
     Private Sub DInfo_CalendarInfoChanged(sender As Object, e As Infragistics.Win.UltraWinSchedule.CalendarInfoChangedEventArgs) Handles DInfo.CalendarInfoChanged
         If DInfo.Tag = "NoEvents" Then Exit Sub
         Try
-            Dim DS As Infragistics.Win.UltraWinSchedule.Appointment
+            Dim App As Infragistics.Win.UltraWinSchedule.Appointment
             ' The source is Nothing when the change did not come from an appointment, and then
             ' nothing is saved.
-            DS = CType(CType(e.PropChangeInfo.FindSource(GetType(Infragistics.Win.UltraWinSchedule.Appointment)), Object), 
+            App = CType(e.PropChangeInfo.FindSource(GetType(Infragistics.Win.UltraWinSchedule.Appointment)), 
                        Infragistics.Win.UltraWinSchedule.Appointment)
-            If Not DS Is Nothing Then
+            If Not App Is Nothing Then
                 Dim pci As Infragistics.Shared.PropChangeInfo
-                pci = e.PropChangeInfo.FindTrigger(DS)
+                pci = e.PropChangeInfo.FindTrigger(App)
                 If Not pci Is Nothing Then
                     Dim PC As Infragistics.Win.UltraWinSchedule.PropertyIds = CType(pci.PropId, Infragistics.Win.UltraWinSchedule.PropertyIds)
                     ' We just want to update the recordset here
@@ -191,16 +191,16 @@ Partial Public Class FmMain
                             ' saving leave at the tag check, so the save does not run again for
                             ' its own change.
                             DInfo.Tag = "NoEvents"
-                            AppointmentChanged(DS)
+                            AppointmentChanged(App)
                             DInfo.Tag = ""
                         Case Infragistics.Win.UltraWinSchedule.PropertyIds.Caption, _
                             Infragistics.Win.UltraWinSchedule.PropertyIds.AllProps
                             DInfo.Tag = "NoEvents"
-                            AppointmentChanged(DS)
+                            AppointmentChanged(App)
                             DInfo.Tag = ""
                         Case Infragistics.Win.UltraWinSchedule.PropertyIds.Notes
                             DInfo.Tag = "NoEvents"
-                            AppointmentChanged(DS)
+                            AppointmentChanged(App)
                             DInfo.Tag = ""
                         Case Else
                     End Select
@@ -398,7 +398,7 @@ Partial Public Class FmMain
 
     Private Sub ABNewClient_Click(sender As Object, e As EventArgs) Handles ABNewClient.Click
         If Not SaveCurrentPage() Then Exit Sub
-        PBAddMembership.SelectedTab = PBAddMembership.Tabs(1)
+        TBMain.SelectedTab = TBMain.Tabs(1)
         PBAddClient_Click(sender, e)
     End Sub
 

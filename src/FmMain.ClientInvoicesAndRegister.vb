@@ -14,14 +14,14 @@ Partial Public Class FmMain
     ''' invoices older than the OverdueDays setting, which defaults to 30.
     ''' </summary>
     Private Sub PopulateClientInvoices()
-        Dim CurrentDate As Date
+        Dim InvoiceDate As Date
         Dim RS As New CADORecordset
-        Dim Locate As Short
+        Dim InvoiceAge As Short
         Dim Overdue As Double
         Dim OverdueDays As Short
         Dim R As DataRow
         Dim Amount As Double
-        Dim Days, StatusMsg As String
+        Dim SQL As String
 
         Amount = 0
         Overdue = 0
@@ -40,14 +40,14 @@ Partial Public Class FmMain
             GRClientInvoicesGridData.Rows.Clear()
         End If
 
-        StatusMsg = "Select Invoices.InvoiceId, Invoices.CreateDate, InvoiceStatus, LastPrintDate, "
-        StatusMsg &= "Invoices.Amount - PartialPayment, Invoices.Amount From Invoices "
-        StatusMsg &= "where Invoices.ClientId = "
-        StatusMsg = StatusMsg & Client.ClientId.ToString
-        StatusMsg &= " order by Invoices.CreateDate "
+        SQL = "Select Invoices.InvoiceId, Invoices.CreateDate, InvoiceStatus, LastPrintDate, "
+        SQL &= "Invoices.Amount - PartialPayment, Invoices.Amount From Invoices "
+        SQL &= "where Invoices.ClientId = "
+        SQL = SQL & Client.ClientId.ToString
+        SQL &= " order by Invoices.CreateDate "
 
         'Open recordset for client
-        RS.Open(StatusMsg, DB)
+        RS.Open(SQL, DB)
 
         Do While Not RS.EOF
             'Add to the table
@@ -68,16 +68,15 @@ Partial Public Class FmMain
 
                 'Handle overdue calculations
                 If RS.Fields("InvoiceStatus").Value <> "P" Then
-                    CurrentDate = RS.Fields("CreateDate").Value
-                    Days = "OverdueDays"
+                    InvoiceDate = RS.Fields("CreateDate").Value
                     ' An invoice created 40 days ago with the setting at 30 counts as overdue and
-                    ' gives Locate = 40. The label shows the largest such age.
-                    If Date.Now > CurrentDate.AddDays(CInt(GetReg(Days, "30"))) Then
+                    ' gives InvoiceAge = 40. The label shows the largest such age.
+                    If Date.Now > InvoiceDate.AddDays(CInt(GetReg("OverdueDays", "30"))) Then
                         Overdue = Overdue + RS.Fields(4).Value
 
                         'find oldest overdue invoice
-                        Locate = CShort(Date.Now.Subtract(CurrentDate).Days)
-                        If OverdueDays < Locate Then OverdueDays = Locate
+                        InvoiceAge = CShort(Date.Now.Subtract(InvoiceDate).Days)
+                        If OverdueDays < InvoiceAge Then OverdueDays = InvoiceAge
                     End If
 
                 End If
@@ -109,8 +108,8 @@ Partial Public Class FmMain
         End If
 
         ' Adjust total due for payments
-        StatusMsg = "Select Sum(Amount) from Payments where ClientId = " & Client.ClientId.ToString
-        RS.Open(StatusMsg, DB)
+        SQL = "Select Sum(Amount) from Payments where ClientId = " & Client.ClientId.ToString
+        RS.Open(SQL, DB)
         ' Sum returns null when the client has no payments, so nothing is subtracted.
         If Not IsDBNull(RS.Fields(0).Value) Then
             Amount = Amount - RS.Fields(0).Value
@@ -142,7 +141,7 @@ Partial Public Class FmMain
         Dim Total As Double = 0
         Dim R As DataRow
         Dim WidthLeft, Ct As Integer
-        Dim StatusMsg As String
+        Dim SQL As String
 
         WidthLeft = 0
         Total = 0
@@ -158,10 +157,10 @@ Partial Public Class FmMain
         CBClientDuplicate.Checked = IIf(GetReg("DuplicateInvoices", "False") = "True", True, False)
         CBClientEnvelopes.Checked = IIf(GetReg("Envelopes", "False") = "True", True, False)
 
-        StatusMsg = "Select PurchaseId, DateTime, Description, Price, Quantity, Tax from Purchases where "
-        StatusMsg &= "InvoiceId is null and ClientId = " & Client.ClientId & " order by DateTime, Description "
+        SQL = "Select PurchaseId, DateTime, Description, Price, Quantity, Tax from Purchases where "
+        SQL &= "InvoiceId is null and ClientId = " & Client.ClientId & " order by DateTime, Description "
         'Open recordset for client
-        RS.Open(StatusMsg, DB)
+        RS.Open(SQL, DB)
 
         Do While Not RS.EOF
             'Add to the table
@@ -232,16 +231,16 @@ Partial Public Class FmMain
 #Region " Invoicing Functions "
 
     Private Sub PBClientPurchaseItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBClientPurchaseItem.Click
-        Dim ninvoice As New FmPurchase
+        Dim NewItem As New FmPurchase
 
-        ninvoice.ClientId = Client.ClientId
-        ninvoice.ShowDialog()
-        ninvoice.Dispose()
+        NewItem.ClientId = Client.ClientId
+        NewItem.ShowDialog()
+        NewItem.Dispose()
         PopulateClientBilling()
     End Sub
 
     Private Sub PBClientRemoveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBClientRemoveItem.Click
-        Dim StatusMsg As String
+        Dim SQL As String
 
         If (GRClientPurchaseInformation.Splits(0).Rows.Count = 0) Or (GRClientPurchaseInformation.Row = -1) Then
             MsgBox("A valid row must be selected to remove it.", MsgBoxStyle.OkOnly, Security.Title)
@@ -250,9 +249,9 @@ Partial Public Class FmMain
         Else
             ' The client filter keeps the delete from touching another client's purchase, even if
             ' the id came from stale grid data.
-            StatusMsg = "Delete from Purchases where PurchaseId = " & GRClientPurchaseInformation.Columns(0).Value.ToString
-            StatusMsg &= " and ClientId = " & Client.ClientId.ToString
-            DC.Execute(StatusMsg)
+            SQL = "Delete from Purchases where PurchaseId = " & GRClientPurchaseInformation.Columns(0).Value.ToString
+            SQL &= " and ClientId = " & Client.ClientId.ToString
+            DC.Execute(SQL)
 
             PopulateClientBilling()
         End If
@@ -284,14 +283,14 @@ Partial Public Class FmMain
     ''' </summary>
     Private Function GenerateInvoice(ByVal C As CClient) As Long
         Dim RS, MF As New CADORecordset
-        Dim StatusMsg As String
+        Dim SQL As String
         Dim Amount As Double = 0
         Dim InvoiceNumber As Long
 
-        StatusMsg = "Select PurchaseId, round((Price*Quantity)+(Price*Quantity*Tax),2) from Purchases where "
-        StatusMsg &= "ClientId = " & C.ClientId.ToString & " And InvoiceId is null  "
+        SQL = "Select PurchaseId, round((Price*Quantity)+(Price*Quantity*Tax),2) from Purchases where "
+        SQL &= "ClientId = " & C.ClientId.ToString & " And InvoiceId is null  "
 
-        RS.Open(StatusMsg, DB)
+        RS.Open(SQL, DB)
         If RS.EOF Then
             Return -1
         Else
@@ -302,8 +301,8 @@ Partial Public Class FmMain
             RS.Close()
 
             'Establish Invoice number
-            StatusMsg = "Select Max(InvoiceId) from Invoices"
-            MF.Open(StatusMsg, DB)
+            SQL = "Select Max(InvoiceId) from Invoices"
+            MF.Open(SQL, DB)
             If IsDBNull(MF.Fields(0).Value) Then
                 InvoiceNumber = CLng(GetReg("StartInvoice", "1000"))
             Else
@@ -311,25 +310,25 @@ Partial Public Class FmMain
             End If
             MF.Close()
 
-            StatusMsg = "Insert Into Invoices (InvoiceId, CreateDate, LastPrintDate, ClientId, "
-            StatusMsg &= "InvoiceStatus, Amount) Values (" & InvoiceNumber.ToString
+            SQL = "Insert Into Invoices (InvoiceId, CreateDate, LastPrintDate, ClientId, "
+            SQL &= "InvoiceStatus, Amount) Values (" & InvoiceNumber.ToString
             ' This writes a #MM/dd/yyyy# date literal. The backslashes make #, / print as they
             ' are, and only the date is stored, not the time.
-            StatusMsg &= ", " & Format(Date.Now, "\#MM\/dd\/yyyy\#")
-            StatusMsg &= ", " & Format(Date.Now, "\#MM\/dd\/yyyy\#")
-            StatusMsg &= ", " & C.ClientId.ToString
-            StatusMsg &= ", '"
+            SQL &= ", " & Format(Date.Now, "\#MM\/dd\/yyyy\#")
+            SQL &= ", " & Format(Date.Now, "\#MM\/dd\/yyyy\#")
+            SQL &= ", " & C.ClientId.ToString
+            SQL &= ", '"
             ' A total of zero or less, for example when credits cover the purchases, is saved as
             ' already paid ('P'). Anything above zero is saved as unpaid ('U').
-            StatusMsg &= IIf(Amount <= 0, "P", "U") & "', " & Amount.ToString(Globalization.CultureInfo.InvariantCulture) & ")"
+            SQL &= IIf(Amount <= 0, "P", "U") & "', " & Amount.ToString(Globalization.CultureInfo.InvariantCulture) & ")"
 
-            DC.Execute(StatusMsg)
+            DC.Execute(SQL)
 
             ' This must run after the insert. Only rows still pending (null InvoiceId) are
             ' claimed, so purchases already on an invoice are left alone.
-            StatusMsg = "Update Purchases Set InvoiceId = " & InvoiceNumber.ToString & " where ClientId = "
-            StatusMsg &= C.ClientId.ToString & " and InvoiceId is null"
-            DC.Execute(StatusMsg)
+            SQL = "Update Purchases Set InvoiceId = " & InvoiceNumber.ToString & " where ClientId = "
+            SQL &= C.ClientId.ToString & " and InvoiceId is null"
+            DC.Execute(SQL)
 
             RecalcInvoices(C.ClientId)
 
@@ -344,15 +343,15 @@ Partial Public Class FmMain
     Private Sub PrintInvoice(ByVal INumber As Long, Optional ByVal Paid As Boolean = False, Optional ByVal Tendered As Double = -1)
         Dim RPT As New CReport
         Dim RPTPrt As DataDynamics.ActiveReports.ActiveReport3
-        Dim StatusMsg As String
+        Dim SQL As String
 
         If Security.Demo = True Then
             MsgBox("Unable to print in demonstration mode.  Please use Print Preview to see the report or purchase the program.", MsgBoxStyle.OkOnly, Security.Title)
         Else
             'Update LastPrint
-            StatusMsg = "Update Invoices set LastPrintDate = " & Format(Date.Now, "\#MM\/dd\/yyyy\#")
-            StatusMsg &= " where InvoiceId = " & INumber.ToString
-            DC.Execute(StatusMsg)
+            SQL = "Update Invoices set LastPrintDate = " & Format(Date.Now, "\#MM\/dd\/yyyy\#")
+            SQL &= " where InvoiceId = " & INumber.ToString
+            DC.Execute(SQL)
 
             Cursor.Current = Cursors.WaitCursor
             RPT.rptInvoice = True
@@ -426,7 +425,7 @@ Partial Public Class FmMain
         Dim RPT As New CReport
         Dim PPV As FmPreview
         Dim NewInvoice As Long
-        Dim StatusMsg As String
+        Dim SQL As String
 
         NewInvoice = GenerateInvoice(Client)
         ' -1 means the client had no pending purchases.
@@ -441,11 +440,11 @@ Partial Public Class FmMain
             ' The invoice was already written before the preview. Cancelling deletes it and sets
             ' its purchases back to pending, so they show up again for the next invoice.
             If PPV.CancelFlag Then
-                StatusMsg = "Delete from Invoices where InvoiceId = " & NewInvoice.ToString
-                DC.Execute(StatusMsg)
+                SQL = "Delete from Invoices where InvoiceId = " & NewInvoice.ToString
+                DC.Execute(SQL)
 
-                StatusMsg = "Update Purchases Set InvoiceId = null where InvoiceId = " & NewInvoice.ToString
-                DC.Execute(StatusMsg)
+                SQL = "Update Purchases Set InvoiceId = null where InvoiceId = " & NewInvoice.ToString
+                DC.Execute(SQL)
             Else
                 ' Only the extra copy and the envelope are printed here.
                 If CBClientDuplicate.Checked Then PrintInvoice(NewInvoice)
@@ -459,7 +458,7 @@ Partial Public Class FmMain
     End Sub
 
     Private Sub PBVoidInvoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBVoidInvoice.Click
-        Dim StatusMsg As String
+        Dim SQL As String
 
         If GRClientInvoices.Row = -1 Or GRClientInvoices.Splits(0).Rows.Count = 0 Then
             MsgBox("An invoice must be selected.", MsgBoxStyle.OkOnly, Security.Title)
@@ -477,10 +476,10 @@ Partial Public Class FmMain
             End If
         End If
 
-        StatusMsg = "Update Invoices Set InvoiceStatus = '"
-        StatusMsg &= IIf(GRClientInvoices.Columns(4).Value = "Void", "U", "V")
-        StatusMsg = StatusMsg & "' where InvoiceId = " & GRClientInvoices.Columns(1).Value.ToString
-        DC.Execute(StatusMsg)
+        SQL = "Update Invoices Set InvoiceStatus = '"
+        SQL &= IIf(GRClientInvoices.Columns(4).Value = "Void", "U", "V")
+        SQL = SQL & "' where InvoiceId = " & GRClientInvoices.Columns(1).Value.ToString
+        DC.Execute(SQL)
 
         RecalcInvoices(Client.ClientId)
 

@@ -93,7 +93,7 @@ Partial Public Class FmMain
 	
     Private Sub PopulateClientSchedule()
         Dim CurAppt As CAppointment
-        Dim StartDate As Date
+        Dim RangeEnd As Date
         Dim rs As New CADORecordset
         Dim AppointmentItem As Appointment
         Dim AppointmentItems As AppointmentsSubsetCollection
@@ -133,11 +133,11 @@ Partial Public Class FmMain
             I = 0		
             ' The range ends the day after CmClientEnd so that appointments on the end date are
             ' included.
-            StartDate = Me.CmClientEnd.Value
-            StartDate = StartDate.AddDays(1)
+            RangeEnd = Me.CmClientEnd.Value
+            RangeEnd = RangeEnd.AddDays(1)
 
             Try
-                AppointmentItems = DInfo.GetAppointmentsInRange(rs.Fields("StartDateTime").Value, StartDate, Me.DInfo.Owners.Item(rs.Fields("OwnerKey").Value))
+                AppointmentItems = DInfo.GetAppointmentsInRange(rs.Fields("StartDateTime").Value, RangeEnd, Me.DInfo.Owners.Item(rs.Fields("OwnerKey").Value))
             Catch ex As Exception
                 WriteEvent("Error getting appointments in PopulateClientSchedule. Error: " & ex.Message)
                 AppointmentItems = Nothing
@@ -342,7 +342,7 @@ Partial Public Class FmMain
 	End Sub
 	
 	Private Sub PBClientSchEdit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PBClientSchEdit.Click
-		Dim Appointment As AppointmentsSubsetCollection
+		Dim Appts As AppointmentsSubsetCollection
 		Dim I As Integer
 		
         ' Row is -1 when no row is selected. An empty grid is also refused.
@@ -353,18 +353,18 @@ Partial Public Class FmMain
 		
         ' Relies on the grid's first four columns being DataKey, OwnerKey, StartDate and EndDate
         ' in that order. A row whose appointment is no longer in that range is refused.
-        Appointment = DInfo.GetAppointmentsInRange(GRClientSchedule.Columns(2).Value, GRClientSchedule.Columns(3).Value, DInfo.Owners(GRClientSchedule.Columns(1).Value))
+        Appts = DInfo.GetAppointmentsInRange(GRClientSchedule.Columns(2).Value, GRClientSchedule.Columns(3).Value, DInfo.Owners(GRClientSchedule.Columns(1).Value))
 		
-        Do Until I = Appointment.Count OrElse Appointment(I).DataKey = GRClientSchedule.Columns(0).Value
+        Do Until I = Appts.Count OrElse Appts(I).DataKey = GRClientSchedule.Columns(0).Value
             I = I + 1
 
         Loop
-        If I = Appointment.Count Then
+        If I = Appts.Count Then
             MsgBox("A valid row must be selected to edit.", , Security.Title)
             Exit Sub
         End If
 
-        DInfo.DisplayAppointmentDialog(Appointment(I))
+        DInfo.DisplayAppointmentDialog(Appts(I))
         Call PopulateClientSchedule()
     End Sub
 

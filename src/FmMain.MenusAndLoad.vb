@@ -183,10 +183,9 @@ Partial Public Class FmMain
     Dim ZAppointment As Appointment
     Dim zSQL As String
     Dim zRst As New CADORecordset
-    Dim zDataKey As Long
+    Dim zBound As Long
     Dim zEx As Exception
     Dim zDefaultStartDate As Date
-    Dim zDaten As Date
 
     If Security.Demo = False Then
       ABRegister.Visible = False
@@ -197,8 +196,7 @@ Partial Public Class FmMain
     CmClientEnd.Format = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
     CmStartInvoice.Format = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
     CmEndInvoice.Format = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
-    zDaten = Now
-    zDefaultStartDate = zDaten.AddMonths(-2)
+    zDefaultStartDate = Now.AddMonths(-2)
     ' This gives the first day of the month two months back. From 15 March it goes back to 15
     ' January, then subtracts 14 days to reach 1 January.
     zDefaultStartDate = zDefaultStartDate.AddDays(zDefaultStartDate.Day * -1 + 1)
@@ -284,22 +282,22 @@ Partial Public Class FmMain
     Else
       Me.WindowState = FormWindowState.Normal
 
-      zDataKey = GetReg("X", "0")
+      zBound = GetReg("X", "0")
       ' Saved values outside the primary screen are replaced so the window cannot open off-screen.
-      If zDataKey < 0 Or zDataKey > Screen.PrimaryScreen.Bounds.Width Then zDataKey = 1
-      Me.Left = zDataKey
+      If zBound < 0 Or zBound > Screen.PrimaryScreen.Bounds.Width Then zBound = 1
+      Me.Left = zBound
 
-      zDataKey = GetReg("Y", "0")
-      If zDataKey < 0 Or zDataKey > Screen.PrimaryScreen.Bounds.Height Then zDataKey = 1
-      Me.Top = zDataKey
+      zBound = GetReg("Y", "0")
+      If zBound < 0 Or zBound > Screen.PrimaryScreen.Bounds.Height Then zBound = 1
+      Me.Top = zBound
 
-      zDataKey = GetReg("Width", "795")
-      If zDataKey < 1 Or zDataKey > Screen.PrimaryScreen.Bounds.Width Then zDataKey = Screen.PrimaryScreen.Bounds.Width
-      Me.Width = zDataKey
+      zBound = GetReg("Width", "795")
+      If zBound < 1 Or zBound > Screen.PrimaryScreen.Bounds.Width Then zBound = Screen.PrimaryScreen.Bounds.Width
+      Me.Width = zBound
 
-      zDataKey = GetReg("Height", "566")
-      If zDataKey < 1 Or zDataKey > Screen.PrimaryScreen.Bounds.Height Then zDataKey = Screen.PrimaryScreen.Bounds.Height
-      Me.Height = zDataKey
+      zBound = GetReg("Height", "566")
+      If zBound < 1 Or zBound > Screen.PrimaryScreen.Bounds.Height Then zBound = Screen.PrimaryScreen.Bounds.Height
+      Me.Height = zBound
     End If
 
     ' Calendar sync starts only when AutoSync is set, and only after the schedule data has been
@@ -318,11 +316,11 @@ Partial Public Class FmMain
   Private Sub FmMain_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
     Dim zBackupDateTime As Date
     Dim zFmProgressMsg As FmProgressMsg
-    Dim zLargest As String = ""
+    Dim zOldest As String = ""
     Dim zFiles As String()
     Dim zF As String
     Dim zBackupCount As Short
-    Dim zLargestDatetime, zDaten As Date
+    Dim zOldestDateTime, zWriteTime As Date
 
     ' Closing is cancelled when the current page cannot be saved, so no edits are lost.
     If SaveCurrentPage() = False Then
@@ -377,16 +375,16 @@ Partial Public Class FmMain
 
         ' The far-future start value makes the first matching file always count as the oldest so
         ' far.
-        zLargestDatetime = CDate("1/1/2100")
+        zOldestDateTime = CDate("1/1/2100")
         zBackupCount = 0
         zFiles = Directory.GetFiles(DBMPath + "backup\", "Backup*.mdb")
         For Each zF In zFiles
           If zF.ToUpper.Contains("BACKUP1.MDB") Or zF.ToUpper.Contains("BACKUP2.MDB") Or zF.ToUpper.Contains("BACKUP3.MDB") Then
-            zDaten = File.GetLastWriteTime(zF)
+            zWriteTime = File.GetLastWriteTime(zF)
             zBackupCount += 1
-            If zDaten < zLargestDatetime Then
-              zLargest = zF
-              zLargestDatetime = zDaten
+            If zWriteTime < zOldestDateTime Then
+              zOldest = zF
+              zOldestDateTime = zWriteTime
             End If
           End If
         Next
@@ -394,7 +392,7 @@ Partial Public Class FmMain
         If zBackupCount < 3 Then
           FileCopy(DBMPath + "expro4.mdb", DBMPath + "backup\backup" + CStr(zBackupCount + 1) + ".mdb")
         Else
-          FileCopy(DBMPath + "expro4.mdb", zLargest)
+          FileCopy(DBMPath + "expro4.mdb", zOldest)
         End If
 
       Else

@@ -86,7 +86,7 @@ Partial Public Class FmMain
     Friend WithEvents MenuItem6 As MenuItem
     Friend WithEvents MenuItem7 As MenuItem
     Friend WithEvents ComboBox1 As ComboBox
-    Friend WithEvents PBAddMembership As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents TBMain As Infragistics.Win.UltraWinTabControl.UltraTabControl
     Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
     Friend WithEvents UltraTabPageControl2 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
     Friend WithEvents UltraTabPageControl3 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
@@ -735,7 +735,7 @@ Partial Public Class FmMain
         Me.MenuItem6 = New System.Windows.Forms.MenuItem()
         Me.MenuItem7 = New System.Windows.Forms.MenuItem()
         Me.ComboBox1 = New System.Windows.Forms.ComboBox()
-        Me.PBAddMembership = New Infragistics.Win.UltraWinTabControl.UltraTabControl()
+        Me.TBMain = New Infragistics.Win.UltraWinTabControl.UltraTabControl()
         Me.UltraTabSharedControlsPage1 = New Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage()
         Me.UltraTabPageControl2 = New Infragistics.Win.UltraWinTabControl.UltraTabPageControl()
         Me.UltraTabPageControl3 = New Infragistics.Win.UltraWinTabControl.UltraTabPageControl()
@@ -996,7 +996,7 @@ Partial Public Class FmMain
         Me.UltraTabPageControl16.SuspendLayout()
         Me.pnlClientPayment.SuspendLayout()
         Me.GroupBox1.SuspendLayout()
-        Me.PBAddMembership.SuspendLayout()
+        Me.TBMain.SuspendLayout()
         Me.UltraTabSharedControlsPage1.SuspendLayout()
         Me.UltraTabPageControl2.SuspendLayout()
         Me.UltraTabPageControl3.SuspendLayout()
@@ -1029,7 +1029,7 @@ Partial Public Class FmMain
         Me.UltraTabPageControl12.SuspendLayout()
         Me.SuspendLayout()
         Me.ClientSize = New System.Drawing.Size(1000, 660)
-        Me.PBAddMembership.SetBounds(0, 0, 1000, 660)
+        Me.TBMain.SetBounds(0, 0, 1000, 660)
         Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.ABFile, Me.ABTasks, Me.ABHelp})
         Me.ABFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.ABLogin, Me.ABLogoff, Me.MenuItem1, Me.ABBackup, Me.ABRestore, Me.ABRegLine, Me.ABRegister, Me.MenuItem2, Me.ABExit})
         Me.ABFile.Text = "&File"
@@ -2782,18 +2782,18 @@ Partial Public Class FmMain
         Me.TBAdmin.Tabs.Add("UltraTabPageControl15", "Client Communications").TabPage = Me.UltraTabPageControl15
         Me.TBAdmin.Tabs.Add("UltraTabPageControl4", "Email Settings").TabPage = Me.UltraTabPageControl4
         Me.TBAdmin.Tabs.Add("UltraTabPageControl14", "Licenses and Network").TabPage = Me.UltraTabPageControl14
-        Me.PBAddMembership.Name = "PBAddMembership"
-        Me.PBAddMembership.Controls.AddRange(New System.Windows.Forms.Control() {Me.UltraTabSharedControlsPage1, Me.TPSchedule, Me.UltraTabPageControl2, Me.UltraTabPageControl3, Me.UltraTabPageControl12, Me.UltraTabPageControl9, Me.UltraTabPageControl17, Me.UltraTabPageControl5})
-        Me.PBAddMembership.SharedControlsPage = Me.UltraTabSharedControlsPage1
-        Me.PBAddMembership.Tabs.Add("TPSchedule", "Schedule").TabPage = Me.TPSchedule
-        Me.PBAddMembership.Tabs.Add("UltraTabPageControl2", "Clients").TabPage = Me.UltraTabPageControl2
-        Me.PBAddMembership.Tabs.Add("UltraTabPageControl3", "Reports").TabPage = Me.UltraTabPageControl3
-        Me.PBAddMembership.Tabs.Add("UltraTabPageControl12", "Cash Register").TabPage = Me.UltraTabPageControl12
-        Me.PBAddMembership.Tabs.Add("UltraTabPageControl9", "Batch Invoicing").TabPage = Me.UltraTabPageControl9
-        Me.PBAddMembership.Tabs.Add("UltraTabPageControl17", "Revenue Summary").TabPage = Me.UltraTabPageControl17
-        Me.PBAddMembership.Tabs.Add("UltraTabPageControl5", "Admin").TabPage = Me.UltraTabPageControl5
-        Me.PBAddMembership.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Controls.Add(Me.PBAddMembership)
+        Me.TBMain.Name = "TBMain"
+        Me.TBMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.UltraTabSharedControlsPage1, Me.TPSchedule, Me.UltraTabPageControl2, Me.UltraTabPageControl3, Me.UltraTabPageControl12, Me.UltraTabPageControl9, Me.UltraTabPageControl17, Me.UltraTabPageControl5})
+        Me.TBMain.SharedControlsPage = Me.UltraTabSharedControlsPage1
+        Me.TBMain.Tabs.Add("TPSchedule", "Schedule").TabPage = Me.TPSchedule
+        Me.TBMain.Tabs.Add("UltraTabPageControl2", "Clients").TabPage = Me.UltraTabPageControl2
+        Me.TBMain.Tabs.Add("UltraTabPageControl3", "Reports").TabPage = Me.UltraTabPageControl3
+        Me.TBMain.Tabs.Add("UltraTabPageControl12", "Cash Register").TabPage = Me.UltraTabPageControl12
+        Me.TBMain.Tabs.Add("UltraTabPageControl9", "Batch Invoicing").TabPage = Me.UltraTabPageControl9
+        Me.TBMain.Tabs.Add("UltraTabPageControl17", "Revenue Summary").TabPage = Me.UltraTabPageControl17
+        Me.TBMain.Tabs.Add("UltraTabPageControl5", "Admin").TabPage = Me.UltraTabPageControl5
+        Me.TBMain.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Controls.Add(Me.TBMain)
         Me.Menu = Me.MainMenu1
         Me.Name = "FmMain"
         Me.Text = "Management Maker"
@@ -2827,7 +2827,7 @@ Partial Public Class FmMain
         Me.UltraTabPageControl3.ResumeLayout(False)
         Me.UltraTabPageControl2.ResumeLayout(False)
         Me.UltraTabSharedControlsPage1.ResumeLayout(False)
-        Me.PBAddMembership.ResumeLayout(False)
+        Me.TBMain.ResumeLayout(False)
         Me.GroupBox1.ResumeLayout(False)
         Me.pnlClientPayment.ResumeLayout(False)
         Me.UltraTabPageControl16.ResumeLayout(False)

@@ -52,9 +52,9 @@ Public Class FmMultiStaff
       'Delete Current Entries
       DC.Execute("Delete from ItemsStaff where ItemId = " & ItemId)
 
-      For Each MStaff As CStaff In LBStaff.CheckedItems
+      For Each D As CStaff In LBStaff.CheckedItems
         SQL = "Insert into ItemsStaff (ItemId, Practitioner_Code) Values (" & ItemId
-        SQL &= ", " & CInt(MStaff.Id) & ")"
+        SQL &= ", " & D.Id & ")"
         DC.Execute(SQL)
       Next
 

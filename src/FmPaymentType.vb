@@ -83,8 +83,7 @@ Public Class FmPaymentType
     Private Sub PBOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBOk.Click
 
         Dim RsTmp As New CADORecordset
-        ' Shadows the field. Me.PaymentId below is the id of the row being replaced.
-        Dim PaymentId As Long
+        Dim NewPaymentId As Long
         Dim sqlStr As String
 
         If Not IsDate(CmDate.Value) Then
@@ -142,14 +141,14 @@ Public Class FmPaymentType
         RsTmp.Open(sqlStr, DB)
         ' Ids are numbered per client: a max of 7 gives 8. No rows or a null max starts at 1.
         If RsTmp.EOF OrElse IsDBNull(RsTmp.Fields(0).Value) Then
-            PaymentId = 1
+            NewPaymentId = 1
         Else
-            PaymentId = RsTmp.Fields(0).Value + 1
+            NewPaymentId = RsTmp.Fields(0).Value + 1
         End If
         RsTmp.Close()
 
         sqlStr = "Insert into Payments (PaymentId, ClientId, Amount, PaymentCode, PaymentDate, "
-        sqlStr = sqlStr & "CheckNumber) Values (" & PaymentId.ToString & ", " & ClientId.ToString & ", "
+        sqlStr = sqlStr & "CheckNumber) Values (" & NewPaymentId.ToString & ", " & ClientId.ToString & ", "
         sqlStr = sqlStr & EnAmount.Value.ToString & ", '" & PaymentCode & "', "
         ' The date is written as a #MM/dd/yyyy hh:mm:ss AM/PM# literal, and quotes in the check
         ' number are doubled.

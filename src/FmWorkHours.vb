@@ -152,28 +152,28 @@ Public Class FmWorkHours
         Me.Close()
     End Sub
     Private Sub CmStartTime_EditorSpinButtonClick(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinEditors.SpinButtonClickEventArgs) Handles CmStartTime.EditorSpinButtonClick
-        Dim DateTime As Date
+        Dim CurrTime As Date
 
-        DateTime = CmStartTime.Value
+        CurrTime = CmStartTime.Value
         ' The spin buttons step by whole hours. PreviousItem moves later and NextItem moves
         ' earlier.
         If e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.PreviousItem Then
-            DateTime = DateTime.AddHours(1)
+            CurrTime = CurrTime.AddHours(1)
         ElseIf e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.NextItem Then
-            DateTime = DateTime.AddHours(-1)
+            CurrTime = CurrTime.AddHours(-1)
         End If
-        CmStartTime.Value = DateTime
+        CmStartTime.Value = CurrTime
     End Sub
     Private Sub CmEndTime_EditorSpinButtonClick(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinEditors.SpinButtonClickEventArgs) Handles CmEndTime.EditorSpinButtonClick
-        Dim DateTime As Date
+        Dim CurrTime As Date
 
-        DateTime = CmEndTime.Value
+        CurrTime = CmEndTime.Value
         If e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.PreviousItem Then
-            DateTime = DateTime.AddHours(1)
+            CurrTime = CurrTime.AddHours(1)
         ElseIf e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.NextItem Then
-            DateTime = DateTime.AddHours(-1)
+            CurrTime = CurrTime.AddHours(-1)
         End If
-        CmEndTime.Value = DateTime
+        CmEndTime.Value = CurrTime
     End Sub
 
     Private Sub PBHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBHelp.Click

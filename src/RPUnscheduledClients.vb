@@ -300,7 +300,7 @@ Public Class RPUnscheduledClients
         End If
     End Sub
 
-    Private Sub RPClientList_ReportStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ReportStart
+    Private Sub RPUnscheduledClients_ReportStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ReportStart
         rptSettings.GetMargins(Document.Printer.PrinterSettings, PageSettings, 0.25)
 
         Try

@@ -19,7 +19,7 @@ Public Class RPPostcard
             EnFrom.Text = ""
         End If
     End Sub
-    Private Sub RPEnvelope_ReportStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ReportStart
+    Private Sub RPPostcard_ReportStart(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ReportStart
         ' At rotation 90 the print area sits at the far end of the envelope: 9.5 - 4.75 - 0.25 =
         ' 4.5 in, the PrintWidth. Both branches leave 4.125 - 1.5 = 2.625 in of height for the 2.5
         ' in detail.

@@ -6,7 +6,7 @@ Public Class AdminTests
     Private Const Appt As String = "Insert into Appointments (StartDateTime, EndDateTime, Subject, OwnerKey, DataKey) values ('2030-01-02 09:00:00', '2030-01-02 10:00:00', "
 
     Private Shared Sub Admin(ByVal M As FmMain, ByVal Page As String)
-        If M.PBAddMembership.SelectedTab.Text <> "Admin" Then M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(6))
+        If M.TBMain.SelectedTab.Text <> "Admin" Then M.TBMain.PerformTabClick(M.TBMain.Tabs(6))
         Enter(M.TBAdmin, Page)
     End Sub
 
@@ -42,13 +42,13 @@ Public Class AdminTests
             M.EnFacility.Text = "Fit Place" : M.EnCity.Text = "Springfield" : M.EnFacilityInfo.Text = "Open daily"
             Admin(M, "Email Settings")
             M.EnServer.Text = "127.0.0.1" : M.CBPassword.Checked = True : M.EnEmailUserName.Text = "fit" : M.EnPassword.Text = "pw"
-            M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(0))
+            M.TBMain.PerformTabClick(M.TBMain.Tabs(0))
             ' CDocument connects to the server it tests for.
             Assert.Equal("127.0.0.1", GetReg("MailServer", ""))
             Using M2 As New FmMain
                 M2.Show()
                 M2.TBAdmin.SelectedTab = M2.TBAdmin.Tabs(2)
-                M2.PBAddMembership.PerformTabClick(M2.PBAddMembership.Tabs(6))
+                M2.TBMain.PerformTabClick(M2.TBMain.Tabs(6))
                 Assert.Equal({"Fit Place", "Springfield", "Open daily"}, {M2.EnFacility.Text, M2.EnCity.Text, M2.EnFacilityInfo.Text})
                 Admin(M2, "Email Settings")
                 Assert.Equal({"127.0.0.1", "fit", "pw"}, {M2.EnServer.Text, M2.EnEmailUserName.Text, M2.EnPassword.Text})
@@ -74,7 +74,7 @@ Public Class AdminTests
             Assert.Equal("General Defaults", M.TBAdmin.SelectedTab.Text)
             DC.Execute("Insert into Items (ItemId, Name, ItemCode, SalesTaxType, VisibleFlag) values (1, 'Session', 'S', 'D', True)")
             DC.Execute("Insert into ItemPrices (ItemId, PriceId, Quantity, Price) values (1, 1, 1, 40)")
-            M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(1))
+            M.TBMain.PerformTabClick(M.TBMain.Tabs(1))
             H.Reply(New Action(Of Form)(Sub(F As FmAddClient)
                                             F.EnClientId.Text = "A1" : F.EnName.Text = "Ann Able" : F.EnHeight.Text = "170" : F.PBOk.PerformClick()
                                         End Sub))

@@ -35,7 +35,7 @@ Public Class BillingTests
         DC.Execute("Insert into ItemPrices (ItemId, PriceId, Quantity, Price) values (1, 1, 1, 50), (2, 1, 1, 20), (3, 1, 1, 10)")
         SetReg("SalesTax", "0.1")
         SetReg("StartInvoice", "1000")
-        Enter(M.PBAddMembership, "Clients")
+        Enter(M.TBMain, "Clients")
         Fill(Of FmAddClient)(H, Sub(F)
             F.EnClientId.Text = "A1" : F.EnName.Text = "Ann Able" : F.EnHeight.Text = "170" : F.EnAddress1.Text = "1 Main St" : F.EnCity.Text = "Town"
             F.PBOk.PerformClick()
@@ -275,7 +275,7 @@ Public Class BillingTests
         DC.Execute("Insert into Client (ClientId, ClientPTId, Name, DOB, Gender, Height, HeightUnitsCode, Status, CreateDate, Practitioner_Code) " &
                    "values (3, 'B1', 'Bob Best', #01/01/1980#, 'M', 180, 1, 'A', #01/01/2020#, 1)")
         DC.Execute("Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, [DateTime], Description, Price, Quantity, Tax) values (1, 3, 2, 1, #01/01/2020#, 'Shirt', 20, 2, 0)")
-        Enter(M.PBAddMembership, "Batch Invoicing")
+        Enter(M.TBMain, "Batch Invoicing")
         Return M
     End Function
 
@@ -358,9 +358,9 @@ Public Class BillingTests
         Using H As New Harness
             Dim M As FmMain = H.Login()
             GlobalAdmin = False
-            Enter(M.PBAddMembership, "Batch Invoicing")
-            Enter(M.PBAddMembership, "Revenue Summary")
-            Assert.Equal(0, M.PBAddMembership.SelectedTab.Index)
+            Enter(M.TBMain, "Batch Invoicing")
+            Enter(M.TBMain, "Revenue Summary")
+            Assert.Equal(0, M.TBMain.SelectedTab.Index)
             Assert.Equal(2, H.Messages.Where(Function(S) S = "Only users with administrative rights may access this tab.").Count)
         End Using
     End Sub
@@ -372,7 +372,7 @@ Public Class BillingTests
             For Each P As String In {"1, 2, 30, 'C', '', " & Day(0), "1, 9, 20, 'V', '', " & Day(-5), "2, 2, 100, 'C', '', #01/01/2020#"}
                 DC.Execute("Insert into Payments (PaymentId, ClientId, Amount, PaymentCode, CheckNumber, PaymentDate) values (" & P & ")")
             Next
-            Enter(M.PBAddMembership, "Revenue Summary")
+            Enter(M.TBMain, "Revenue Summary")
             Assert.Equal("$30.00", M.LRevenue.Text)
             M.EnPaymentStart.Value = Now.AddDays(-10)
             M.PBPaymentSearch.PerformClick()

@@ -23,7 +23,7 @@ Public Class ClientTests
     Private Shared Function ClientPage(ByVal H As Harness, Optional ByVal Setup As Action = Nothing) As FmMain
         Dim M As FmMain = H.Login()
         If Setup IsNot Nothing Then Setup()
-        M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(1))
+        M.TBMain.PerformTabClick(M.TBMain.Tabs(1))
         H.Reply(NewClient("Smith, Ann"))
         M.PBAddClient.PerformClick()
         Return M
@@ -40,7 +40,7 @@ Public Class ClientTests
     Public Sub AddFindAndTheDemoLimit()
         Using H As New Harness
             Dim M As FmMain = H.Login()
-            M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(1))
+            M.TBMain.PerformTabClick(M.TBMain.Tabs(1))
             M.PBAddClient.PerformClick()
             Assert.Equal(0L, Value("Select Count(*) from Client"))
             H.Reply(NewClient("Smith, Ann"), NewClient("Jones, Bob"), NewClient("Third"))
@@ -215,11 +215,11 @@ Public Class ClientTests
             H.Reply(Book(Today.AddHours(10), 0), MsgBoxResult.No)
             M.PBClientSchAdd.PerformClick()
             Assert.Equal({"10:00 AM,Session,Unattended"}, Rows(M.GRClientSchedule.DataSource))
-            Enter(M.PBAddMembership, "Admin")
+            Enter(M.TBMain, "Admin")
             Enter(M.TBAdmin, "General Defaults")
             H.Reply(MsgBoxResult.Yes)
             M.PBAdminDeleteItems.PerformClick()
-            Enter(M.PBAddMembership, "Clients")
+            Enter(M.TBMain, "Clients")
             Assert.Equal({"10:00 AM,,Unattended"}, Rows(M.GRClientSchedule.DataSource))
             Assert.StartsWith("Err in PopulateClientSchedule - ", H.Messages.Last)
         End Using
@@ -276,7 +276,7 @@ Public Class ClientTests
                 F.GRangeLimit.Value = "End after" : F.EnRangeMaxOccurrences.Value = "4"
             End Sub))
             M.DInfo.DisplayAppointmentDialog(Start, Start.AddHours(1), False, M.DInfo.Owners(1))
-            M.PBAddMembership.PerformTabClick(M.PBAddMembership.Tabs(1))
+            M.TBMain.PerformTabClick(M.TBMain.Tabs(1))
             H.Reply(NewClient("Smith, Ann"))
             M.PBAddClient.PerformClick()
             M.TBClient.PerformTabClick(M.TBClient.Tabs(3))
@@ -347,7 +347,7 @@ Public Class ClientTests
             Dim M As FmMain = H.Login()
             H.Reply(NewClient("Menu, Made"))
             M.ABNewClient.PerformClick()
-            Assert.Equal("Clients", M.PBAddMembership.SelectedTab.Text)
+            Assert.Equal("Clients", M.TBMain.SelectedTab.Text)
             Assert.Equal("Menu, Made", M.LClientName.Text)
             M.ABAbout.PerformClick()
             Assert.Equal("FmAbout", H.Messages.Last)

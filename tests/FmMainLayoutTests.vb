@@ -82,13 +82,13 @@ Public Class FmMainLayoutTests
     <Fact>
     Public Sub TabsCarryTheCaptionsAndOrderTheCodeUses()
         Using F As New FmMain
-            Assert.Equal({"Schedule", "Clients", "Reports", "Cash Register", "Batch Invoicing", "Revenue Summary", "Admin"}, Captions(F.PBAddMembership))
+            Assert.Equal({"Schedule", "Clients", "Reports", "Cash Register", "Batch Invoicing", "Revenue Summary", "Admin"}, Captions(F.TBMain))
             Assert.Equal({"Client Info", "Billing && Purchasing", "Payments", "Schedule"}, Captions(F.TBClient))
             Assert.Equal({"Staff", "Products", "Facility Info", "Billing && Invoicing Defaults", "General Defaults", "Client Communications",
                           "Email Settings", "Licenses and Network"}, Captions(F.TBAdmin))
             Assert.Equal("Clients", PageOf(F.TBClient))
             Assert.Equal("Admin", PageOf(F.TBAdmin))
-            For Each T As UltraTabControl In {F.PBAddMembership, F.TBClient, F.TBAdmin}
+            For Each T As UltraTabControl In {F.TBMain, F.TBClient, F.TBAdmin}
                 Assert.Equal(0, T.SelectedTab.Index)
             Next
         End Using
@@ -142,7 +142,7 @@ Public Class FmMainLayoutTests
             Dim M As FmMain = H.Login()
             For Each P In Pages
                 Dim Names As String() = P.Key.Split("/"c)
-                M.PBAddMembership.SelectedTab = M.PBAddMembership.Tabs.Cast(Of UltraTab).First(Function(T) T.Text = Names(0))
+                M.TBMain.SelectedTab = M.TBMain.Tabs.Cast(Of UltraTab).First(Function(T) T.Text = Names(0))
                 If Names.Length > 1 Then
                     Dim Inner As UltraTabControl = If(Names(0) = "Clients", M.TBClient, M.TBAdmin)
                     Inner.SelectedTab = Inner.Tabs.Cast(Of UltraTab).First(Function(T) T.Text = Names(1))

@@ -12,7 +12,7 @@ Public Class ItemTests
 
     Private Shared Function ProductsPage(ByVal H As Harness) As FmMain
         Dim M As FmMain = H.Login()
-        Enter(M.PBAddMembership, "Admin")
+        Enter(M.TBMain, "Admin")
         M.TBAdmin.PerformTabClick(M.TBAdmin.Tabs(1))
         Return M
     End Function

@@ -12,7 +12,7 @@ Public Class RegisterTests
         DC.Execute("Insert into Items (ItemId, Name, ItemCode, SalesTax, SalesTaxType, VisibleFlag) values (1, 'Session', 'S', null, 'D', True)")
         DC.Execute("Insert into ItemPrices (ItemId, PriceId, Quantity, Price) values (1, 1, 1, 50)")
         SetReg("SalesTax", "0.1")
-        Enter(M.PBAddMembership, "Cash Register")
+        Enter(M.TBMain, "Cash Register")
         If Choose Then ChooseBob(H, M)
         Return M
     End Function
@@ -150,12 +150,12 @@ Public Class RegisterTests
             Dim M As FmMain = Register(H)
             Session(H, M)
             H.Reply(MsgBoxResult.No)
-            Enter(M.PBAddMembership, "Schedule")
-            Assert.Equal("Cash Register", M.PBAddMembership.SelectedTab.Text)
+            Enter(M.TBMain, "Schedule")
+            Assert.Equal("Cash Register", M.TBMain.SelectedTab.Text)
             Assert.StartsWith("A sale has been started for Bob Buyer.", H.Messages.Last)
             H.Reply(MsgBoxResult.Yes)
-            Enter(M.PBAddMembership, "Schedule")
-            Assert.Equal("Schedule", M.PBAddMembership.SelectedTab.Text)
+            Enter(M.TBMain, "Schedule")
+            Assert.Equal("Schedule", M.TBMain.SelectedTab.Text)
             Assert.Equal(1L, CLng(Value("Select Count(*) from Purchases where InvoiceId is null and ClientId = 2")))
         End Using
     End Sub

@@ -33,7 +33,7 @@ Public Class ReportTests
         FMain = Nothing
         S.PBLogin.PerformClick()
         Harness.Pump(Function() FMain IsNot Nothing AndAlso FMain.Visible)
-        Enter(FMain.PBAddMembership, "Reports")
+        Enter(FMain.TBMain, "Reports")
         FMain.CmReportStartDate.Value = Today.AddDays(-7)
         FMain.CmReportEndDate.Value = Today
         Return FMain
@@ -187,7 +187,7 @@ Public Class ReportTests
     Public Sub PostcardTemplateIsAddedListedSizedAndDeleted()
         Using H As New Harness
             Dim M As FmMain = Login(H)
-            Enter(M.PBAddMembership, "Admin")
+            Enter(M.TBMain, "Admin")
             Enter(M.TBAdmin, "Client Communications")
             M.RBPostcard35.Checked = True
             H.Reply(New Action(Of Form)(Sub(F)
@@ -206,7 +206,7 @@ Public Class ReportTests
             M.LBPostcards.SelectedIndex = 0
             M.PBEditPostcard.PerformClick()
             Assert.Equal("Spring sale on now", Shown.Trim)
-            Enter(M.PBAddMembership, "Reports")
+            Enter(M.TBMain, "Reports")
             M.RBSendAll.Checked = True
             M.CBPrintAddress.Checked = False
             M.PBSendPrint.PerformClick()
@@ -214,7 +214,7 @@ Public Class ReportTests
             Dim P As Page = Preview().VR.Document.Pages(0)
             Assert.Contains("Spring sale on now", PageText(P))
             Assert.Equal(9.5F, Math.Max(P.Width, P.Height))
-            Enter(M.PBAddMembership, "Admin")
+            Enter(M.TBMain, "Admin")
             H.Reply(MsgBoxResult.Yes)
             M.LBPostcards.SelectedIndex = 0
             M.PBDeletePostcard.PerformClick()
@@ -254,12 +254,12 @@ Public Class ReportTests
             Dim Mail As New List(Of String)
             Dim T As New Threading.Thread(Sub() Serve(L, Mail)) With {.IsBackground = True}
             T.Start()
-            Enter(M.PBAddMembership, "Admin")
+            Enter(M.TBMain, "Admin")
             Enter(M.TBAdmin, "Email Settings")
             M.EnServer.Text = "127.0.0.1:" & CType(L.LocalEndpoint, IPEndPoint).Port
             M.EnEmailFrom.Text = "desk@fit.example"
             Enter(M.TBAdmin, "Staff")
-            Enter(M.PBAddMembership, "Reports")
+            Enter(M.TBMain, "Reports")
             M.RBClientEmails.Checked = True
             H.Reply(New Action(Of Form)(Sub(F)
                                             Dim A As FmAddClients = F

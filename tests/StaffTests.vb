@@ -6,7 +6,7 @@ Public Class StaffTests
 
     Private Shared Function StaffPage(ByVal H As Harness) As FmMain
         Dim M As FmMain = H.Login()
-        Enter(M.PBAddMembership, "Admin")
+        Enter(M.TBMain, "Admin")
         M.TBAdmin.PerformTabClick(M.TBAdmin.Tabs(0))
         M.CmStaff.SelectedIndex = 1
         Return M

@@ -7,7 +7,7 @@ Public Class StartTests
             Dim M As FmMain = H.Login()
             Assert.True(Security.Demo)
             Assert.True(GlobalAdmin)
-            Assert.Equal(0, M.PBAddMembership.SelectedTab.Index)
+            Assert.Equal(0, M.TBMain.SelectedTab.Index)
             Assert.False(FStart.Visible)
             Assert.Contains(M.DInfo.Owners.Cast(Of Object), Function(O) O.Key = "1")
             ' FmStart's upgrade ran on the new database: Items.VisibleFlag and the Membership table exist.
@@ -152,7 +152,7 @@ Public Module Child
                          FStart.Close()
                          Exit Sub
                      End If
-                     Enter(FMain.PBAddMembership, "Admin")
+                     Enter(FMain.TBMain, "Admin")
                      FMain.TBAdmin.PerformTabClick(FMain.TBAdmin.Tabs(0))
                      For I As Integer = 1 To 6 : FMain.PBStaffPassword.PerformClick() : Next
                      FMain.ABExit.PerformClick()
