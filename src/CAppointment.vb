@@ -829,22 +829,22 @@ ExitFunction:
         'Daily pattern
         If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Daily Then
             If R.PatternDaysOfWeek = UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
-                Ord = GetPrevDayofWeek(CDate(A.StartDateTime.AddDays(-1)).DayOfWeek, R.PatternDaysOfWeek)
+                Ord = GetPrevDayofWeek(A.StartDateTime.AddDays(-1).DayOfWeek, R.PatternDaysOfWeek)
             Else
                 Ord = R.PatternInterval * -1
             End If
-            DR.StartDateTime = CDate(A.StartDateTime.AddDays(Ord))
-            DR.EndDateTime = CDate(A.EndDateTime.AddDays(Ord))
+            DR.StartDateTime = A.StartDateTime.AddDays(Ord)
+            DR.EndDateTime = A.EndDateTime.AddDays(Ord)
         End If
 
         'Weekly Pattern
         If R.PatternFrequency = UltraWinSchedule.RecurrencePatternFrequency.Weekly Then
-            Ord = GetPrevDayofWeek(CDate(A.StartDateTime.AddDays(-1)).DayOfWeek, R.PatternDaysOfWeek)
-            If CDate(A.StartDateTime.AddDays(Ord)).DayOfWeek >= A.StartDateTime.DayOfWeek Then
+            Ord = GetPrevDayofWeek(A.StartDateTime.AddDays(-1).DayOfWeek, R.PatternDaysOfWeek)
+            If A.StartDateTime.AddDays(Ord).DayOfWeek >= A.StartDateTime.DayOfWeek Then
                 Ord = Ord * R.PatternInterval
             End If
-            DR.StartDateTime = CDate(A.StartDateTime.AddDays(Ord))
-            DR.EndDateTime = CDate(A.EndDateTime.AddDays(Ord))
+            DR.StartDateTime = A.StartDateTime.AddDays(Ord)
+            DR.EndDateTime = A.EndDateTime.AddDays(Ord)
         End If
 
         'Monthly Pattern
@@ -1049,8 +1049,8 @@ ExitFunction:
             Else
                 Ord = R.PatternInterval
             End If
-            DR.StartDateTime = CDate(SDate.AddDays(Ord))
-            DR.EndDateTime = CDate(EDate.AddDays(Ord))
+            DR.StartDateTime = SDate.AddDays(Ord)
+            DR.EndDateTime = EDate.AddDays(Ord)
         End If
 
         'Weekly Pattern
@@ -1061,12 +1061,12 @@ ExitFunction:
             ' 2+2<7). From Thursday, Ord 5 wraps (5+4≥7), becoming 12, the Tuesday of the week
             ' after next.
             Ord = GetNextDayofWeek(SDate.AddDays(1).DayOfWeek, R.PatternDaysOfWeek)
-            If Ord + CDate(SDate).DayOfWeek < 7 Then
+            If Ord + SDate.DayOfWeek < 7 Then
             Else
                 Ord = Ord + ((R.PatternInterval - 1) * 7)
             End If
-            DR.StartDateTime = CDate(SDate.AddDays(Ord))
-            DR.EndDateTime = CDate(EDate.AddDays(Ord))
+            DR.StartDateTime = SDate.AddDays(Ord)
+            DR.EndDateTime = EDate.AddDays(Ord)
         End If
 
         'Monthly Pattern
@@ -1171,9 +1171,7 @@ ExitFunction:
                 DR = Nothing
             Else
                 If Not V Is Nothing AndAlso V.IsRemoved Then
-                    Dim ST As Date = DR.StartDateTime
-                    Dim ET As Date = DR.EndDateTime
-                    DR = GetNextAppointmentInternal(R, ST, ET)
+                    DR = GetNextAppointmentInternal(R, DR.StartDateTime, DR.EndDateTime)
                 End If
             End If
         End If
@@ -1658,9 +1656,9 @@ ExitFunction:
             End If
             Count = (Count \ 7) * GetNumberOfDays(R.PatternDaysOfWeek, 0, 6) \ R.PatternInterval
             If Complete Then
-                Count -= CShort(GetNumberOfDays(R.PatternDaysOfWeek, 0, 6) - GetNumberOfDays(R.PatternDaysOfWeek, 0, R.RangeEndDate.DayOfWeek))
+                Count -= GetNumberOfDays(R.PatternDaysOfWeek, 0, 6) - GetNumberOfDays(R.PatternDaysOfWeek, 0, R.RangeEndDate.DayOfWeek)
             End If
-            Count -= CShort(GetNumberOfDays(R.PatternDaysOfWeek, 0, 6) - GetNumberOfDays(R.PatternDaysOfWeek, R.RangeStartDate.DayOfWeek, 6))
+            Count -= GetNumberOfDays(R.PatternDaysOfWeek, 0, 6) - GetNumberOfDays(R.PatternDaysOfWeek, R.RangeStartDate.DayOfWeek, 6)
             If Count < 0 Then Count = 0
             Return Count
 
@@ -1763,10 +1761,10 @@ ExitFunction:
     Public Function HasDateInFuture() As Boolean
         Dim DR As CDateRange
 
-        If CDate(A.StartDateTime) >= CDate(System.DateTime.Now) Then Return True
+        If A.StartDateTime >= System.DateTime.Now Then Return True
         If IsSingleAppointment() Then Return False
         DR = GetLastAppointment()
-        If DR Is Nothing OrElse CDate(DR.StartDateTime) >= CDate(System.DateTime.Now) Then Return True
+        If DR Is Nothing OrElse DR.StartDateTime >= System.DateTime.Now Then Return True
         Return False
     End Function
 
@@ -1805,8 +1803,8 @@ ExitFunction:
             App = GetFirstAppointment()
             Filled = 0
             For I = 0 To 6
-                AppStarts(Filled) = CDate(App.StartDateTime)
-                AppEnds(Filled) = CDate(App.EndDateTime)
+                AppStarts(Filled) = App.StartDateTime
+                AppEnds(Filled) = App.EndDateTime
                 CA = New CAppointment(App, DialogStatus.UNKNOWN)
                 App = CA.GetNextAppointment("1/1/2099")
                 If App Is Nothing Then Exit For
@@ -1952,10 +1950,10 @@ AskUser:
                 Temp = Temp.Substring(0, Temp.Length - 1)
             Else
                 App = Me.GetNextAppointment("1/1/2099")
-                Temp = CType(App.StartDateTime.DayOfWeek, System.DayOfWeek).ToString
+                Temp = App.StartDateTime.DayOfWeek.ToString
             End If
         Else
-            Temp = CType(A.StartDateTime.DayOfWeek, System.DayOfWeek).ToString
+            Temp = A.StartDateTime.DayOfWeek.ToString
         End If
         Return ClassNameandTime & " (" & Temp & " @ " & Format(A.StartDateTime, "hh:mm tt") & ")"
     End Function
@@ -1998,14 +1996,14 @@ AskUser:
             NewA = CopyAppointment(A)
             NewA.OwnerKey = NewOwnerId
             NewA.Recurrence = CopyRecurrence(R)
-            NewA.Recurrence.RangeStartDate = CDate(DDate).AddDays(1)
+            NewA.Recurrence.RangeStartDate = DDate.AddDays(1)
             R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
             R.RangeEndDate = DDate
         ElseIf R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
             NewA = CopyAppointment(A)
             NewA.OwnerKey = NewOwnerId
             NewA.Recurrence = CopyRecurrence(R)
-            NewA.Recurrence.RangeStartDate = CDate(DDate).AddDays(1)
+            NewA.Recurrence.RangeStartDate = DDate.AddDays(1)
             NewA.Recurrence.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
             NewA.Recurrence.RangeEndDate = R.RangeEndDate
             R.RangeLimit = UltraWinSchedule.RecurrenceRangeLimit.LimitByDate
@@ -2019,7 +2017,7 @@ AskUser:
             NewA.OwnerKey = NewOwnerId
             NewA.Recurrence = CopyRecurrence(R)
             NewA.Recurrence.RangeEndDate = R.RangeEndDate
-            NewA.Recurrence.RangeStartDate = CDate(DDate).AddDays(1)
+            NewA.Recurrence.RangeStartDate = DDate.AddDays(1)
             R.RangeEndDate = DDate
         End If
 

@@ -27,7 +27,7 @@ Public Class FmClasses
         ' the client schedule, DataKey -1 is left out, and so is owner 1 unless this is the demo.
         For Each App As Appointment In FMain.DInfo.Appointments
             If App.IsVariance OrElse App.IsRemoved OrElse CStr(App.DataKey) = "-1" OrElse Not Keys.Contains(CStr(App.DataKey)) Then Continue For
-            If Not Security.Demo AndAlso CStr(App.OwnerKey) = "1" Then Continue For
+            If Not Security.Demo AndAlso App.OwnerKey = "1" Then Continue For
             Cls = New CAppointment(App, DialogStatus.UNKNOWN)
             If Cls.IsFirstStaff AndAlso Cls.HasDateInFuture Then LBClasses.Items.Add(Cls, False)
         Next
@@ -48,7 +48,7 @@ Public Class FmClasses
             Return Nothing
         End If
         For Each App As Appointment In FMain.DInfo.GetAppointmentsInRange(FromDate, FromDate.AddYears(1))
-            If CStr(App.DataKey) = CStr(Root.DataKey) AndAlso CStr(App.OwnerKey) = CStr(Root.OwnerKey) _
+            If CStr(App.DataKey) = CStr(Root.DataKey) AndAlso App.OwnerKey = Root.OwnerKey _
                     AndAlso Not App.IsVariance AndAlso Not App.IsRemoved AndAlso App.StartDateTime >= FromDate Then
                 If Found Is Nothing OrElse App.StartDateTime < Found.StartDateTime Then Found = App
             End If

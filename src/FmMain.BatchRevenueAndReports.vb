@@ -69,7 +69,6 @@ Partial Public Class FmMain
         Dim RS As New CADORecordset
         Dim InvoiceId As Long
         Dim C As CClient
-        Dim A As MsgBoxResult
 
         If CBInvoiceDoNotPrint.Checked Then
             If MsgBox("Are you sure you want to generate invoices without printing them?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.No Then Exit Sub
@@ -81,8 +80,7 @@ Partial Public Class FmMain
 
         ' The question is asked before the loop starts. Cancelling here generates nothing.
         If CBInvoiceEnvelopes.Checked Then
-            A = MsgBox("Invoices will print first followed by envelopes. Push OK to start printing invoices.", MsgBoxStyle.OkCancel, Security.Title)
-            If A = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox("Invoices will print first followed by envelopes. Push OK to start printing invoices.", MsgBoxStyle.OkCancel, Security.Title) = MsgBoxResult.Cancel Then Exit Sub
         End If
 
         While Not RS.EOF
@@ -97,8 +95,7 @@ Partial Public Class FmMain
         ' Envelopes come out in a separate pass after all invoices. Cancelling at this prompt
         ' leaves the invoices generated and printed, with no envelopes.
         If CBInvoiceEnvelopes.Checked Then
-            A = MsgBox("Envelopes will now be printed. Push OK to start printing envelopes.", MsgBoxStyle.OkCancel, Security.Title)
-            If A = MsgBoxResult.Ok Then
+            If MsgBox("Envelopes will now be printed. Push OK to start printing envelopes.", MsgBoxStyle.OkCancel, Security.Title) = MsgBoxResult.Ok Then
                 RS.MoveFirst()
                 While Not RS.EOF
                     C = New CClient(RS.Fields("ClientId").value)

@@ -116,7 +116,6 @@ Partial Public Class FmMain
         End If
     End Sub
     Public Sub SaveAppointments()
-        Dim A As New CADORecordset
         If DA IsNot Nothing Then
             Try
                 ' A failed update is shown to the user; the rows not sent stay changed in the
@@ -297,7 +296,6 @@ Partial Public Class FmMain
         Dim CC As Infragistics.Win.UltraWinSchedule.UltraCalendarCombo
         Dim CH As CheckBox
         Dim CT As ComboBox
-        Dim TX As C1.Win.C1TrueDBGrid.C1TrueDBGrid
         Dim P As PictureBox
         For Each C In Me.pnlClientInfo.Controls
             ' Controls are matched by exact type name, so derived types are not matched. The grid
@@ -307,7 +305,6 @@ Partial Public Class FmMain
                     CC = CType(C, Infragistics.Win.UltraWinSchedule.UltraCalendarCombo)
                     CC.Text = ""
                 Case "C1TrueDBGrid"
-                    TX = CType(C, C1.Win.C1TrueDBGrid.C1TrueDBGrid)
                 Case "CheckBox"
                     CH = CType(C, System.Windows.Forms.CheckBox)
                     CH.Checked = 0
@@ -472,9 +469,7 @@ Partial Public Class FmMain
             MsgBox("Select a Phone Number to delete it.", , Security.Title)
             Exit Sub
         End If
-        Dim I As Integer
-        I = MsgBox("Are you sure you want to delete this Phone Number?", MsgBoxStyle.YesNo, Security.Title)
-        If I = MsgBoxResult.Yes Then
+        If MsgBox("Are you sure you want to delete this Phone Number?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
             Dim SQL As String
             SQL = "Delete from ClientLists where ListType = 'P' and ListId = "
             SQL = SQL & GRClientPhone.Columns("ListId").Value.ToString & " and ClientId = "

@@ -93,7 +93,6 @@ Partial Public Class FmMain
 
     End Sub
     Private Sub PBRemoveEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRemoveEmail.Click
-        Dim Result As Integer
         Dim SQL As String
 
         ' Without a current row there is no ListId for the delete.
@@ -102,10 +101,8 @@ Partial Public Class FmMain
             Exit Sub
         End If
 
-        Result = MsgBox("Are you sure you want to delete this Email?", MsgBoxStyle.YesNo, Security.Title)
-
         ' Anything but Yes leaves the record in place.
-        If Result = vbYes Then
+        If MsgBox("Are you sure you want to delete this Email?", MsgBoxStyle.YesNo, Security.Title) = vbYes Then
             SQL = "Delete from ClientLists where ListType = 'E' and ListId = "
             SQL = SQL & GRClientEmail.Columns("ListId").Value.ToString & " and ClientId = "
             SQL = SQL & Client.ClientId.ToString
@@ -199,7 +196,6 @@ Partial Public Class FmMain
 
     End Sub
     Private Sub PBRemoveDoctor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRemoveDoctor.Click
-        Dim Result As Integer
         Dim SQL As String
 
         If GRClientDoctors.Row = -1 Or GRClientDoctors.Splits(0).Rows.Count = 0 Then
@@ -207,9 +203,7 @@ Partial Public Class FmMain
             Exit Sub
         End If
 
-        Result = MsgBox("Are you sure you want to delete this doctor?", MsgBoxStyle.YesNo, Security.Title)
-
-        If Result = vbYes Then
+        If MsgBox("Are you sure you want to delete this doctor?", MsgBoxStyle.YesNo, Security.Title) = vbYes Then
             SQL = "Delete from ClientLists where ListType = 'D' and ListId = "
             SQL = SQL & GRClientDoctors.Columns("ListId").Value.ToString & " and ClientId = "
             SQL = SQL & Client.ClientId.ToString
@@ -271,7 +265,6 @@ Partial Public Class FmMain
 
     Private Sub PBRemoveFace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRemoveFace.Click
         Dim fn As String
-        Dim result As Integer
 
         ' Must match the name built in PBLoadFace_Click, or the picture cannot be found to remove
         ' it.
@@ -283,9 +276,7 @@ Partial Public Class FmMain
             Exit Sub
         End If
 
-        result = MsgBox("Are you sure you want to remove the picture?", MsgBoxStyle.YesNo, Security.Title)
-
-        If result = MsgBoxResult.Yes Then
+        If MsgBox("Are you sure you want to remove the picture?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
             ' The picture box is cleared before the delete. A failed delete is only written to
             ' debug output, so the box can be empty while the file remains.
             ImFace.Image = Nothing
@@ -353,7 +344,6 @@ Partial Public Class FmMain
 
     Private Sub PBRemoveBefore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRemoveBefore.Click
         Dim fn As String
-        Dim result As Integer
 
         fn = "Before" & Client.ClientId & ".jpg"
 
@@ -362,9 +352,7 @@ Partial Public Class FmMain
             Exit Sub
         End If
 
-        result = MsgBox("Are you sure you want to remove the picture?", MsgBoxStyle.YesNo, Security.Title)
-
-        If result = MsgBoxResult.Yes Then
+        If MsgBox("Are you sure you want to remove the picture?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
             ImBefore.Image = Nothing
             System.Threading.Thread.Sleep(100)
             Try
@@ -378,7 +366,6 @@ Partial Public Class FmMain
 
     Private Sub PBRemoveAfter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBRemoveAfter.Click
         Dim fn As String
-        Dim result As Integer
 
         fn = "After" & Client.ClientId & ".jpg"
 
@@ -387,9 +374,7 @@ Partial Public Class FmMain
             Exit Sub
         End If
 
-        result = MsgBox("Are you sure you want to remove the picture?", MsgBoxStyle.YesNo, Security.Title)
-
-        If result = MsgBoxResult.Yes Then
+        If MsgBox("Are you sure you want to remove the picture?", MsgBoxStyle.YesNo, Security.Title) = MsgBoxResult.Yes Then
             ImAfter.Image = Nothing
             System.Threading.Thread.Sleep(100)
             Try

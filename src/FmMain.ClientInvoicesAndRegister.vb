@@ -355,7 +355,7 @@ Partial Public Class FmMain
 
             Cursor.Current = Cursors.WaitCursor
             RPT.rptInvoice = True
-            RPT.InvoiceNumber = CLng(INumber)
+            RPT.InvoiceNumber = INumber
             RPT.Paid = Paid
             RPT.Tendered = Tendered
             RPTPrt = RPT.GetReport()
@@ -404,7 +404,7 @@ Partial Public Class FmMain
             Else
                 Cursor.Current = Cursors.WaitCursor
                 RPT.rptInvoice = True
-                RPT.InvoiceNumber = CLng(INumber)
+                RPT.InvoiceNumber = INumber
                 RPT.Paid = Paid
                 RPT.Tendered = Tendered
                 RPTPrt = RPT.GetReport()
@@ -430,7 +430,7 @@ Partial Public Class FmMain
         NewInvoice = GenerateInvoice(Client)
         ' -1 means the client had no pending purchases.
         If NewInvoice > -1 Then
-            RPT.InvoiceNumber = CLng(NewInvoice)
+            RPT.InvoiceNumber = NewInvoice
             RPT.rptInvoice = True
             RPT.SaveAndPrint = True
             PPV = New FmPreview

@@ -90,7 +90,7 @@ Partial Class FmMain
         Dim Rpt As New CReport
         Dim Edt As System.Drawing.SizeF
         Dim StringFormat As New StringFormat
-        C = "Page: " & CType(e, Infragistics.Win.Printing.PageSectionPrintEventArgs).Document.PageNumber
+        C = "Page: " & e.Document.PageNumber
         RxDate = "Date: " & Microsoft.VisualBasic.Format(Date.Now, "short date")  ' Use today's date
         'draw the Report Title
         RxFont = New Font("Arial", 20, FontStyle.Bold)
@@ -185,8 +185,6 @@ Partial Class FmMain
 
     ' Previews (View) or prints the week view of the appointments put in DInfoReport, from INDoc's start to end date.
     Private Sub PrintCalendar(ByVal View As Boolean, ByVal Title As String)
-        Dim HeaderSectionKey As String = "FacilityInfo"
-        Dim HeaderSectionHidden As String = ""
         Me.INDoc.CalendarInfo = Me.DInfoReport
         Me.INDoc.PrintRange = SchedulePrintRange.Everything
         ' Only the hours from 05:00 to 20:00 are printed on each day.
@@ -202,7 +200,7 @@ Partial Class FmMain
         Me.INDoc.Header.TextCenter = Title
         Me.INDoc.Header.TextLeft = " "
         Me.INDoc.Footer.TextRight = "Copyright ElteTo Systems, Inc. 2007-10"
-        Me.INDoc.Footer.TextLeft = GetReg(HeaderSectionKey, HeaderSectionHidden)
+        Me.INDoc.Footer.TextLeft = GetReg("FacilityInfo", "")
         Try
             If View Then
                 ' The calendar preview is modal, so it is closed before any session report preview
@@ -218,7 +216,6 @@ Partial Class FmMain
     Private Sub PBClientSchView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBClientSchView.Click
         Dim Rpt As New CReport
         Dim PreView As FmPreview
-        Dim RptSettings As CReport
 
         PreView = New FmPreview
         If Not CBClientScheduleReport.Checked And Not CBClientApptReport.Checked Then
@@ -234,8 +231,7 @@ Partial Class FmMain
             Rpt.EndDate = CmClientEnd.Value
             Rpt.rptSessionsByClient = True
         End If
-        RptSettings = Rpt
-        PreView.RptSettings = RptSettings
+        PreView.RptSettings = Rpt
         PreView.Show(Me)
     End Sub
     Private Sub PBClientSchPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBClientSchPrint.Click
@@ -335,7 +331,6 @@ Partial Class FmMain
         Dim NewId As Long
         Dim Str As String
         Dim DD As Date
-        Dim StrArr(5) As String
         ' HasFee is set by PopulateMembership, which must run first or the flag may be stale.
         If C.HasFee = False Then
             Exit Sub
@@ -343,13 +338,8 @@ Partial Class FmMain
         Dim InvoiceDate As System.DateTime
 
         Str = "Select MembershipId, StartDate, Description, Fee from Membership where ClientId = " & C.ClientId.ToString
-        StrArr(0) = Str
-        StrArr(1) = " and StartDate <= #"
-        StrArr(2) = Microsoft.VisualBasic.Format(Now, "MM\/dd\/yyyy HH\:mm\:ss")
-        StrArr(3) = "# and EndDate >= #"
-        StrArr(4) = Microsoft.VisualBasic.Format(Now, "MM\/dd\/yyyy HH\:mm\:ss")
-        StrArr(5) = "# "
-        Str = String.Concat(StrArr)
+        Str += " and StartDate <= #" & Microsoft.VisualBasic.Format(Now, "MM\/dd\/yyyy HH\:mm\:ss")
+        Str += "# and EndDate >= #" & Microsoft.VisualBasic.Format(Now, "MM\/dd\/yyyy HH\:mm\:ss") & "# "
 
         Mbr.Open(Str, DB)
         Do While Not Mbr.EOF
@@ -410,19 +400,13 @@ Partial Class FmMain
                 Str = "Insert into Purchases (PurchaseId, ClientId, ItemId, PriceId, InvoiceId, [DateTime], "
                 Str += "Description, Price, Quantity, Tax, MembershipDate) Values (" & NewId.ToString & ", "
                 Str += C.ClientId.ToString & ", -2, " & Mbr.Fields("MembershipId").Value.ToString
-                ReDim StrArr(6)
-                StrArr(0) = Str
                 ' InvoiceId is null because the fee is not yet on an invoice. [DateTime] records
                 ' the posting day, and MembershipDate records the month being charged.
-                StrArr(1) = ", null, "
-                StrArr(2) = Microsoft.VisualBasic.Format(Now, "\#MM\/dd\/yyyy\#")
-                StrArr(3) = ", '"
+                Str += ", null, " & Microsoft.VisualBasic.Format(Now, "\#MM\/dd\/yyyy\#") & ", '"
                 ' Single quotes are doubled so the description stays inside its SQL string
                 ' literal.
-                StrArr(4) = Descript.Replace("'", "''")
-                StrArr(5) = "', "
-                StrArr(6) = Convert.ToString(Mbr.Fields("Fee").Value, Globalization.CultureInfo.InvariantCulture)
-                Str = String.Concat(StrArr)
+                Str += Descript.Replace("'", "''") & "', "
+                Str += Convert.ToString(Mbr.Fields("Fee").Value, Globalization.CultureInfo.InvariantCulture)
                 Str += ", 1, 0, " & Microsoft.VisualBasic.Format(InvoiceDate, "\#MM\/dd\/yyyy\#") & ")"
                 DC.Execute(Str)
             End If

@@ -34,7 +34,6 @@ Partial Public Class FmMain
   End Sub
 
   Private Sub ABRestore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABRestore.Click
-    Dim zRes As Integer
     If SaveCurrentPage() = False Then Exit Sub
 
     With Me
@@ -47,8 +46,7 @@ Partial Public Class FmMain
         .Filter = "MDB(*.mdb)|*.mdb"
 
         If .ShowDialog(Me) = DialogResult.OK Then
-          zRes = MsgBox("Are you sure that you wish to restore your backup? You will lose all data entered since you made the backup.", MsgBoxStyle.YesNoCancel, Security.Title)
-          If zRes = MsgBoxResult.Yes Then
+          If MsgBox("Are you sure that you wish to restore your backup? You will lose all data entered since you made the backup.", MsgBoxStyle.YesNoCancel, Security.Title) = MsgBoxResult.Yes Then
             MsgBox("You must restart " + Security.Title + " to restore your data.", MsgBoxStyle.OkOnly, Security.Title)
             ' This only flags the restore in the registry; no file is touched in this handler.
             SetReg("Restore", "True")
@@ -67,7 +65,6 @@ Partial Public Class FmMain
   End Sub
 
   Private Sub ABAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABAbout.Click
-    Dim ZFmAbout As New FmAbout
     FmAbout.ShowDialog()
     FmAbout.Dispose()
 
@@ -115,24 +112,15 @@ Partial Public Class FmMain
   End Sub
 
   Private Sub ABAdminGSG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABAdminGSG.Click
-    Dim zFileName As String
-
-    zFileName = GetReg("PicPath", "d:\project\manage\") + "mmAdminGSG.pdf"
-    StartDoc(zFileName)
+    StartDoc(GetReg("PicPath", "d:\project\manage\") + "mmAdminGSG.pdf")
   End Sub
 
   Private Sub ABStaffGSG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABStaffGSG.Click
-    Dim zFileName As String
-
-    zFileName = GetReg("PicPath", "d:\project\manage\") + "mmStaffGSG.pdf"
-    StartDoc(zFileName)
+    StartDoc(GetReg("PicPath", "d:\project\manage\") + "mmStaffGSG.pdf")
   End Sub
 
   Private Sub ABManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABManual.Click
-    Dim zFileName As String
-
-    zFileName = GetReg("PicPath", "d:\project\manage\") + "mmManual.pdf"
-    StartDoc(zFileName)
+    StartDoc(GetReg("PicPath", "d:\project\manage\") + "mmManual.pdf")
   End Sub
 
   Private Sub ABWebsite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ABWebsite.Click

@@ -353,11 +353,8 @@ Partial Public Class FmMain
         ' The built-in message is suppressed and the user is asked instead. Answering No leaves
         ' the appointment as it is.
         e.ShowMessageBox = False
-        Dim dResult As DialogResult
         Dim Data_Row As DataRow
-        Dim SD As DateTime
-        dResult = MessageBox.Show(Me, "Failed to add appointment. Would you like to set default values?", "Error", MessageBoxButtons.YesNo)
-        If (dResult = DialogResult.Yes) Then
+        If MessageBox.Show(Me, "Failed to add appointment. Would you like to set default values?", "Error", MessageBoxButtons.YesNo) = DialogResult.Yes Then
             Data_Row = CType(e.Appointment.BindingListObject, System.Data.DataRowView).Row
             If Data_Row("Subject") Is DBNull.Value Then
                 e.Appointment.Subject = "Error appointment"
@@ -370,8 +367,7 @@ Partial Public Class FmMain
             ' An end equal to or before the start also counts as bad. For example, start 09:00 and
             ' end 08:30 give a new end of 10:00.
             If Data_Row("EndDateTime") Is DBNull.Value OrElse DirectCast(Data_Row("EndDateTime"), DateTime) <= DirectCast(Data_Row("StartDateTime"), DateTime) Then
-                SD = e.Appointment.StartDateTime
-                e.Appointment.EndDateTime = SD.AddHours(1)
+                e.Appointment.EndDateTime = e.Appointment.StartDateTime.AddHours(1)
 
             End If
 

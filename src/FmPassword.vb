@@ -5,8 +5,6 @@ Public Class FmPassword
 
   Private Sub PBOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBOk.Click
 
-    Dim RS As New CADORecordset
-
     EnPassword.Text = DeQuote(EnPassword.Text, False)
     EnReminder.Text = DeQuote(EnReminder.Text, False)
 

@@ -222,30 +222,27 @@ Public Class FmSchedule
     ''' lose per-occurrence changes; the dialog then closes with Cancel.
     ''' </summary>
     Private Function Save() As Boolean
-        Dim timeOfDay As TimeSpan
-
         EnNotes.Text = DeQuote(EnNotes.Text, False)
 
         Dim StartDate As DateTime = CType(CmDate.Value, DateTime).Date
 
         ' Only the time of day is taken from CmTime; the date comes from CmDate. For example, 5/16
         ' with 14:30 gives 5/16 14:30.
-        timeOfDay = CmTime.Value.timeofday
-        StartDate = StartDate.AddTicks(timeOfDay.Ticks)
+        StartDate = StartDate.AddTicks(CmTime.Value.timeofday.Ticks)
 
         ' Outside a series edit, any recurrence on the appointment is dropped here. The block
         ' further down may attach a new one.
         If appointment.GetStatus <> DialogStatus.EDIT_RECURRING_DLG Then
             appointment.Recurrence = Nothing
             appointment.StartDateTime = StartDate
-            appointment.EndDateTime = StartDate.AddMinutes(CDec(EnDuration.Value))
+            appointment.EndDateTime = StartDate.AddMinutes(EnDuration.Value)
             appointment.AllDayEvent = False
         Else
             ' With the recurrence removed, the series becomes this one appointment, which takes
             ' the dialog's date, time and duration.
             If recurrence Is Nothing Then
                 appointment.StartDateTime = StartDate
-                appointment.EndDateTime = StartDate.AddMinutes(CDec(EnDuration.Value))
+                appointment.EndDateTime = StartDate.AddMinutes(EnDuration.Value)
                 appointment.AllDayEvent = False
             Else
                 ' the user is editing the series, but we're about to disconnect the recurrence from
@@ -276,7 +273,7 @@ Public Class FmSchedule
                 ' An occurrence that is a variance keeps its own start and end.
                 If Not appointment.IsVariance Then
                     appointment.StartDateTime = StartDate
-                    appointment.EndDateTime = DateAdd(DateInterval.Minute, CDec(EnDuration.Value), StartDate)
+                    appointment.EndDateTime = DateAdd(DateInterval.Minute, EnDuration.Value, StartDate)
                     appointment.AllDayEvent = False
                 End If
             End If
@@ -399,9 +396,6 @@ Public Class FmSchedule
 
     Private Sub PBMulti_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBMulti.Click
         Dim Form As New FmMultiStaff
-        Dim Recordset As New CADORecordset
-
-        Form = New FmMultiStaff
 
         ' Makes sure the current single staff member is in the appointment before the multi-staff
         ' dialog opens.
@@ -545,7 +539,7 @@ Public Class FmSchedule
 
         End If
         Form.StartDate = StartDate
-        Form.EndDate = StartDate.AddMinutes(CDec(EnDuration.Value))
+        Form.EndDate = StartDate.AddMinutes(EnDuration.Value)
 
         Form.Recurrence = recurrence
 
@@ -560,8 +554,7 @@ Public Class FmSchedule
 
         ' The temporary CAppointment is used only to build the description text; it is not saved.
         If recurrence.RangeLimit = CType(1, RecurrenceRangeLimit) Then
-            Dim app As New Appointment(Form.StartDate, Form.EndDate)
-            Dim ca As New CAppointment(app, DialogStatus.NEW_DLG)
+            Dim ca As New CAppointment(New Appointment(Form.StartDate, Form.EndDate), DialogStatus.NEW_DLG)
 
             ca.Recurrence = New AppointmentRecurrence()
             ca.Recurrence.InitializeFrom(recurrence, False)

@@ -15,7 +15,6 @@ Public Class FmWorkHours
     Private Sub FmWorkHours_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ChkRS As New CADORecordset
         Dim Sql As String
-        Dim I As Integer
 
 
         ' HourId of -1 means a new block. The editors then show whatever StartTime and EndTime the

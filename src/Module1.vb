@@ -219,9 +219,8 @@ Okay:
     End Sub
 
     Public Function StartDoc(ByRef strDoc As String) As Boolean
-        Dim i As Integer = Pic.GetDesktopWindow()
         Dim rtn As Integer
-        rtn = Pic.ShellExecute(i, vbNullString, strDoc, vbNullString, "C:\", 1)
+        rtn = Pic.ShellExecute(Pic.GetDesktopWindow(), vbNullString, strDoc, vbNullString, "C:\", 1)
         If rtn <= 32 Then
             MsgBox("Unable to find the tutorial.", MsgBoxStyle.OkOnly, Security.Title)
             StartDoc = False

@@ -257,7 +257,6 @@ Public Class RPUnscheduledClients
     End Sub
 
     Public rptSettings As CReport
-    Dim I As Image
     Dim DsItems As CADORecordset
 
 
@@ -306,8 +305,7 @@ Public Class RPUnscheduledClients
         Try
             ' A missing or unreadable logo file leaves the picture empty, and the report still
             ' prints.
-            I = Image.FromFile(PicPath & rptSettings.Logo)
-            ImLogo.Image = I
+            ImLogo.Image = Image.FromFile(PicPath & rptSettings.Logo)
         Catch x As Exception
         End Try
     End Sub
