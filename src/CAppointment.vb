@@ -530,7 +530,7 @@ ExitFunction:
         Else
             Clients.GetClientFromId(ClientId).AppStatusId = SId
             Clients.GetClientFromId(ClientId).SetFee(SId, ItemId)
-            If SId = 2 Then
+            If SId = ApptStatus.KeptS Then
                 If Not A.Subject.Contains("CANCELED") Then
                     CancelAppointment()
                 End If
@@ -1231,7 +1231,7 @@ ExitFunction:
         Do While Ord <> 8
             If P = RecurrencePatternDaysOfWeek.Weekdays + RecurrencePatternDaysOfWeek.WeekendDays Then
                 Return Ord
-            ElseIf (P And RecurrencePatternDaysOfWeek.Weekdays) = RecurrencePatternDaysOfWeek.Weekdays And DOW > 0 And DOW < 6 Then
+            ElseIf (P And RecurrencePatternDaysOfWeek.Weekdays) = RecurrencePatternDaysOfWeek.Weekdays And DOW > DayOfWeek.Sunday And DOW < DayOfWeek.Saturday Then
                 Return Ord
             ElseIf (P And RecurrencePatternDaysOfWeek.WeekendDays) = RecurrencePatternDaysOfWeek.WeekendDays _
                         And (DOW = DayOfWeek.Saturday Or DOW = DayOfWeek.Sunday) Then
@@ -1252,8 +1252,8 @@ ExitFunction:
                 Return Ord
             End If
             Ord += 1
-            ' After Saturday (6) it wraps to Sunday (0).
-            If DOW < 6 Then
+            ' After Saturday it wraps to Sunday.
+            If DOW < DayOfWeek.Saturday Then
                 DOW += 1
             Else
                 DOW = DayOfWeek.Sunday
@@ -1272,7 +1272,7 @@ ExitFunction:
         Do While Ord <> -8
             If P = RecurrencePatternDaysOfWeek.Weekdays + RecurrencePatternDaysOfWeek.WeekendDays Then
                 Return Ord
-            ElseIf P = RecurrencePatternDaysOfWeek.Weekdays And DOW > 0 And DOW < 6 Then
+            ElseIf P = RecurrencePatternDaysOfWeek.Weekdays And DOW > DayOfWeek.Sunday And DOW < DayOfWeek.Saturday Then
                 Return Ord
             ElseIf P = RecurrencePatternDaysOfWeek.WeekendDays _
                         And (DOW = DayOfWeek.Saturday Or DOW = DayOfWeek.Sunday) Then
@@ -1293,7 +1293,7 @@ ExitFunction:
                 Return Ord
             End If
             Ord -= 1
-            If DOW > 0 Then
+            If DOW > DayOfWeek.Sunday Then
                 DOW -= 1
             Else
                 DOW = DayOfWeek.Saturday
@@ -1913,36 +1913,34 @@ AskUser:
         ClassNameandTime = A.Subject
         If IsRecurringAppointment Then
             If R.PatternFrequency = RecurrencePatternFrequency.Weekly Then
-                ' 127 is all seven day bits below, 62 is the Monday–Friday bits (2+4+8+16+32), and
-                ' 65 is Sunday+Saturday (1+64).
-                If (R.PatternDaysOfWeek And 127) = 127 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.AllDays) = RecurrencePatternDaysOfWeek.AllDays Then
                     Temp = "Su,M,Tu,W,Th,F,Sa,"
                 End If
-                If (R.PatternDaysOfWeek And 62) = 62 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Weekdays) = RecurrencePatternDaysOfWeek.Weekdays Then
                     Temp = "M,Tu,W,Th,F,"
                 End If
-                If (R.PatternDaysOfWeek And 65) = 65 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.WeekendDays) = RecurrencePatternDaysOfWeek.WeekendDays Then
                     Temp = "Su,Sa,"
                 End If
-                If (R.PatternDaysOfWeek And 1) = 1 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Sunday) = RecurrencePatternDaysOfWeek.Sunday Then
                     Temp &= "Su,"
                 End If
-                If (R.PatternDaysOfWeek And 2) = 2 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Monday) = RecurrencePatternDaysOfWeek.Monday Then
                     Temp &= "M,"
                 End If
-                If (R.PatternDaysOfWeek And 4) = 4 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Tuesday) = RecurrencePatternDaysOfWeek.Tuesday Then
                     Temp &= "Tu,"
                 End If
-                If (R.PatternDaysOfWeek And 8) = 8 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Wednesday) = RecurrencePatternDaysOfWeek.Wednesday Then
                     Temp &= "W,"
                 End If
-                If (R.PatternDaysOfWeek And 16) = 16 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Thursday) = RecurrencePatternDaysOfWeek.Thursday Then
                     Temp &= "Th,"
                 End If
-                If (R.PatternDaysOfWeek And 32) = 32 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Friday) = RecurrencePatternDaysOfWeek.Friday Then
                     Temp &= "F,"
                 End If
-                If (R.PatternDaysOfWeek And 64) = 64 Then
+                If (R.PatternDaysOfWeek And RecurrencePatternDaysOfWeek.Saturday) = RecurrencePatternDaysOfWeek.Saturday Then
                     Temp &= "Sa,"
                 End If
                 ' This drops the trailing comma. At least one day bit must be set, or Substring

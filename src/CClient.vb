@@ -601,7 +601,7 @@ Public Class CClient
                 Do Until CA Is Nothing
                     If CA.IsFirstStaff = True And CA.IsRemoved = False And CA.Clients.Contains(ClientId) Then
                         Try
-                            If CA.ItemId = ItemId And CA.AppointmentStatus(ClientId) <> 2 And CA.AppointmentStatus(ClientId) <> 4 And CA.AppointmentStatus(ClientId) <> 5 Then Amt -= 1
+                            If CA.ItemId = ItemId And CA.AppointmentStatus(ClientId) <> ApptStatus.KeptS And CA.AppointmentStatus(ClientId) <> ApptStatus.LateCancel And CA.AppointmentStatus(ClientId) <> ApptStatus.NoCancel Then Amt -= 1
                         Catch ex As Exception
                             MsgBox("Err in DataSourceChanged - " & ex.Message, MsgBoxStyle.OkOnly, Security.Title)
                             End
@@ -653,7 +653,7 @@ SkipAppt:
         Dim DR As New CADORecordset
         Dim Fee As Double
         Dim CI As CItem = Items.GetItem(ItemId)
-        If StatusId = 4 Then
+        If StatusId = ApptStatus.LateCancel Then
             Fee = CI.CancelFee
         Else
             Exit Sub

@@ -19,17 +19,17 @@ Partial Public Class FmMain
         Dim App As Infragistics.Win.UltraWinSchedule.Appointment
         App = CType(sender.SourceControl.GetAppointmentFromPoint(P), Infragistics.Win.UltraWinSchedule.Appointment)
         If App Is Nothing Then
-            ABAttended.Enabled = 0
-            ABDelete.Enabled = 0
-            ABEdit.Enabled = 0
+            ABAttended.Enabled = False
+            ABDelete.Enabled = False
+            ABEdit.Enabled = False
         Else
-            ABDelete.Enabled = 1
-            ABEdit.Enabled = 1
+            ABDelete.Enabled = True
+            ABEdit.Enabled = True
             Dim A As CAppointment = New CAppointment(App, DialogStatus.UNKNOWN)
             ' Status can only be set for attendance codes Y and A. Any other code leaves the item
             ' disabled.
             If A.AttendanceCode = "Y" Or A.AttendanceCode = "A" Then
-                ABAttended.Enabled = 1
+                ABAttended.Enabled = True
                 ' The status submenu is rebuilt on every popup, and without this the entries from
                 ' earlier popups would pile up.
                 ABAttended.MenuItems.Clear()
@@ -37,7 +37,7 @@ Partial Public Class FmMain
                     Dim C As CClient
                     Dim I As Integer
                     Dim M As Integer
-                    ABPrintRoster.Visible = 1
+                    ABPrintRoster.Visible = True
                     ABAttended.Text = "Status"
                     ' The "All" submenu is added before the per-client entries, so it is always
                     ' listed first.
@@ -66,7 +66,7 @@ Partial Public Class FmMain
                         End If
                     Next I
                 Else
-                    ABPrintRoster.Visible = 0
+                    ABPrintRoster.Visible = False
                     Dim S As Short
                     Dim I As Integer
                     ' A non-class appointment asks for its status with client id -1. The result
@@ -78,11 +78,11 @@ Partial Public Class FmMain
                             AddressOf ABStatus_Click)
                         ' MenuItems(I) is the item just added only because the menu was cleared at
                         ' the start, so the index matches the status position.
-                        If (S = I) Then ABAttended.MenuItems(I).Checked = 1
+                        If (S = I) Then ABAttended.MenuItems(I).Checked = True
                     Next
                 End If
             Else
-                ABAttended.Enabled = 0
+                ABAttended.Enabled = False
                 ABAttended.Text = "Status"
             End If
         End If
@@ -90,12 +90,12 @@ Partial Public Class FmMain
         ' always allow it.
         If DDay.Visible Then
             If sender.SourceControl.GetTimeSlotFromPoint(P) Is Nothing Then
-                ABNewAppointment.Enabled = 0
+                ABNewAppointment.Enabled = False
             Else
-                ABNewAppointment.Enabled = 1
+                ABNewAppointment.Enabled = True
             End If
         Else
-            ABNewAppointment.Enabled = 1
+            ABNewAppointment.Enabled = True
         End If
     End Sub
 
@@ -147,10 +147,10 @@ Partial Public Class FmMain
             Else
                 ' Every owner starts hidden and is shown only when its name matches a selection
                 ' and the staff member is visible on the active day.
-                DInfo.Owners(I).Visible = 0
+                DInfo.Owners(I).Visible = False
                 For Each O In LBOwners.SelectedItems
                     If DInfo.Owners(I).Name = O AndAlso IsNumeric(DInfo.Owners(I).Key) AndAlso Staffs.IsVisible(CShort(DInfo.Owners(I).Key), DInfo.ActiveDay.Date) Then
-                        DInfo.Owners(I).Visible = 1
+                        DInfo.Owners(I).Visible = True
                     End If
                 Next O
             End If
@@ -307,7 +307,7 @@ Partial Public Class FmMain
                 Case "C1TrueDBGrid"
                 Case "CheckBox"
                     CH = CType(C, System.Windows.Forms.CheckBox)
-                    CH.Checked = 0
+                    CH.Checked = False
                 Case "ComboBox"
                     CT = CType(C, System.Windows.Forms.ComboBox)
                     CT.SelectedItem = ""

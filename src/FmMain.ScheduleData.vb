@@ -457,13 +457,12 @@ Partial Public Class FmMain
         oMsgBox.Question = "Do you want to edit just this occurance or all future occurances of this event?"
         oMsgBox.ShowDialog(Me)
         oMsgBox.Dispose()
-        ' Results are matched by caption text, so the three captions must stay distinct. Single
-        ' occurrence returns 2 and all occurrences returns 1. Any other result, Cancel included,
-        ' returns -1.
+        ' Results are matched by caption text, so the three captions must stay distinct. Any
+        ' other result, Cancel included, returns -1.
         If oMsgBox.Result = oMsgBox.Button1 Then
-            Return 2
+            Return Infragistics.Win.UltraWinSchedule.RecurrenceEditType.ApplyToOccurrence
         ElseIf oMsgBox.Result = oMsgBox.Button2 Then
-            Return 1
+            Return Infragistics.Win.UltraWinSchedule.RecurrenceEditType.ApplyToAll
         Else
             Return -1
         End If

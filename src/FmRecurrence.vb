@@ -348,18 +348,17 @@ Public Class FmRecurrence
         If GPatternFrequency.Value = "Weekly" Then
             Recurrence.PatternFrequency = Infragistics.Win.UltraWinSchedule.RecurrencePatternFrequency.Weekly
             Recurrence.PatternInterval = EnPatternIntervalWeekly.Value
-            ' Each checkbox adds one bit, from Sunday = &H1 up to Saturday = &H40. For example,
-            ' Monday and Thursday give 2 + 16 = 18 (&H12).
+            ' Each checkbox adds its day's bit.
             Dim DayMask As Long = 0
             ' This plain assignment only works because Sunday is tested first, while DayMask is
             ' still 0. Keep it first, or switch it to += if the order changes.
-            If CBSunday.Checked Then DayMask = &H1
-            If CBMonday.Checked Then DayMask += &H2
-            If CBTuesday.Checked Then DayMask += &H4
-            If CBWednesday.Checked Then DayMask += &H8
-            If CBThursday.Checked Then DayMask += &H10
-            If CBFriday.Checked Then DayMask += &H20
-            If CBSaturday.Checked Then DayMask += &H40
+            If CBSunday.Checked Then DayMask = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Sunday
+            If CBMonday.Checked Then DayMask += Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Monday
+            If CBTuesday.Checked Then DayMask += Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Tuesday
+            If CBWednesday.Checked Then DayMask += Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Wednesday
+            If CBThursday.Checked Then DayMask += Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Thursday
+            If CBFriday.Checked Then DayMask += Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Friday
+            If CBSaturday.Checked Then DayMask += Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Saturday
             Recurrence.PatternDaysOfWeek = DayMask
             Return True
         End If
@@ -422,10 +421,9 @@ Public Class FmRecurrence
         'Get pattern
         If Recurrence.PatternFrequency = Infragistics.Win.UltraWinSchedule.RecurrencePatternFrequency.Daily Then
             GPatternFrequency.Value = "Daily"
-            ' 62 is the sum of the Monday to Friday bits used in GetRecurrence: 2 + 4 + 8 + 16 +
-            ' 32 = 62. Any other day mask, including one with Saturday or Sunday added, is shown
-            ' as an "Every" interval instead.
-            If Recurrence.PatternDaysOfWeek = 62 Then ' &H3E every weekday
+            ' Any other day mask, including one with Saturday or Sunday added, is shown as an
+            ' "Every" interval instead.
+            If Recurrence.PatternDaysOfWeek = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Weekdays Then
                 GPatternDaysOfWeek_Daily.Value = "Every weekday"
             Else
                 GPatternDaysOfWeek_Daily.Value = "Every"
@@ -438,13 +436,13 @@ Public Class FmRecurrence
             Dim PatternDays As Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek = Recurrence.PatternDaysOfWeek
             ' These lines only ever set boxes to checked and never clear them. The result is right
             ' only when all seven boxes start unchecked, as they do when the form opens.
-            If (PatternDays And &H1) = &H1 Then CBSunday.Checked = True
-            If (PatternDays And &H2) = &H2 Then CBMonday.Checked = True
-            If (PatternDays And &H4) = &H4 Then CBTuesday.Checked = True
-            If (PatternDays And &H8) = &H8 Then CBWednesday.Checked = True
-            If (PatternDays And &H10) = &H10 Then CBThursday.Checked = True
-            If (PatternDays And &H20) = &H20 Then CBFriday.Checked = True
-            If (PatternDays And &H40) = &H40 Then CBSaturday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Sunday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Sunday Then CBSunday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Monday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Monday Then CBMonday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Tuesday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Tuesday Then CBTuesday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Wednesday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Wednesday Then CBWednesday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Thursday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Thursday Then CBThursday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Friday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Friday Then CBFriday.Checked = True
+            If (PatternDays And Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Saturday) = Infragistics.Win.UltraWinSchedule.RecurrencePatternDaysOfWeek.Saturday Then CBSaturday.Checked = True
 
         ElseIf Recurrence.PatternFrequency = Infragistics.Win.UltraWinSchedule.RecurrencePatternFrequency.Monthly Then
             GPatternFrequency.Value = "Monthly"

@@ -7,7 +7,7 @@ Public Class FmSchedule
     Dim appointment As CAppointment = Nothing
     Dim recurrence As AppointmentRecurrence = Nothing
     Dim isInitializing As Boolean = False
-    Private _result As RecurrenceDialogResult = CType(1, RecurrenceDialogResult)
+    Private _result As RecurrenceDialogResult = RecurrenceDialogResult.Ok
     Private Shared ReadOnly CstMultiple As String = "<Multiple Staff>"
 
     Private Shared ReadOnly DIALOG_WIDTH As Integer = 468
@@ -508,10 +508,10 @@ Public Class FmSchedule
             '                   from current spin button change
 
             CurrTime = CmTime.Value
-            If e.ButtonType = CType(1, Infragistics.Win.UltraWinEditors.SpinButtonItem) Then
+            If e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.PreviousItem Then
                 'Increase Time by 1 hour
                 CurrTime = CurrTime.AddHours(1)
-            ElseIf e.ButtonType = CType(0, Infragistics.Win.UltraWinEditors.SpinButtonItem) Then
+            ElseIf e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.NextItem Then
                 'Decrease Time by 1 hour
                 CurrTime = CurrTime.AddHours(-1)
             End If
@@ -553,7 +553,7 @@ Public Class FmSchedule
         recurrence = Form.Recurrence
 
         ' The temporary CAppointment is used only to build the description text; it is not saved.
-        If recurrence.RangeLimit = CType(1, RecurrenceRangeLimit) Then
+        If recurrence.RangeLimit = RecurrenceRangeLimit.LimitByNumberOfOccurrences Then
             Dim ca As New CAppointment(New Appointment(Form.StartDate, Form.EndDate), DialogStatus.NEW_DLG)
 
             ca.Recurrence = New AppointmentRecurrence()
