@@ -139,8 +139,6 @@ Public Class CDocument
 
         Try
             Rp.Document.Name = ("Postcard")
-            ' Count is narrowed to Short, so a value above 32767 throws here and is reported as a
-            ' print failure.
             Rp.Document.Printer.PrinterSettings.Copies = CShort(Count)
             Rp.Document.Print(False, True)
         Catch ex As Exception

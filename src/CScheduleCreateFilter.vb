@@ -74,7 +74,6 @@ Public Class CScheduleCreateFilter
         End If
     End Sub
     Private Sub PB_Click(ByVal eventSender As System.Object, ByVal e As Infragistics.Win.UIElementEventArgs)
-        ' calendarinfo is read late bound from the sender, so it resolves only at run time.
         Dim c As Infragistics.Win.UltraWinSchedule.UltraCalendarInfo = eventSender.calendarinfo
         ' The current day is deselected first so it does not stay selected after the move. GetDay
         ' with True creates the Day if it does not exist yet.

@@ -50,8 +50,6 @@ Public Class CStaffs
         End If
 
         STMP = "Select Visible from Practitioner where Practitioner_Code = " & Practitioner_Code.ToString
-        ' The backslashes make # and / literal, so the date is always written as #MM/dd/yyyy#,
-        ' whatever the locale.
         STMP = STMP & " and StartDate <= " & Format(CurrentDate, "\#MM\/dd\/yyyy\#") & " and (EndDate is null or EndDate >= "
         STMP = STMP & Format(CurrentDate, "\#MM\/dd\/yyyy\#") & ")"
 		PRs.Open(STMP, DB)

@@ -8,11 +8,6 @@ Imports Infragistics.Win.UltraWinTabControl
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-
-#End Region
-
     '--------------------------------------------------------------
     '   Calendar Events
     '--------------------------------------------------------------

@@ -7,10 +7,6 @@ Imports DataDynamics.ActiveReports.ReportResources
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Private Sub PrintEnvelope(ByRef C As CClient)
         Dim RA As New CReport
         Dim R As ActiveReport3

@@ -3,12 +3,6 @@ Imports OleDb
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-
-
-#End Region
-
 #Region " Appointment Events "
     Private Sub MCalendar_Popup(sender As Object, e As EventArgs) _
         Handles MCalendar.Popup
@@ -105,8 +99,7 @@ Partial Public Class FmMain
             I = 0
             L = CShort(DInfo.SelectedAppointments.Count)
             ' The count is read once and index 0 is used on every pass, so this relies on each
-            ' delete taking that appointment out of the selection. The count goes through CShort,
-            ' so more than 32767 selected appointments would overflow.
+            ' delete taking that appointment out of the selection.
             Do While (I <> L)
                 DeleteAppointment(DInfo.SelectedAppointments(0), False)
                 I += 1S

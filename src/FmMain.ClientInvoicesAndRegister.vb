@@ -1,12 +1,6 @@
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-#End Region
-
-#Region " Variables "
-#End Region
-
 #Region " Invoicing Functions "
     ''' <summary>
     ''' Rebuilds the invoice grid and the owed and overdue labels. Owed is the sum of all non-void

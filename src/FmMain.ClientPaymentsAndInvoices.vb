@@ -182,7 +182,7 @@ Partial Public Class FmMain
 		RS.Open(Statement, DB)
 		If (Not RS.EOF) AndAlso (Not VB.IsDBNull(RS.Fields(0).Value)) Then
 			' This is the age in days of the oldest overdue invoice. One created 45 days ago gives
-			' 45. The value is held in a Short.
+			' 45.
 			TODays = DateTime.Now.Subtract(RS.Fields(0).Value).days
 		Else
 			TODays = 0

@@ -4,8 +4,6 @@ Imports Infragistics.Win.UltraWinSchedule
 Imports Infragistics.Win
 Partial Public Class FmMain
 	Inherits System.Windows.Forms.Form
-#Region "Windows Form Designer generated code "
-#End Region 
 	
 	
 	Private Sub AddUnscheduledRows()

@@ -12,10 +12,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Partial Class FmMain
     Inherits System.Windows.Forms.Form
-#Region "Controls Declared"
-#End Region
-#Region "private variables for Client Billing"
-#End Region
 #Region "Private procedures for Client Schedule"
     Private Sub PBClientSchDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PBClientSchDelete.Click
         Dim A As AppointmentsSubsetCollection

@@ -14,23 +14,11 @@ Imports System.Security.Permissions
 
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
-    ''' <summary>
-    ''' Class-level fields start at their type defaults: 0 for counter and StaffId, False for every
-    ''' Boolean flag, and Nothing for every object and string field below, until code assigns them.
-    ''' </summary>
     Private counter As Long
     Private SyncDone As Boolean
     Private Changed As Boolean
-    ''' <summary>
-    ''' Int16 holds only -32768 to 32767, so converting a larger staff key into it with CShort
-    ''' throws an OverflowException rather than wrapping.
-    ''' </summary>
     Private StaffId As Int16
 
-    ''' <summary>
-    ''' Nothing until a client is assigned, so any member access on it must come after that
-    ''' assignment or be guarded.
-    ''' </summary>
     Private ClientReg As CClient
     Private OnStart As Boolean
     Private P As Point
@@ -38,10 +26,6 @@ Partial Public Class FmMain
     Private DsSchedule As DataSet
     Private DA As OleDb.OleDbDataAdapter
 
-    ''' <summary>
-    ''' These DataTables stay Nothing until they are filled; binding a grid to one that is still
-    ''' Nothing shows no rows and raises no error.
-    ''' </summary>
     Private GRClientScheduleGridData As DataTable
     Private GRClientScheduleSummaryGridData As DataTable
     Private GRClientBillingGridData As DataTable
@@ -51,24 +35,13 @@ Partial Public Class FmMain
     Private GRPurchasesGridData As DataTable
     Private GRRegisterGridData As DataTable
     Private GRPaymentsGridData As DataTable
-    ''' <summary>
-    ''' Friend rather than Private like the tables around it, so any type in the assembly can read
-    ''' or replace this table, and its columns are not private to this form.
-    ''' </summary>
     Friend GRWorkHoursGridData As DataTable
     Private ItemData As DataTable
     Private LogoffFlag As Boolean
     Private StaffChanged As Boolean
 
-    ''' <summary>
-    ''' Starts as Nothing, not as an empty string; String.IsNullOrEmpty treats both as empty, but
-    ''' comparing with "" alone does not.
-    ''' </summary>
     Private ClientIds As String
 
-    ''' <summary>
-    ''' Dim at class level declares a Private field, the same access as the Private fields above.
-    ''' </summary>
     Dim RegTotal As Double
 
     Friend WithEvents PBEditEmail As System.Windows.Forms.Button
@@ -99,17 +72,10 @@ Partial Public Class FmMain
     Friend WithEvents GRClientInvoices As C1.Win.C1TrueDBGrid.C1TrueDBGrid
     Friend WithEvents PBClientExportInvoice As System.Windows.Forms.Button
     Friend WithEvents PBExportInvoice As System.Windows.Forms.Button
-    ''' <summary>
-    ''' One ToolTip component can serve many controls, each given its own text through SetToolTip.
-    ''' </summary>
     Friend WithEvents TTip As System.Windows.Forms.ToolTip
     Friend WithEvents UltraTabPageControl17 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
     Friend WithEvents pnlRevenueSummary As System.Windows.Forms.Panel
     Friend WithEvents GroupBox19 As System.Windows.Forms.GroupBox
-    ''' <summary>
-    ''' DateTimePicker.Value is a full DateTime that includes the time of day, so a range built from
-    ''' these two pickers keeps that time unless .Date is taken.
-    ''' </summary>
     Friend WithEvents EnPaymentEnd As System.Windows.Forms.DateTimePicker
     Friend WithEvents EnPaymentStart As System.Windows.Forms.DateTimePicker
     Friend WithEvents Label2 As System.Windows.Forms.Label
@@ -148,9 +114,6 @@ Partial Public Class FmMain
     Friend WithEvents CBSchedulePrompt As System.Windows.Forms.CheckBox
     Friend WithEvents Label107 As System.Windows.Forms.Label
     Friend WithEvents PBViewList As System.Windows.Forms.Button
-    ''' <summary>
-    ''' Same rule as the payment range: Value carries the time of day along with the date.
-    ''' </summary>
     Friend WithEvents CmReportEndDate As System.Windows.Forms.DateTimePicker
     Friend WithEvents CmReportStartDate As System.Windows.Forms.DateTimePicker
     Friend WithEvents Label69 As System.Windows.Forms.Label
@@ -181,9 +144,6 @@ Partial Public Class FmMain
     Friend WithEvents ABStaffFAQ As System.Windows.Forms.MenuItem
     Friend WithEvents CBDailyAllStaff As System.Windows.Forms.CheckBox
     Friend WithEvents Label110 As System.Windows.Forms.Label
-    ''' <summary>
-    ''' Value includes the time of day as well as the date.
-    ''' </summary>
     Friend WithEvents EnStaffStart As System.Windows.Forms.DateTimePicker
     Friend WithEvents CBWeeklyAllStaff As System.Windows.Forms.CheckBox
 
@@ -282,9 +242,6 @@ Partial Public Class FmMain
     Friend WithEvents PBAddStaff As System.Windows.Forms.Button
     Friend WithEvents Label56 As System.Windows.Forms.Label
     Friend WithEvents PBDeleteStaff As System.Windows.Forms.Button
-    ''' <summary>
-    ''' SelectedIndex is -1 and SelectedItem is Nothing when no staff entry is selected.
-    ''' </summary>
     Friend WithEvents CmStaff As System.Windows.Forms.ComboBox
     Friend WithEvents EnStaffName As System.Windows.Forms.TextBox
     Friend WithEvents PnlStaff As System.Windows.Forms.Panel
@@ -328,13 +285,7 @@ Partial Public Class FmMain
     Friend WithEvents PBAddPhone As System.Windows.Forms.Button
     Friend WithEvents RBClientInactive As System.Windows.Forms.RadioButton
     Friend WithEvents RBClientActive As System.Windows.Forms.RadioButton
-    ''' <summary>
-    ''' SelectedIndex is -1 and SelectedItem is Nothing when no trainer is chosen.
-    ''' </summary>
     Friend WithEvents CmClientTrainer As System.Windows.Forms.ComboBox
-    ''' <summary>
-    ''' SelectedIndex is -1 when no owner is selected.
-    ''' </summary>
     Friend WithEvents LBOwners As System.Windows.Forms.ListBox
     Friend WithEvents ImAfter As System.Windows.Forms.PictureBox
     Friend WithEvents CmClientHeight As System.Windows.Forms.ComboBox
@@ -393,24 +344,10 @@ Partial Public Class FmMain
     Friend WithEvents EnPassword As System.Windows.Forms.TextBox
     Friend WithEvents Label96 As System.Windows.Forms.Label
 
-    ''' <summary>
-    ''' Dim makes this field Private. WithEvents lets this form use Handles CalSync.&lt;event&gt;.
-    ''' Those handlers attach only once an instance is assigned, and assigning Nothing or a new
-    ''' instance detaches them from the old one.
-    ''' </summary>
     Dim WithEvents CalSync As CCalSync
 
-    ''' <summary>
-    ''' Unlike the other controls, this one is Public, so code outside the assembly can reach it.
-    ''' Narrowing it to Friend would break any such caller.
-    ''' </summary>
     Public WithEvents PBSavePath As System.Windows.Forms.Button
 
-    ''' <summary>
-    ''' Fields declared WithEvents let any part of this partial class bind to control events with
-    ''' Handles clauses. Assigning another control to a field moves those handlers to the new
-    ''' control, and assigning Nothing detaches them.
-    ''' </summary>
     Public WithEvents EnHelp As System.Windows.Forms.TextBox
     Public WithEvents LHelp As System.Windows.Forms.Label
     Public WithEvents EnPic As System.Windows.Forms.TextBox
@@ -419,10 +356,6 @@ Partial Public Class FmMain
     Public WithEvents LDB As System.Windows.Forms.Label
     Public WithEvents Label106 As System.Windows.Forms.Label
     Public WithEvents LNoLogo As System.Windows.Forms.Label
-    ''' <summary>
-    ''' These buttons are Public, so code outside this assembly can reach them. Making them Friend
-    ''' would break any such reference.
-    ''' </summary>
     Public WithEvents PBAdminDeleteItems As System.Windows.Forms.Button
     Public WithEvents PBAdminDeleteStaff As System.Windows.Forms.Button
     Public WithEvents PBAdminDeleteSchedule As System.Windows.Forms.Button

@@ -434,7 +434,6 @@ Public Class RPUnscheduledClients
         Loop
         DsPDS.Close()
         ' Remaining = quantity bought minus occurrences counted, e.g. Q 10 with 3 counted gives 7.
-        ' The result must fit a Short (-32768..32767), or the conversion throws OverflowException.
         NumberOfAppts = DsItems("Q").value - NumberOfAppts
         ' More booked than bought prints 0, never a negative.
         If NumberOfAppts < 0 Then NumberOfAppts = 0
