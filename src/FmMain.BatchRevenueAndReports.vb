@@ -2,7 +2,6 @@ Imports Microsoft.Win32
 Imports DataDynamics.ActiveReports
 Imports DataDynamics.ActiveReports.Document
 Imports DataDynamics.ActiveReports.Export.Pdf
-Imports DataDynamics.ActiveReports.ReportResources
 
 Partial Public Class FmMain
     Inherits System.Windows.Forms.Form
