@@ -231,11 +231,11 @@ Public Class CAppointment
     Public Property IsRemoved() As Boolean
         Get
             Dim Count As Integer = 0
-            Dim Logical As Boolean = A.IsRemoved
+            Dim Removed As Boolean = A.IsRemoved
             If A.Recurrence IsNot Nothing Then
                 For Each RV As Appointment In A.Recurrence.Variances
                     If RV.StartDateTime = A.StartDateTime And RV.IsRemoved Then
-                        Logical = True
+                        Removed = True
                         GoTo ExitFunction
                     End If
                 Next
@@ -245,16 +245,16 @@ Public Class CAppointment
                     Dim V As AppointmentsSubsetCollection = A.CalendarInfo.GetAppointmentsInRange(A.StartDateTime, A.EndDateTime, A.Owner)
                     Do While Count <> V.Count
                         If V(Count).IsSameAppointment(A) Then
-                            Logical = False
+                            Removed = False
                             GoTo ExitFunction
                         End If
                         Count += 1
                     Loop
-                    Logical = True
+                    Removed = True
                 End If
             End If
 ExitFunction:
-            Return Logical
+            Return Removed
         End Get
         Set(ByVal value As Boolean)
             ' The setter writes the flag only. The variance and calendar checks apply on reading.
@@ -1309,7 +1309,7 @@ ExitFunction:
         Dim FrmMsgBox As FmMsgBox
         Dim R As AppointmentRecurrence
         Dim rvariance As Appointment
-        Dim RTest As String
+        Dim Answer As String
         Dim V As String
         Dim [Single] As Boolean = True
 
@@ -1362,7 +1362,7 @@ ExitFunction:
                 ' The series started in the past, so the user may keep past occurrences.
                 If R.RangeStartDate + R.OccurrenceStartTime.TimeOfDay < Now Then
                     If Suppress Then
-                        RTest = "All Occurances"
+                        Answer = "All Occurances"
                     Else
                         FrmMsgBox = New FmMsgBox
                         FrmMsgBox.Button1 = "All Future Occurances"
@@ -1371,11 +1371,11 @@ ExitFunction:
                         FrmMsgBox.Title = "Delete Occurances"
                         FrmMsgBox.Question = "Delete all occurances or only all future occurances?"
                         FrmMsgBox.ShowDialog()
-                        RTest = FrmMsgBox.Result
+                        Answer = FrmMsgBox.Result
                         FrmMsgBox.Dispose()
                     End If
 
-                    If RTest = "All Future Occurances" Then
+                    If Answer = "All Future Occurances" Then
                         ' The series now ends 5 hours after this occurrence's start. Variances
                         ' starting at or after that end lose their rows and are flagged removed,
                         ' while this occurrence's own variance starts before it.
@@ -1401,7 +1401,7 @@ ExitFunction:
                                 rvariance.IsRemoved = True
                             End If
                         Next
-                    ElseIf RTest = "All Occurances" Then
+                    ElseIf Answer = "All Occurances" Then
                         DeleteAll(True)
                         ' A failure to remove the root from the calendar is ignored; the database
                         ' rows are already gone by then.
