@@ -1601,8 +1601,8 @@ ExitFunction:
 
     ''' <summary>
     ''' Number of occurrences in the series. An unlimited series returns 9999999, which GetCount and
-    ''' CheckIfPurchased treat as a sentinel. A LimitByNumberOfOccurrences series returns its stored maximum,
-    ''' and LimitByDate is computed below.
+    ''' CheckIfPurchased treat as a sentinel. A LimitByNumberOfOccurrences series returns its stored
+    ''' maximum, and LimitByDate is computed below.
     ''' </summary>
     Private Function GetRecurrenceCount(ByRef R As AppointmentRecurrence) As Long
         Dim Complete As Boolean

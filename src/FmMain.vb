@@ -25,6 +25,7 @@ Partial Public Class FmMain
 
     Private DsSchedule As DataSet
     Private DA As OleDb.OleDbDataAdapter
+    Dim WithEvents CalSync As CCalSync
 
     Private GRClientScheduleGridData As DataTable
     Private GRClientScheduleSummaryGridData As DataTable
@@ -343,8 +344,6 @@ Partial Public Class FmMain
     Friend WithEvents EnEmailFrom As System.Windows.Forms.TextBox
     Friend WithEvents EnPassword As System.Windows.Forms.TextBox
     Friend WithEvents Label96 As System.Windows.Forms.Label
-
-    Dim WithEvents CalSync As CCalSync
 
     Public WithEvents PBSavePath As System.Windows.Forms.Button
 
