@@ -365,7 +365,7 @@ Partial Public Class FmMain
         ' far.
         zOldestDateTime = CDate("1/1/2100")
         zBackupCount = 0
-        zFiles = Directory.GetFiles(DBMPath + "backup\", "Backup*.mdb")
+        zFiles = Directory.GetFiles(DBMPath + "backup\", "backup*.mdb")
         For Each zF In zFiles
           If zF.ToUpper.Contains("BACKUP1.MDB") Or zF.ToUpper.Contains("BACKUP2.MDB") Or zF.ToUpper.Contains("BACKUP3.MDB") Then
             zWriteTime = File.GetLastWriteTime(zF)

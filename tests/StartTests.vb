@@ -68,7 +68,8 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Closing ends the program (End), so it runs in a child process: the backup is made beside the database.
+    ' Closing ends the program (End), so it runs in a child process: the backup is made beside the database; once
+    ' there are three, the oldest of them is replaced.
     <Fact>
     Public Sub ClosingMakesTheBackupThatIsDue()
         Using H As New Harness
@@ -76,6 +77,13 @@ Public Class StartTests
             Child.Run("close", H.Folder)
             Assert.True(File.Exists(H.Folder & "backup/backup1.mdb"))
             Assert.True(CDate(GetReg("Backup", "")) > Now.AddDays(13))
+            For N As Integer = 1 To 3
+                File.WriteAllText(H.Folder & "backup/backup" & N & ".mdb", "old")
+                File.SetLastWriteTime(H.Folder & "backup/backup" & N & ".mdb", Now.AddDays(-{1, 3, 2}(N - 1)))
+            Next
+            SetReg("Backup", CStr(Now.AddDays(-1)))
+            Child.Run("close", H.Folder)
+            Assert.Equal({True, False, True}, {1, 2, 3}.Select(Function(N) File.ReadAllText(H.Folder & "backup/backup" & N & ".mdb") = "old"))
         End Using
     End Sub
 
