@@ -285,8 +285,8 @@ Public Class FmItems
             Item.SalesTaxType = "D"
         End If
 
-        Item.MaxSize = CShort(EnMax.Value)
-        Item.MinSize = CShort(EnMin.Value)
+        Item.MaxSize = CShort(IIf(RBClass.Checked, EnMax.Text, EnMax.Value))
+        Item.MinSize = CShort(IIf(RBClass.Checked, EnMin.Text, EnMin.Value))
         ' Save the visibility flag
         Item.VisibleFlag = Not CBDeactivate.Checked
 

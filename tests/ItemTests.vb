@@ -55,13 +55,15 @@ Public Class ItemTests
         End Using
     End Sub
 
-    ' A new item's price removed before saving: the price added next takes an id of its own.
+    ' A new item's price removed before saving: the price added next takes an id of its own; the class sizes are
+    ' not read for it.
     <Fact>
     Public Sub PriceAddedAfterOneIsRemovedIsSavedWithTheRest()
         Using H As New Harness
             Dim M As FmMain = ProductsPage(H)
             H.Reply(Dlg(Of FmItems)(Sub(F)
                                         F.EnName.Text = "Pilates" : F.EnPrice.Value = 40 : F.EnDuration.Value = 60
+                                        F.EnMax.Text = "" ' a class's size box, emptied, is not read for a session
                                         H.Reply(Price(5, 190), Price(10, 350), Price(20, 650))
                                         F.PBAddPrice.PerformClick() : F.PBAddPrice.PerformClick()
                                         F.GRPrices.Row = 0
@@ -139,7 +141,8 @@ Public Class ItemTests
         End Using
     End Sub
 
-    ' A class's own schedule through FmItems: added, edited and removed through the schedule dialog.
+    ' A class's own schedule through FmItems: added, edited and removed through the schedule dialog; its sizes, typed
+    ' into their boxes, are saved as typed.
     <Fact>
     Public Sub ClassScheduleIsAddedEditedAndRemoved()
         Using H As New Harness
@@ -153,7 +156,7 @@ Public Class ItemTests
                                           End Sub)
             H.Reply(Dlg(Of FmItems)(Sub(F)
                                         F.RBClass.Checked = True : F.EnName.Text = "Spin" : F.EnPrice.Value = 12
-                                        F.EnDuration.Value = 60 : F.EnMin.Value = 2 : F.EnMax.Value = 8
+                                        F.EnDuration.Value = 60 : F.EnMin.Text = "2" : F.EnMax.Text = "8"
                                         H.Reply(Book)
                                         F.PBAddSchedule.PerformClick()
                                         Shown.Add(F.GRClasses.Columns(3).Value)
@@ -161,8 +164,10 @@ Public Class ItemTests
                                     End Sub))
             M.PBAddItem.PerformClick()
             Assert.Equal(1, M.DInfo.Appointments.Count)
+            Assert.Equal("2-8", Value("Select MinSize from Items") & "-" & Value("Select MaxSize from Items"))
             H.Reply(Dlg(Of FmItems)(Sub(F)
                                         Shown.Add(F.GRClasses.Splits(0).Rows.Count)
+                                        F.EnMax.Text = "12"
                                         H.Reply(Dlg(Of FmSchedule)(Sub(S)
                                                                        S.EnDuration.Value = 30
                                                                        S.PBOk.PerformClick()
@@ -176,6 +181,7 @@ Public Class ItemTests
                                     End Sub))
             M.PBEditItem.PerformClick()
             Assert.Equal({"10:45 AM", "1", "10:30 AM", "0"}, Shown.ToArray)
+            Assert.Equal("2-12", Value("Select MinSize from Items") & "-" & Value("Select MaxSize from Items"))
             Assert.Equal(0, M.DInfo.Appointments.Count)
             Dim R As New CADORecordset
             R.Open("Select Subject from Appointments", DB)
